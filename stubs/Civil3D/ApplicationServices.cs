@@ -1,0 +1,87 @@
+// Stand-in for the AutoCAD application: the application object, its documents and their locks.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Windows.Forms;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.EditorInput;
+using Civil3DStandIn;
+
+namespace Autodesk.AutoCAD.ApplicationServices
+{
+    public static class Application
+    {
+        public static DocumentCollection DocumentManager { get; } = new DocumentCollection();
+        /// <summary>The COM face of the application.</summary>
+        public static object AcadApplication { get; } = new Civil3DStandIn.Faces.AcadApplicationFace();
+        public static Version Version => new Version(18, 1);
+
+        public static DialogResult ShowModalDialog(Form formToShow) => formToShow.ShowDialog();
+        public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow) => formToShow.ShowDialog(owner);
+        public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow, bool persistSizeAndPosition) => formToShow.ShowDialog(owner);
+        public static void ShowModelessDialog(Form formToShow) => formToShow.Show();
+        public static void ShowModelessDialog(IWin32Window owner, Form formToShow) => formToShow.Show(owner);
+        public static void ShowAlertDialog(string message) { Host.Output.WriteLine(message); MessageBox.Show(message, "AutoCAD"); }
+
+        private static readonly Dictionary<string, object> variables = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+        public static object GetSystemVariable(string name) => variables.TryGetValue(name, out var v) ? v : (short)0;
+        public static void SetSystemVariable(string name, object value) => variables[name] = value;
+    }
+
+    public class DocumentCollection : IEnumerable
+    {
+        private readonly List<Document> documents = new List<Document>();
+        public Document MdiActiveDocument { get; set; }
+        public int Count => documents.Count;
+        public IEnumerator GetEnumerator() => documents.GetEnumerator();
+        public bool IsApplicationContext => false;
+        public Document GetDocument(Database db) => documents.Find(d => d.Database == db);
+
+        internal Document Add(Database db)
+        {
+            var d = new Document(db);
+            documents.Add(d);
+            MdiActiveDocument = d;
+            return d;
+        }
+    }
+
+    public enum DocumentLockMode { NotLocked = 0, AutoWrite = 1, ProtectedAutoWrite = 2, Write = 4, ExclusiveWrite = 8 }
+
+    public class DocumentLock : IDisposable
+    {
+        public void Dispose() { }
+    }
+
+    /// <summary>The application's transaction manager: the same transactions as its database's.</summary>
+    public class TransactionManager : Autodesk.AutoCAD.DatabaseServices.TransactionManager
+    {
+        internal TransactionManager(Autodesk.AutoCAD.DatabaseServices.TransactionManager shared) : base(shared) { }
+    }
+
+    public class Document
+    {
+        internal Document(Database db)
+        {
+            Database = db;
+            Editor = new Editor(this);
+            TransactionManager = new TransactionManager(db.TransactionManager);
+        }
+
+        public Database Database { get; }
+        public Editor Editor { get; }
+        public TransactionManager TransactionManager { get; }
+        public string Name => Database.Filename;
+        public bool IsActive => Application.DocumentManager.MdiActiveDocument == this;
+        public string CommandInProgress { get; internal set; } = "";
+        /// <summary>The COM face of the document.</summary>
+        public object AcadDocument => acadDocument ?? (acadDocument = new Civil3DStandIn.Faces.AcadDocumentFace(this));
+        private object acadDocument;
+
+        public DocumentLock LockDocument() => new DocumentLock();
+        public DocumentLock LockDocument(DocumentLockMode lockMode, string globalCommandName, string localCommandName, bool promptIfFails) => new DocumentLock();
+
+        /// <summary>Runs the text as typed at the command line once the current command ends.</summary>
+        public void SendStringToExecute(string command, bool activate, bool wrapUpInactiveDoc, bool echoCommand) => Host.Queue(command);
+    }
+}

@@ -1,0 +1,45 @@
+// Stand-in for the AutoCAD .NET runtime namespace: command registration attributes and the runtime exception.
+using System;
+
+namespace Autodesk.AutoCAD.Runtime
+{
+    [Flags]
+    public enum CommandFlags { Modal = 0, Transparent = 1, UsePickSet = 2, Redraw = 4, NoInternalLock = 8, Session = 0x200000 }
+
+    /// <summary>Marks a method the host registers as a command under its global name.</summary>
+    [AttributeUsage(AttributeTargets.Method, AllowMultiple = true)]
+    public class CommandMethodAttribute : Attribute
+    {
+        public CommandMethodAttribute(string globalName) { GlobalName = globalName; }
+        public CommandMethodAttribute(string globalName, CommandFlags flags) : this(globalName) { Flags = flags; }
+        public CommandMethodAttribute(string groupName, string globalName, CommandFlags flags) : this(globalName, flags) { GroupName = groupName; }
+        public string GlobalName { get; }
+        public string GroupName { get; }
+        public CommandFlags Flags { get; }
+    }
+
+    public enum ErrorStatus { OK = 0, InvalidInput = 5, NullObjectId = 49, WasErased = 84, NotApplicable = 3, KeyNotFound = 125 }
+
+    public class Exception : System.Exception
+    {
+        public Exception(ErrorStatus status) : base(status.ToString()) { ErrorStatus = status; }
+        public Exception(ErrorStatus status, string message) : base(message) { ErrorStatus = status; }
+        public ErrorStatus ErrorStatus { get; }
+    }
+
+    public class RXObject : MarshalByRefObject, IDisposable
+    {
+        public virtual void Dispose() { }
+    }
+
+    public class RXClass
+    {
+        private RXClass(Type type) { Type = type; }
+        internal Type Type { get; }
+        public string Name => Type.Name;
+        public static RXClass GetClass(Type type) => new RXClass(type);
+        public bool IsDerivedFrom(RXClass other) => other.Type.IsAssignableFrom(Type);
+        public override bool Equals(object obj) => obj is RXClass c && c.Type == Type;
+        public override int GetHashCode() => Type.GetHashCode();
+    }
+}
