@@ -179,6 +179,7 @@ namespace Civil3DStandIn
             if (t == typeof(double)) return double.Parse(s, Inv);
             if (t == typeof(int)) return int.Parse(s, Inv);
             if (t == typeof(long)) return long.Parse(s, Inv);
+            if (t == typeof(uint)) return uint.Parse(s, Inv);
             if (t == typeof(short)) return short.Parse(s, Inv);
             if (t == typeof(bool)) return s.Equals("true", StringComparison.OrdinalIgnoreCase) || s == "1";
             if (t.IsEnum) return Enum.Parse(t, s, true);

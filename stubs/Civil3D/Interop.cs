@@ -96,7 +96,7 @@ namespace Civil3DStandIn.Faces
         public string Version => "18.1s (LMS Tech)";
     }
 
-    public class AcadDocumentFace : Autodesk.AutoCAD.Interop.AcadDocument, AcadDatabase
+    public partial class AcadDocumentFace : Autodesk.AutoCAD.Interop.AcadDocument, AcadDatabase
     {
         internal readonly Autodesk.AutoCAD.ApplicationServices.Document doc;
         public AcadDocumentFace(Autodesk.AutoCAD.ApplicationServices.Document d) { doc = d; }

@@ -1,4 +1,3 @@
-using Autodesk.Civil.Custom.Constants;
 using Autodesk.AutoCAD.Runtime;
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.DatabaseServices;

@@ -70,6 +70,52 @@ namespace Autodesk.Civil.Custom.Utilities
             }
         }
 
+        public static IAeccSurveyDocument AeccSurveyDoc
+        {
+            get
+            {
+                try
+                {
+                    return (IAeccSurveyDocument) AeccSurveyApp.ActiveDocument;
+                }
+                catch (System.Exception)
+                {
+                    return null;
+                }
+            }
+        }
+
+        public static IAeccDatabase AeccSurveyDb
+        {
+            get
+            {
+                try
+                {
+                    IAeccSurveyDocument surveyDoc = AeccSurveyDoc;
+                    return (IAeccDatabase) surveyDoc.GetType().GetProperty("Database").GetValue(surveyDoc, null);
+                }
+                catch (System.Exception)
+                {
+                    return null;
+                }
+            }
+        }
+
+        public static IAeccDatabase AeccRoadDb
+        {
+            get
+            {
+                try
+                {
+                    return (IAeccDatabase) ((IAcadDocument) AeccRoadApp.ActiveDocument).Database;
+                }
+                catch (System.Exception)
+                {
+                    return null;
+                }
+            }
+        }
+
         public static IAeccRoadwayApplication AeccRoadApp
         {
             get

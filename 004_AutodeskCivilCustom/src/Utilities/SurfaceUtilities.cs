@@ -6,8 +6,6 @@ using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using System.Data;
 
-using Excel = Microsoft.Office.Interop.Excel;
-using Word = Microsoft.Office.Interop.Word;
 
 using acadd = Autodesk.AutoCAD.DatabaseServices;
 using autocad = Autodesk.AutoCAD.ApplicationServices;
