@@ -24,7 +24,10 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void ShowAlertDialog(string message) { Host.Output.WriteLine(message); MessageBox.Show(message, "AutoCAD"); }
 
         private static readonly Dictionary<string, object> variables = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-        public static object GetSystemVariable(string name) => variables.TryGetValue(name, out var v) ? v : (short)0;
+        /// <summary>VIEWSIZE is the height of the active document's current view.</summary>
+        public static object GetSystemVariable(string name) =>
+            variables.TryGetValue(name, out var v) ? v : name.Equals("VIEWSIZE", StringComparison.OrdinalIgnoreCase) ? (object)DocumentManager.MdiActiveDocument.Editor.GetCurrentView().Height : (short)0;
+        public static void UpdateScreen() { }
         public static void SetSystemVariable(string name, object value) => variables[name] = value;
     }
 
@@ -71,6 +74,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public Database Database { get; }
         public Editor Editor { get; }
         public TransactionManager TransactionManager { get; }
+        public Autodesk.AutoCAD.GraphicsSystem.Manager GraphicsManager { get; } = new Autodesk.AutoCAD.GraphicsSystem.Manager();
         public string Name => Database.Filename;
         public bool IsActive => Application.DocumentManager.MdiActiveDocument == this;
         public string CommandInProgress { get; internal set; } = "";

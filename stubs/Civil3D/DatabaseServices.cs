@@ -258,7 +258,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>The base of every object of a drawing.</summary>
-    public abstract class DBObject : RXObject
+    public abstract class DBObject : Autodesk.AutoCAD.GraphicsInterface.Drawable
     {
         internal Database database;
         internal long handle;

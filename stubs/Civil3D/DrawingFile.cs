@@ -178,6 +178,7 @@ namespace Civil3DStandIn
             if (t == typeof(string)) return s;
             if (t == typeof(double)) return double.Parse(s, Inv);
             if (t == typeof(int)) return int.Parse(s, Inv);
+            if (t == typeof(uint)) return uint.Parse(s, Inv);
             if (t == typeof(long)) return long.Parse(s, Inv);
             if (t == typeof(short)) return short.Parse(s, Inv);
             if (t == typeof(bool)) return s.Equals("true", StringComparison.OrdinalIgnoreCase) || s == "1";

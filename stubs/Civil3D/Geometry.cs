@@ -11,7 +11,9 @@ namespace Autodesk.AutoCAD.Geometry
         public double Y { get; }
         public static Point2d Origin => new Point2d(0, 0);
         public double DistanceTo(Point2d p) => Math.Sqrt((p.X - X) * (p.X - X) + (p.Y - Y) * (p.Y - Y));
+        public double GetDistanceTo(Point2d p) => DistanceTo(p);
         public Vector2d GetVectorTo(Point2d p) => new Vector2d(p.X - X, p.Y - Y);
+        public static Vector2d operator -(Point2d a, Point2d b) => b.GetVectorTo(a);
         public static Point2d operator +(Point2d p, Vector2d v) => new Point2d(p.X + v.X, p.Y + v.Y);
         public static Point2d operator -(Point2d p, Vector2d v) => new Point2d(p.X - v.X, p.Y - v.Y);
         public static bool operator ==(Point2d a, Point2d b) => a.X == b.X && a.Y == b.Y;
@@ -31,6 +33,7 @@ namespace Autodesk.AutoCAD.Geometry
         public double Angle { get { var a = Math.Atan2(Y, X); return a < 0 ? a + 2 * Math.PI : a; } }
         public Vector2d GetNormal() => new Vector2d(X / Length, Y / Length);
         public static Vector2d operator *(Vector2d v, double f) => new Vector2d(v.X * f, v.Y * f);
+        public static Vector2d operator /(Vector2d v, double f) => new Vector2d(v.X / f, v.Y / f);
         public override string ToString() => $"({X},{Y})";
     }
 
@@ -81,6 +84,15 @@ namespace Autodesk.AutoCAD.Geometry
         {
             var a = GetAngleTo(v);
             return CrossProduct(v).DotProduct(referenceAxis) < 0 ? 2 * Math.PI - a : a;
+        }
+        /// <summary>The angle of the vector's projection on the plane, from the plane's X axis, counter-clockwise about its normal, in [0, 2π).</summary>
+        public double AngleOnPlane(Plane plane)
+        {
+            var n = plane.Normal.GetNormal();
+            var p = this - n * DotProduct(n);
+            var x = plane.XAxis;
+            var a = Math.Atan2(x.CrossProduct(p).DotProduct(n), x.DotProduct(p));
+            return a < 0 ? a + 2 * Math.PI : a;
         }
         public Vector3d RotateBy(double angle, Vector3d axis) => Matrix3d.Rotation(angle, axis, Point3d.Origin).Transform(this);
         public Vector3d TransformBy(Matrix3d m) => m.Transform(this);
@@ -172,4 +184,28 @@ namespace Autodesk.AutoCAD.Geometry
     }
 
     public class Point2dCollection : List<Point2d> { }
+
+    /// <summary>A plane through a point with a normal; its X axis is the world X axis projected on it (or Y where X is the normal).</summary>
+    public class Plane
+    {
+        public Plane() : this(Point3d.Origin, Vector3d.ZAxis) { }
+        public Plane(Point3d origin, Vector3d normal) { PointOnPlane = origin; Normal = normal.GetNormal(); }
+        public Point3d PointOnPlane { get; }
+        public Vector3d Normal { get; }
+        internal Vector3d XAxis
+        {
+            get
+            {
+                var x = Vector3d.XAxis - Normal * Vector3d.XAxis.DotProduct(Normal);
+                if (x.Length < 1e-9) x = Vector3d.YAxis - Normal * Vector3d.YAxis.DotProduct(Normal);
+                return x.GetNormal();
+            }
+        }
+    }
+
+    public class IntegerCollection : List<int>
+    {
+        public IntegerCollection() { }
+        public IntegerCollection(int[] values) : base(values) { }
+    }
 }
