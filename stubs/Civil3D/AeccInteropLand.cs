@@ -13,8 +13,6 @@ using Autodesk.AutoCAD.Interop.Common;
 using Civil3DStandIn;
 using Civil3DStandIn.Faces;
 
-namespace Autodesk.AECC { }
-namespace Autodesk.AECC.Interop { }
 namespace Autodesk.AEC.Interop.UIBase
 {
     /// <summary>AEC's angle formatting utility.</summary>
@@ -85,7 +83,7 @@ namespace Civil3DStandIn.Faces
     {
         private Autodesk.AutoCAD.DatabaseServices.Database Db => doc.Database;
         IAeccDatabase IAeccDocument.Database => this;
-        public AeccSettingsRoot Settings => CivilSettings.Of(Db);
+        public AeccSettingsRoot Settings => new AeccSettingsRoot(new Autodesk.Civil.Settings.SettingsRoot(Db).DrawingSettings.AmbientSettings);
         public AeccPoints Points => new AeccPoints(Db);
         public AeccPointGroups PointGroups => new AeccPointGroups(Db);
         public AeccUserDefinedPropertyClassifications PointUserDefinedPropertyClassifications => new AeccUserDefinedPropertyClassifications(Db);
@@ -113,7 +111,6 @@ namespace Civil3DStandIn.Faces
     }
 }
 
-namespace Autodesk.AECC.Interop.Roadway { }
 
 namespace Autodesk.AECC.Interop.UiRoadway
 {

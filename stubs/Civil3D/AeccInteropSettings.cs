@@ -1,9 +1,11 @@
 // Stand-in for the AECC COM settings (Autodesk.AECC.Interop.Land): the drawing's ambient settings (units,
 // precision, rounding, formats, station delimiter) and their enums. Where the plug-ins use two names for one
-// enum member, both are declared with one value. A drawing sets them with a `CivilSettings` record.
+// enum member, both are declared with one value. They are read from the drawing's SettingsAmbient record (the
+// same settings the .NET API shows), which keeps the elevation and station settings too.
 using System.Collections.Generic;
 using Autodesk.AutoCAD.DatabaseServices;
 using Civil3DStandIn;
+using Autodesk.Civil;
 
 namespace Autodesk.AECC.Interop.Land
 {
@@ -122,12 +124,13 @@ namespace Autodesk.AECC.Interop.Land
     /// <summary>The ambient settings of the drawing or of one object type.</summary>
     public class AeccSettingsAmbient : IAeccSettingsAmbient
     {
-        internal AeccSettingsAmbient(AeccCoordinateUnitType unit, CivilSettings s)
+        internal AeccSettingsAmbient(AeccCoordinateUnitType unit, Autodesk.Civil.Settings.SettingsAmbient s)
         {
             DistanceSettings = new AeccSettingsDistance(unit, s.DistancePrecision);
             CoordinateSettings = new AeccSettingsCoordinate(unit, s.CoordinatePrecision);
             ElevationSettings = new AeccSettingsElevation(unit, s.ElevationPrecision);
             AngleSettings.Precision.Value = s.AnglePrecision;
+            DirectionSettings.Precision.Value = s.DirectionPrecision;
             StationSettings.Precision.Value = s.StationPrecision;
             StationSettings.StationDelimiterCharacter.Value = s.StationDelimiter;
         }
@@ -181,7 +184,7 @@ namespace Autodesk.AECC.Interop.Land
     /// <summary>The drawing's settings: the drawing-wide ones and those of points, profiles and alignments.</summary>
     public class AeccSettingsRoot
     {
-        internal AeccSettingsRoot(CivilSettings s)
+        internal AeccSettingsRoot(Autodesk.Civil.Settings.SettingsAmbient s)
         {
             var unit = s.DrawingUnits == AeccDrawingUnitType.aeccImperial ? AeccCoordinateUnitType.aeccCoordinateFeet : AeccCoordinateUnitType.aeccCoordinateMeters;
             DrawingSettings.UnitZoneSettings.DrawingUnits = s.DrawingUnits;
@@ -197,33 +200,20 @@ namespace Autodesk.AECC.Interop.Land
     }
 }
 
-namespace Civil3DStandIn
+namespace Autodesk.Civil.Settings
 {
     using Autodesk.AECC.Interop.Land;
 
-    /// <summary>The drawing's Civil settings as the drawing file keeps them (one record; defaults when absent).</summary>
-    public class CivilSettings : DBObject
+    /// <summary>The ambient settings the COM side reads besides the .NET ones.</summary>
+    public partial class SettingsAmbient
     {
-        [Dwg] public AeccDrawingUnitType DrawingUnits { get; set; } = AeccDrawingUnitType.aeccImperial;
-        [Dwg] public int DistancePrecision { get; set; } = 2;
-        [Dwg] public int CoordinatePrecision { get; set; } = 2;
-        [Dwg] public int ElevationPrecision { get; set; } = 2;
-        [Dwg] public int AnglePrecision { get; set; } = 4;
-        [Dwg] public int StationPrecision { get; set; } = 2;
-        [Dwg] public AeccStationDelimiterCharacterType StationDelimiter { get; set; } = AeccStationDelimiterCharacterType.aeccCharacterPlus;
+        [Dwg] internal int ElevationPrecision = 3;
+        [Dwg] internal int StationPrecision = 2;
+        [Dwg] internal AeccStationDelimiterCharacterType StationDelimiter = AeccStationDelimiterCharacterType.aeccCharacterPlus;
 
-        private static readonly Dictionary<Database, AeccSettingsRoot> roots = new Dictionary<Database, AeccSettingsRoot>();
-
-        /// <summary>The settings of a drawing, read once from its CivilSettings record (or the defaults).</summary>
-        internal static AeccSettingsRoot Of(Database db)
-        {
-            if (!roots.TryGetValue(db, out var r))
-            {
-                CivilSettings s = null;
-                foreach (var o in db.Objects<CivilSettings>()) s = o;
-                roots[db] = r = new AeccSettingsRoot(s ?? new CivilSettings());
-            }
-            return r;
-        }
+        /// <summary>Feet, inches, yards and miles make an imperial drawing.</summary>
+        internal AeccDrawingUnitType DrawingUnits =>
+            DistanceUnit == LinearUnitType.Foot || DistanceUnit == LinearUnitType.SurveyFoot || DistanceUnit == LinearUnitType.Inch
+            || DistanceUnit == LinearUnitType.Yard || DistanceUnit == LinearUnitType.Mile ? AeccDrawingUnitType.aeccImperial : AeccDrawingUnitType.aeccMetric;
     }
 }

@@ -70,7 +70,7 @@ namespace Autodesk.Civil.Settings
     }
 
     /// <summary>The ambient settings of a drawing: what its record keeps, seen through the settings' properties.</summary>
-    public class SettingsAmbient : DBObject
+    public partial class SettingsAmbient : DBObject
     {
         [Dwg] internal int CoordinatePrecision = 3;
         [Dwg] internal int DistancePrecision = 3;

@@ -24,8 +24,6 @@ namespace Civil3DStandIn
     }
 }
 
-namespace Autodesk.Civil.Survey { }
-namespace Autodesk.Civil.Survey.ApplicationServices { }
 
 namespace Autodesk.Civil.Survey.DatabaseServices
 {
