@@ -200,7 +200,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A 3D polyline: straight segments between 3D vertices.</summary>
-    public class Polyline3d : Curve
+    public partial class Polyline3d : Curve
     {
         [Dwg] internal List<Point3d> Vertices = new List<Point3d>();
         [Dwg] internal bool IsClosed;

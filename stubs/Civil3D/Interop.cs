@@ -24,6 +24,8 @@ namespace Autodesk.AutoCAD.Interop
         AcadDatabase Database { get; }
         string Name { get; }
         void SendCommand(string Command);
+        AcadSelectionSets SelectionSets { get; }
+        Autodesk.AutoCAD.Interop.Common.AcadModelSpace ModelSpace { get; }
     }
 
     public interface AcadDocument : IAcadDocument { }
