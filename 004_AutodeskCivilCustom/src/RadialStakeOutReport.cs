@@ -1,0 +1,232 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Windows.Forms;
+using Autodesk.AECC.Interop.Land;
+using Autodesk.Civil.Custom.Controls;
+using Autodesk.Civil.Custom.Utilities;
+
+namespace Autodesk.Civil.Custom
+{
+    /// <summary>
+    /// Radial stakeout from an occupied COGO point with a backsight point: for each point to stake, in
+    /// the order typed, the angle of the chosen type, bearing, azimuths, distances, elevation difference
+    /// and slope, and the distances summed point to point, written as an HTML report.
+    /// </summary>
+    public class RadialStakeOutReport : Form
+    {
+        #region Class level variables/constants
+
+        private readonly TextBox txtOccupiedPoint = new TextBox();
+        private readonly TextBox txtBacksightPoint = new TextBox();
+        private readonly TextBox txtStakePoints = new TextBox();
+        private readonly ComboBox cmbAngleType = new ComboBox();
+        private readonly ReportSettings reportSettings = new ReportSettings();
+        private readonly Button btnCreateReport = new Button();
+        private readonly Button btnDone = new Button();
+
+        #endregion
+
+        #region Constructor
+
+        public RadialStakeOutReport()
+        {
+            Text = LocalizedStrings.RadialStakeoutReport_Html_Title;
+            Name = "RadialStakeOutReport";
+            ClientSize = new Size(420, 440);
+            StartPosition = FormStartPosition.CenterScreen;
+
+            int y = 10;
+            AddField(LocalizedStrings.RadialStakeoutReport_Prompt_SelectOccupiedPoint, txtOccupiedPoint, "txtOccupiedPoint", ref y);
+            AddField(LocalizedStrings.RadialStakeoutReport_Prompt_SelectBacksightPoint, txtBacksightPoint, "txtBacksightPoint", ref y);
+            AddField(LocalizedStrings.PointSelection_Prompt_PointNumbers.Trim(), txtStakePoints, "txtStakePoints", ref y);
+            new ToolTip().SetToolTip(txtStakePoints, LocalizedStrings.RadialStakeOutReport_ToolTip_AngleTextBox);
+            cmbAngleType.DropDownStyle = ComboBoxStyle.DropDownList;
+            cmbAngleType.Items.AddRange(new object[]
+            {
+                LocalizedStrings.RadialStakeoutReport_AngleType_Azimuth, LocalizedStrings.RadialStakeoutReport_AngleType_Bearing,
+                LocalizedStrings.RadialStakeoutReport_AngleType_DeflectionPlus, LocalizedStrings.RadialStakeoutReport_AngleType_DeflectionMinus,
+                LocalizedStrings.RadialStakeoutReport_AngleType_TurnedAnglePlus, LocalizedStrings.RadialStakeoutReport_AngleType_TurnedAngleMinus
+            });
+            cmbAngleType.SelectedIndex = 4;
+            AddField(LocalizedStrings.RadialStakeoutReport_Html_Angle, cmbAngleType, "cmbAngleType", ref y);
+
+            reportSettings.Name = "reportSettings";
+            reportSettings.SetBounds(10, y, 400, 440 - y - 45);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_Angle, LocalizedStrings.RadialStakeoutReport_Html_Angle, true);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_Bearing, LocalizedStrings.RadialStakeoutReport_Html_Bearing, true);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_NorthAzimuth, LocalizedStrings.RadialStakeoutReport_Html_NorthAzimuth, false);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_SouthAzimuth, LocalizedStrings.RadialStakeoutReport_Html_SouthAzimuth, false);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_Distance, LocalizedStrings.RadialStakeoutReport_Html_Distance, true);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_SlopeDistance, LocalizedStrings.RadialStakeoutReport_Html_SlopeDistance, false);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_ElevationDifference, LocalizedStrings.RadialStakeoutReport_Html_ElevationDifference, true);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_Slope, LocalizedStrings.RadialStakeoutReport_Html_Slope, false);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_CummulativeHorizontalDistance, LocalizedStrings.RadialStakeoutReport_Html_CummulativeDistance, false);
+            reportSettings.AddPropertyRow(LocalizedStrings.RadialStakeoutReport_Property_CummulativeSlopeDistance, LocalizedStrings.RadialStakeoutReport_Html_CummulativeSlopeDistance, false);
+
+            btnCreateReport.Name = "btnCreateReport";
+            btnCreateReport.Text = "Create Report";
+            btnCreateReport.SetBounds(220, 405, 100, 25);
+            btnCreateReport.Click += new EventHandler(btnCreateReport_Click);
+            btnDone.Name = "btnDone";
+            btnDone.Text = "Done";
+            btnDone.SetBounds(330, 405, 80, 25);
+            btnDone.DialogResult = DialogResult.Cancel;
+            Controls.AddRange(new Control[] { reportSettings, btnCreateReport, btnDone });
+            CancelButton = btnDone;
+        }
+
+        private void AddField(string label, Control control, string name, ref int y)
+        {
+            Controls.Add(new Label { Text = label, AutoSize = false, Location = new Point(10, y + 3), Size = new Size(180, 20) });
+            control.Name = name;
+            control.SetBounds(195, y, 215, 22);
+            Controls.Add(control);
+            y += 30;
+        }
+
+        #endregion
+
+        #region Button Events
+
+        private void btnCreateReport_Click(object sender, EventArgs e)
+        {
+            AeccPoint occupied = PointFromText(txtOccupiedPoint.Text);
+            AeccPoint backsight = PointFromText(txtBacksightPoint.Text);
+            List<AeccPoint> stakePoints = new List<AeccPoint>();
+            foreach (int number in PointUtilities.GetPointNumbersFromTextList(txtStakePoints.Text))
+            {
+                AeccPoint point = PointUtilities.GetPointObjectByNumber(number);
+                if (point == null)
+                {
+                    stakePoints.Clear();
+                    break;
+                }
+                stakePoints.Add(point);
+            }
+            if (occupied == null || backsight == null || stakePoints.Count == 0)
+            {
+                MessageBox.Show(LocalizedStrings.RadialStakeOutReport_Msg_NotValidPointNumber, LocalizedStrings.RadialStakeoutReport_Msg_MessageBoxTitle);
+                return;
+            }
+            WriteReport(occupied, backsight, stakePoints);
+            reportSettings.GenerateReport();
+        }
+
+        #endregion
+
+        #region Methods
+
+        private static AeccPoint PointFromText(string text)
+        {
+            int number;
+            return int.TryParse(text.Trim(), out number) ? PointUtilities.GetPointObjectByNumber(number) : null;
+        }
+
+        /// <summary>
+        /// North azimuth in degrees (clockwise from north) from one point to another.
+        /// </summary>
+        private static double Azimuth(AeccPoint from, AeccPoint to)
+        {
+            double azimuth = Math.Atan2(to.Easting - from.Easting, to.Northing - from.Northing) * 180 / Math.PI;
+            return azimuth < 0 ? azimuth + 360 : azimuth;
+        }
+
+        private static string Bearing(double azimuth)
+        {
+            if (azimuth <= 90) return "N" + Angle(azimuth) + "E";
+            if (azimuth <= 180) return "S" + Angle(180 - azimuth) + "E";
+            if (azimuth <= 270) return "S" + Angle(azimuth - 180) + "W";
+            return "N" + Angle(360 - azimuth) + "W";
+        }
+
+        private static string Angle(double degrees)
+        {
+            int precision = InitC3DCOM.AeccDb.Settings.DrawingSettings.AmbientSettings.AngleSettings.Precision.Value;
+            return CalculationUtilities.DDtoDMS(degrees, precision, AeccFormatType.aeccFormatDegreeMinuteSecond);
+        }
+
+        /// <summary>
+        /// The angle of the chosen type at the occupied point: azimuth or bearing of the target, the
+        /// turned angle from the backsight (clockwise +, counter-clockwise -) or the deflection from the
+        /// backsight line produced (right +, left -).
+        /// </summary>
+        private string StakeAngle(double backsightAzimuth, double azimuth)
+        {
+            double turned = (azimuth - backsightAzimuth + 360) % 360;
+            switch (cmbAngleType.SelectedIndex)
+            {
+                case 0: return Angle(azimuth);
+                case 1: return Bearing(azimuth);
+                case 2: return Angle((turned + 180) % 360);
+                case 3: return Angle((540 - turned) % 360);
+                case 4: return Angle(turned);
+                default: return Angle((360 - turned) % 360);
+            }
+        }
+
+        private void WriteReport(AeccPoint occupied, AeccPoint backsight, List<AeccPoint> stakePoints)
+        {
+            HTMLReportWriter writer = new HTMLReportWriter(reportSettings.TempHTMLFile);
+            writer.HtmlBegin();
+            writer.RenderHeader(LocalizedStrings.RadialStakeoutReport_Html_Title);
+            writer.BodyBegin();
+            writer.RenderH(string.Format(LocalizedStrings.RadialStakeoutReport_Html_TitleConsecutive, cmbAngleType.Text), 1, "center");
+            writer.RenderUserSetting();
+            writer.RenderDateInfo();
+            writer.RenderBr();
+            Dictionary<string, string> columns = reportSettings.GetReportSettings();
+            writer.TableBegin("1", "100%");
+            writer.TrBegin();
+            writer.RenderTd(LocalizedStrings.RadialStakeoutReport_Html_BasePointNumber, true, "center");
+            writer.RenderTd(LocalizedStrings.RadialStakeoutReport_Html_BackSightPointNumber, true, "center");
+            writer.RenderTd(LocalizedStrings.RadialStakeoutReport_Html_BacksightAngle, true, "center");
+            foreach (string header in columns.Values)
+            {
+                writer.RenderTd(header, true, "center");
+            }
+            writer.TrEnd();
+
+            double backsightAzimuth = Azimuth(occupied, backsight);
+            double cumulativeDistance = 0, cumulativeSlopeDistance = 0;
+            AeccPoint previous = occupied;
+            foreach (AeccPoint point in stakePoints)
+            {
+                double azimuth = Azimuth(occupied, point);
+                double distance = CalculationUtilities.Distance2D(occupied.Easting, occupied.Northing, point.Easting, point.Northing);
+                double elevationDifference = point.Elevation - occupied.Elevation;
+                double legDistance = CalculationUtilities.Distance2D(previous.Easting, previous.Northing, point.Easting, point.Northing);
+                double legRise = point.Elevation - previous.Elevation;
+                cumulativeDistance += legDistance;
+                cumulativeSlopeDistance += Math.Sqrt(legDistance * legDistance + legRise * legRise);
+                previous = point;
+
+                writer.TrBegin();
+                writer.RenderTd(point.Number.ToString(), false, "center");
+                writer.RenderTd(backsight.Number.ToString(), false, "center");
+                writer.RenderTd(Angle(backsightAzimuth), false, "center");
+                foreach (string key in columns.Keys)
+                {
+                    string value = "";
+                    if (key == LocalizedStrings.RadialStakeoutReport_Property_Angle) value = StakeAngle(backsightAzimuth, azimuth);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_Bearing) value = Bearing(azimuth);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_NorthAzimuth) value = Angle(azimuth);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_SouthAzimuth) value = Angle((azimuth + 180) % 360);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_Distance) value = GeneralFunctions.ConvertDistancetoCurrentAmbientSetting(distance);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_SlopeDistance) value = GeneralFunctions.ConvertDistancetoCurrentAmbientSetting(Math.Sqrt(distance * distance + elevationDifference * elevationDifference));
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_ElevationDifference) value = FormattingUtilities.ConvertElevationToCurrentAmbientSetting(elevationDifference);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_Slope) value = distance == 0 ? "" : (100 * elevationDifference / distance).ToString("F2") + "%";
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_CummulativeHorizontalDistance) value = GeneralFunctions.ConvertDistancetoCurrentAmbientSetting(cumulativeDistance);
+                    else if (key == LocalizedStrings.RadialStakeoutReport_Property_CummulativeSlopeDistance) value = GeneralFunctions.ConvertDistancetoCurrentAmbientSetting(cumulativeSlopeDistance);
+                    writer.RenderTd(value, false, "center");
+                }
+                writer.TrEnd();
+            }
+            writer.TableEnd();
+            writer.BodyEnd();
+            writer.HtmlEnd();
+        }
+
+        #endregion
+    }
+}
