@@ -166,7 +166,7 @@ namespace Autodesk.Civil.Custom
             // NorthFirst is treated as east first and swapped.
             switch (this.CoordinateOrder)
             {
-                case StarNetCoordinateOrder.NorthFirst:
+                case StarNetCoordinateOrder.NorthEast:
                     FBKRow_Coordinate[2] = this.RowCurrentDAT[2];
                     FBKRow_Coordinate[3] = this.RowCurrentDAT[3];
                     break;
@@ -520,7 +520,7 @@ namespace Autodesk.Civil.Custom
         {
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
             {
-                if (this.DistVertDataType == StarNetDistVertDataType.Slope_ZenAng)
+                if (this.DistVertDataType == StarNetDistVertDataType.SlopeDistZenith)
                 {
                     return "AD VA";
                 }
@@ -547,7 +547,7 @@ namespace Autodesk.Civil.Custom
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
             {
                 #region Set Zenith / VertDist
-                if (this.DistVertDataType == StarNetDistVertDataType.Slope_ZenAng)
+                if (this.DistVertDataType == StarNetDistVertDataType.SlopeDistZenith)
                 {
                     retvalue = this.ConvertDATAngleToFBKAngle(cellValue);
                 }

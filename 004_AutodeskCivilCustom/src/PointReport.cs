@@ -12,11 +12,12 @@ using Autodesk.Civil.ApplicationServices;
 using Autodesk.Civil.Custom.Utilities;
 using Autodesk.Civil.Custom.Controls;
 
-using AECC = Autodesk.AECC.Interop;
 
 
 namespace Autodesk.Civil.Custom
 {
+    using AECC = Autodesk.AECC.Interop;
+
     /// <summary>
     /// Dialog that lists the survey databases of the current document and writes a point report as
     /// an HTML table, one row per survey point, with the columns the user picks in reportSettings.

@@ -27,7 +27,7 @@ namespace Autodesk.AECC.Interop.Land
     public enum AeccMeasurementType
     {
         aeccBearings = 1, aeccAngleFromNorthClockwise = 2, aeccAngleFromSouthClockwise = 3,
-        aeccNorthAzimuth = 2, aeccSouthAzimuth = 3, aeccAzimuth = 2
+        aeccNorthAzimuth = 2, aeccSouthAzimuth = 3, aeccAzimuth = 1
     }
     public enum AeccBearingQuadrantType { aeccQuadrantNE = 1, aeccQuadrantSE = 2, aeccQuadrantSW = 3, aeccQuadrantNW = 4 }
     public enum AeccRoundingType { aeccRoundUpOrDown = 1, aeccRoundUp = 2, aeccRoundDown = 3 }

@@ -7,3 +7,4 @@ namespace Autodesk.Civil.Survey.ApplicationServices { internal static class Name
 namespace Autodesk.Civil.Roadway.ApplicationServices { internal static class NamespaceMarker { } }
 namespace Autodesk.Civil.ApplicationServices.Roadway.Settings { internal static class NamespaceMarker { } }
 namespace Autodesk.AutoCAD.DatabaseServices.Filters { internal static class NamespaceMarker { } }
+namespace Autodesk.AECC.Interop.Roadway { internal static class NamespaceMarker { } }

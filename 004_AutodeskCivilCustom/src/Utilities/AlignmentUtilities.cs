@@ -180,7 +180,7 @@ namespace Autodesk.Civil.Custom.Utilities
                     {
                         //select a point on the alignment with station labels and offset if the pick was not on the alignment.
                         PromptPointResult pPtRes;
-                        pPtRes = ed.GetPoint("\n" + Autodesk.Custom.Utilities.Localization.LocalizedStrings.GeneralFunctions_Prompt_SelectPointAlignment + " " + align.Name);
+                        pPtRes = ed.GetPoint("\n" + Autodesk.Civil.Custom.LocalizedStrings.GeneralFunctions_Prompt_SelectPointAlignment + " " + align.Name);
                         // The prompt status is not checked, so a cancelled pick uses whatever
                         // Value holds.
                         Point3d pPt = pPtRes.Value;
@@ -193,7 +193,7 @@ namespace Autodesk.Civil.Custom.Utilities
                     }
                     catch
                     {
-                        MessageBox.Show(Autodesk.Custom.Utilities.Localization.LocalizedStrings.GeneralFunctions_Msg_SelectPointNotOnAlignment, "Custom Report Message", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        MessageBox.Show(Autodesk.Civil.Custom.LocalizedStrings.GeneralFunctions_Msg_SelectPointNotOnAlignment, "Custom Report Message", MessageBoxButtons.OK, MessageBoxIcon.Error);
                         retVal = -1;
                     }
                 }

@@ -225,39 +225,39 @@ namespace Autodesk.Civil.Custom.Utilities
 			switch (areaUnit) {
 				case AeccAreaUnitType.aeccSquareMeters:
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_SqM;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_SqM;
 					break;
 				case AeccAreaUnitType.aeccSquareFeet:
 					// Reverses the same survey-foot factor, so an imperial area requested in
 					// square feet comes back unchanged apart from rounding.
 					dArea = (dArea / Math.Pow(0.3048006096012, 2));
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_SqFt;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_SqFt;
 					break;
 				case AeccAreaUnitType.aeccAcres:
 					dArea = dArea * 0.0002471;
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Acre;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Acre;
 					break;
 				case AeccAreaUnitType.aeccHectares:
 					dArea = dArea * 0.0001;
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Hectare;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Hectare;
 					break;
 				case AeccAreaUnitType.aeccSquareKilometers:
 					dArea = dArea * 0.000001;
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_SqKm;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_SqKm;
 					break;
 				case AeccAreaUnitType.aeccSquareMiles:
 					dArea = dArea * 3.86E-07;
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_SqMile;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_SqMile;
 					break;
 				case AeccAreaUnitType.aeccSquareYards:
 					dArea = dArea * 1.196;
 					sReturn = RoundVal(dArea, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_SqYd;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_SqYd;
 					break;
 			}
 			return sBegin + sReturn + sEnd;
@@ -307,18 +307,18 @@ namespace Autodesk.Civil.Custom.Utilities
 			switch (volUnit) {
 				case AeccVolumeUnitType.aeccCubicMeters:
 					sReturn = RoundVal(dVol, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_CuM;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_CuM;
 					break;
 				case AeccVolumeUnitType.aeccCubicFeet:
 					dVol = (dVol / Math.Pow(0.3048006096012, 3));
 					sReturn = RoundVal(dVol, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_CuFt;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_CuFt;
 					break;
 				case AeccVolumeUnitType.aeccCubicYards:
 					// 0.9144018288036 is three survey feet, so 1 m³ is about 1.30795 cu yd.
 					dVol = dVol / Math.Pow(0.9144018288036, 3);
 					sReturn = RoundVal(dVol, volPrec, volRounding);
-					sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_CuYd;
+					sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_CuYd;
 					break;
 			}
 			return sBegin + sReturn + sEnd;
@@ -369,19 +369,19 @@ namespace Autodesk.Civil.Custom.Utilities
 				case AeccCoordinateUnitType.aeccCoordinateMeters:
 					sReturn = RoundVal(dDis, disPrec, disRounding);
 					if (unitIndicator)
-						sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_M;
+						sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_M;
 					break;
 				case AeccCoordinateUnitType.aeccCoordinateKilometers:
 					dDis = dDis / 1000;
 					sReturn = RoundVal(dDis, disPrec, disRounding);
 					if (unitIndicator)
-						sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Km;
+						sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Km;
 					break;
 				case AeccCoordinateUnitType.aeccCoordinateFeet:
 					dDis = (dDis / 0.3048006096012);
 					sReturn = RoundVal(dDis, disPrec, disRounding);
 					if (unitIndicator)
-						sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Foot;
+						sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Foot;
 					break;
 				case AeccCoordinateUnitType.aeccCoordinateInches:
 					// Converts metres to feet and then feet to inches. Example: 1 m is about 39.37
@@ -389,13 +389,13 @@ namespace Autodesk.Civil.Custom.Utilities
 					dDis = (dDis * 12) / (0.3048006096012);
 					sReturn = RoundVal(dDis, disPrec, disRounding);
 					if (unitIndicator)
-						sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Inch;
+						sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Inch;
 					break;
 				case AeccCoordinateUnitType.aeccCoordinateYards:
 					dDis = ((dDis / 3) / 0.3048006096012);
 					sReturn = RoundVal(dDis, disPrec, disRounding);
 					if (unitIndicator) {
-						sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_yd;
+						sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_yd;
 					}
 					break;
 				case AeccCoordinateUnitType.aeccCoordinateMiles:
@@ -403,7 +403,7 @@ namespace Autodesk.Civil.Custom.Utilities
 					dDis = ((((dDis / 1760) / 3) / 0.3048006096012) );
 					sReturn = RoundVal(dDis, disPrec, disRounding);
 					if (unitIndicator)
-						sReturn = sReturn + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Miles;
+						sReturn = sReturn + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Miles;
 					break;
 			}
 			return sBegin + sReturn + sEnd;
@@ -485,29 +485,29 @@ namespace Autodesk.Civil.Custom.Utilities
 					}
 					switch (angFormat) {
 						case AeccFormatType.aeccDecimalFormat:
-							sReturn = sReturn + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Decimal;
+							sReturn = sReturn + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Decimal;
 							break;
 						case AeccFormatType.aeccDmsFormat:
-							sReturn = degreesString + "." + minuteString + secondsString + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Dms;
+							sReturn = degreesString + "." + minuteString + secondsString + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Dms;
 							break;
 						case AeccFormatType.aeccSymbolFormat:
 							// ReportFormat_Inch serves as the seconds mark after the degree sign
 							// (code 176) and the minute mark.
-							sReturn = degreesString + char.ConvertFromUtf32(176) + minuteString + "'" + secondsString + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Inch;
+							sReturn = degreesString + char.ConvertFromUtf32(176) + minuteString + "'" + secondsString + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Inch;
 							break;
 						case AeccFormatType.aeccNSEWFormat:
-							sReturn = degreesString + char.ConvertFromUtf32(176) + " " + minuteString + "' " + secondsString + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Inch;
+							sReturn = degreesString + char.ConvertFromUtf32(176) + " " + minuteString + "' " + secondsString + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Inch;
 							break;
 					}
 					break;
 				case AeccAngleUnitType.aeccGradsAngle:
 					dRadAng = (dRadAng * 200) / Math.PI;
 					sReturn = RoundVal(dRadAng, angPrec, angRounding);
-					sReturn = sReturn + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_G;
+					sReturn = sReturn + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_G;
 					break;
 				case AeccAngleUnitType.aeccRadianAngle:
 					sReturn = RoundVal(dRadAng, angPrec, angRounding);
-					sReturn = sReturn + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_R;
+					sReturn = sReturn + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_R;
 					break;
 			}
 			return sBegin + sReturn + sEnd;
@@ -586,10 +586,10 @@ namespace Autodesk.Civil.Custom.Utilities
 					}
 					switch (angFormat) {
 						case AeccFormatType.aeccDecimalFormat:
-							sEnd = sEnd + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Decimal;
+							sEnd = sEnd + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Decimal;
 							break;
 						case AeccFormatType.aeccDmsFormat:
-							sEnd = sEnd + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_Dms;
+							sEnd = sEnd + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_Dms;
 							break;
 					}
 					break;
@@ -597,12 +597,12 @@ namespace Autodesk.Civil.Custom.Utilities
 					// Converts degrees to grads (400 per turn). Example: 90° gives 100 g.
 					dRadAng = (dRadAng * 400) / 360;
 					sReturn = RoundVal(dRadAng, angPrec, angRounding);
-					sEnd = sEnd + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_G;
+					sEnd = sEnd + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_G;
 					break;
 				case AeccAngleUnitType.aeccRadianAngle:
 					dRadAng = (dRadAng * Math.PI) / 360;
 					sReturn = RoundVal(dRadAng, angPrec, angRounding);
-					sEnd = sEnd + " " + Autodesk.Civil.Custom.Utilities.LocalizedStrings.ReportFormat_R;
+					sEnd = sEnd + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_R;
 					break;
 			}
 			return sBegin + sReturn + sEnd;
