@@ -15,6 +15,9 @@ namespace Autodesk.AutoCAD.ApplicationServices
         /// <summary>The COM face of the application.</summary>
         public static object AcadApplication { get; } = new Civil3DStandIn.Faces.AcadApplicationFace();
         public static Version Version => new Version(18, 1);
+        public static UserConfigurationManager UserConfigurationManager { get; } = new UserConfigurationManager();
+        /// <summary>Opens a help file at a topic in the system's viewer for it.</summary>
+        public static void InvokeHelp(string helpFile, string topic) => System.Diagnostics.Process.Start(helpFile);
 
         public static DialogResult ShowModalDialog(Form formToShow) => formToShow.ShowDialog();
         public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow) => formToShow.ShowDialog(owner);

@@ -16,7 +16,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>An entity with a start and an end.</summary>
-    public abstract class Curve : Entity
+    public abstract partial class Curve : Entity
     {
         [Dwg] public LineWeight LineWeight { get; set; } = LineWeight.ByLayer;
         public virtual Point3d StartPoint { get; set; }
@@ -26,7 +26,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         internal override IEnumerable<Point3d> ExtentPoints => new[] { StartPoint, EndPoint };
     }
 
-    public class Line : Curve
+    public partial class Line : Curve
     {
         public Line() { }
         public Line(Point3d pointer1, Point3d pointer2) { StartPoint = pointer1; EndPoint = pointer2; }
@@ -43,7 +43,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
     }
 
-    public class Arc : Curve
+    public partial class Arc : Curve
     {
         public Arc() { }
         public Arc(Point3d center, double radius, double startAngle, double endAngle) { Center = center; Radius = radius; StartAngle = startAngle; EndAngle = endAngle; }
@@ -90,7 +90,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     /// A lightweight polyline: 2D vertices at an elevation, each with the bulge of the segment that starts at it
     /// (the tangent of a quarter of the arc's included angle, positive counter-clockwise).
     /// </summary>
-    public class Polyline : Curve
+    public partial class Polyline : Curve
     {
         [Dwg] internal List<Point2d> Vertices = new List<Point2d>();
         [Dwg] internal List<double> Bulges = new List<double>();
@@ -185,7 +185,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A 2D polyline: vertices at an elevation, each with the bulge of the segment that starts at it.</summary>
-    public class Polyline2d : Curve
+    public partial class Polyline2d : Curve
     {
         [Dwg] internal List<Point3d> Vertices = new List<Point3d>();
         [Dwg] internal List<double> Bulges = new List<double>();

@@ -173,7 +173,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Dispose() { }
     }
 
-    public class TransactionManager
+    public class TransactionManager : IDisposable
     {
         internal readonly Database db;
         internal readonly List<Transaction> stack = new List<Transaction>();
@@ -314,7 +314,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>An object drawn in a space, on a layer.</summary>
-    public abstract class Entity : DBObject
+    public abstract partial class Entity : DBObject
     {
         [Dwg] public string Layer { get; set; } = "0";
         [Dwg] public int ColorIndex { get; set; } = 256;

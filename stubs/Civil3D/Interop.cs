@@ -15,6 +15,18 @@ namespace Autodesk.AutoCAD.Interop
         object GetInterfaceObject(string ProgID);
         AcadDocument ActiveDocument { get; }
         string Version { get; }
+        AcadPreferences Preferences { get; }
+    }
+
+    /// <summary>The application's preferences: the help file is Civil 3D's help beside the host.</summary>
+    public class AcadPreferences
+    {
+        public AcadPreferencesFiles Files { get; } = new AcadPreferencesFiles();
+    }
+
+    public class AcadPreferencesFiles
+    {
+        public string HelpFilePath { get; set; } = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "civil.chm");
     }
 
     public interface AcadApplication : IAcadApplication { }
@@ -46,6 +58,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     public interface IAcadEntity : IAcadObject
     {
         string Layer { get; set; }
+        string Linetype { get; set; }
         void Highlight(bool HighlightFlag);
         void Update();
     }
@@ -76,6 +89,7 @@ namespace Civil3DStandIn.Faces
         public AcadEntityFace(Entity e) : base(e) { }
         private Entity Ent => (Entity)obj;
         public string Layer { get => Ent.Layer; set => Ent.Layer = value; }
+        public string Linetype { get => Ent.Linetype; set => Ent.Linetype = value; }
         public void Highlight(bool HighlightFlag) { if (HighlightFlag) Ent.Highlight(); else Ent.Unhighlight(); }
         public void Update() { }
     }
@@ -96,6 +110,7 @@ namespace Civil3DStandIn.Faces
         public Autodesk.AutoCAD.Interop.AcadDocument ActiveDocument =>
             (Autodesk.AutoCAD.Interop.AcadDocument)Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.AcadDocument;
         public string Version => "18.1s (LMS Tech)";
+        public Autodesk.AutoCAD.Interop.AcadPreferences Preferences { get; } = new Autodesk.AutoCAD.Interop.AcadPreferences();
     }
 
     public partial class AcadDocumentFace : Autodesk.AutoCAD.Interop.AcadDocument, AcadDatabase

@@ -27,11 +27,19 @@ namespace Civil3DStandIn
 
 namespace Autodesk.Civil.Survey.DatabaseServices
 {
-    /// <summary>A survey figure drawn in the drawing: a polyline through its nodes.</summary>
+    /// <summary>A survey figure drawn in the drawing: straight segments through its vertices.</summary>
     public class SurveyFigure : Autodesk.AutoCAD.DatabaseServices.Curve
     {
         [Dwg] public string Name { get; set; } = "";
+        [Dwg] internal List<Point3d> Vertices = new List<Point3d>();
+        [Dwg] internal bool IsClosed;
+        public override bool Closed { get => IsClosed; set => IsClosed = value; }
+        public override Point3d StartPoint { get => Vertices[0]; set { } }
+        public override Point3d EndPoint { get => Closed ? Vertices[0] : Vertices[Vertices.Count - 1]; set { } }
         internal override string DxfName => "AECC_SVFIGURE";
+        internal override IEnumerable<Point3d> ExtentPoints => Vertices;
+        internal override IEnumerable<Tuple<Point2d, Point2d, double>> PlanSegments =>
+            Enumerable.Range(0, Closed ? Vertices.Count : Math.Max(0, Vertices.Count - 1)).Select(i => Tuple.Create(Vertices[i].Convert2d(), Vertices[(i + 1) % Vertices.Count].Convert2d(), 0.0));
     }
 }
 
