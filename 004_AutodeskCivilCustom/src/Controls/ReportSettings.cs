@@ -51,6 +51,8 @@ namespace Autodesk.Civil.Custom.Controls
         private const int ColKey = 0, ColDisplayed = 1, ColHeader = 2;
         private readonly DataGridView gridProperties = new DataGridView();
         private readonly FlowLayoutPanel panelButtons = new FlowLayoutPanel();
+        // Rows being added or moved raise no events; only the user's changes do.
+        private bool changingRows;
 
         public event ColumnEventHandler ColumnEvent;
         public event RowEventHandler RowEvent;
@@ -122,7 +124,9 @@ namespace Autodesk.Civil.Custom.Controls
         /// </summary>
         public void AddPropertyRow(string key, string header, bool displayed)
         {
+            changingRows = true;
             gridProperties.Rows.Add(key, displayed, header);
+            changingRows = false;
         }
 
         /// <summary>
@@ -172,8 +176,10 @@ namespace Autodesk.Civil.Custom.Controls
                 return;
             }
             DataGridViewRow row = gridProperties.Rows[from];
+            changingRows = true;
             gridProperties.Rows.RemoveAt(from);
             gridProperties.Rows.Insert(index, row);
+            changingRows = false;
             gridProperties.CurrentCell = gridProperties.Rows[index].Cells[ColHeader];
             for (int i = Math.Min(from, index); i <= Math.Max(from, index); i++)
             {
@@ -199,7 +205,7 @@ namespace Autodesk.Civil.Custom.Controls
 
         private void gridProperties_CellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
-            if (e.RowIndex < 0 || ColumnEvent == null)
+            if (e.RowIndex < 0 || ColumnEvent == null || changingRows)
             {
                 return;
             }
