@@ -421,3 +421,12 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public object Value { get; }
     }
 }
+
+namespace Autodesk.AutoCAD.LayerManager
+{
+    /// <summary>A layer filter. The namespace is imported by 001's export form, which reads no filter.</summary>
+    public class LayerFilter
+    {
+        public string Name { get; set; } = "";
+    }
+}

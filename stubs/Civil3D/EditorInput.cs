@@ -17,7 +17,8 @@ namespace Autodesk.AutoCAD.EditorInput
 
     public class Keyword
     {
-        internal Keyword(string global, string local) { GlobalName = global; LocalName = local; }
+        /// <summary>The keyword list is built as "local _global" words, so a global name is its first word.</summary>
+        internal Keyword(string global, string local) { GlobalName = global.Split(' ')[0]; LocalName = local; }
         public string GlobalName { get; }
         public string LocalName { get; }
         public string DisplayName => LocalName;

@@ -82,7 +82,11 @@ namespace Civil3DStandIn.Faces
     public class AcadApplicationFace : Autodesk.AutoCAD.Interop.AcadApplication
     {
         /// <summary>Factories for ProgIDs, matched without their version suffix.</summary>
-        internal static readonly Dictionary<string, Func<object>> InterfaceObjects = new Dictionary<string, Func<object>>(StringComparer.OrdinalIgnoreCase);
+        internal static readonly Dictionary<string, Func<object>> InterfaceObjects = new Dictionary<string, Func<object>>(StringComparer.OrdinalIgnoreCase)
+        {
+            ["AeccXUiLand.AeccApplication"] = () => new Autodesk.AECC.Interop.UiLand.AeccApplicationClass(),
+            ["AeccXUiSurvey.AeccSurveyApplication"] = () => new Autodesk.AECC.Interop.UiSurvey.AeccSurveyApplicationClass(),
+        };
 
         public object GetInterfaceObject(string ProgID)
         {

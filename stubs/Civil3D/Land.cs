@@ -1,4 +1,6 @@
-// Stand-in for the Civil 3D land objects (alignments and their superelevation critical stations).
+// Stand-in for the Civil 3D land objects: sites; alignments of lines and arcs (stations, station/offset, point
+// location) and their superelevation critical stations; profiles of PVIs with symmetric parabolas; feature lines;
+// sample line groups with their sample lines and sections.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -25,9 +27,8 @@ namespace Autodesk.Civil.Land.DatabaseServices
 {
     using Autodesk.Civil.Land;
 
-    public partial class Alignment : Entity
+    public partial class Alignment : Autodesk.Civil.DatabaseServices.Entity
     {
-        [Dwg] public string Name { get; set; } = "";
         [Dwg] internal List<SuperelevationCriticalStation> criticalStations = new List<SuperelevationCriticalStation>();
 
         internal override string DxfName => "AECC_ALIGNMENT";

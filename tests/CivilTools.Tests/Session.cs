@@ -1,6 +1,8 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
 using Civil3DStandIn;
 using Xunit;
 
@@ -52,4 +54,36 @@ internal static class Session
 
     /// <summary>The saved lines of one record type.</summary>
     public static string[] Saved(string type) => Saved().Where(l => l.StartsWith(type + " ")).ToArray();
+
+    private static readonly System.Collections.Generic.Queue<Tuple<Type, Action<Form>>> steps = new System.Collections.Generic.Queue<Tuple<Type, Action<Form>>>();
+    private static Timer driver;
+
+    /// <summary>
+    /// Queues a step for the next open form of type T (a dialog shown with ShowDialog): a timer finds it in
+    /// Application.OpenForms and runs the step, which sets its controls and clicks. Steps run in order.
+    /// </summary>
+    public static void OnForm<T>(Action<T> step) where T : Form
+    {
+        steps.Enqueue(Tuple.Create(typeof(T), (Action<Form>)(f => step((T)f))));
+        if (driver != null) return;
+        driver = new Timer { Interval = 50 };
+        driver.Tick += (s, e) =>
+        {
+            if (steps.Count == 0) { driver.Stop(); driver.Dispose(); driver = null; return; }
+            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.GetType() == steps.Peek().Item1 && f.Visible);
+            if (form == null) return;
+            // The step runs after this tick, so that the timer keeps driving a dialog it opens.
+            var step = steps.Dequeue().Item2;
+            form.BeginInvoke(step, form);
+        };
+        driver.Start();
+    }
+
+    /// <summary>A control of a form by its field name.</summary>
+    public static T Control<T>(Form form, string name) where T : Control =>
+        (T)form.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form);
+
+    /// <summary>Raises Validated on a control, as leaving it does.</summary>
+    public static void Validate(Control c) =>
+        typeof(Control).GetMethod("OnValidated", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });
 }

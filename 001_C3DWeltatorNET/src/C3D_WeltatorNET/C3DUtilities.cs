@@ -44,9 +44,8 @@ namespace C3D_WeltatorNET
 
         public static void InitCivil3D_COM()
         {
-            // Attaches to an AutoCAD instance that is already running. Marshal.GetActiveObject
-            // throws when none is registered, so the method exits before any field below is set.
-            m_oAcadApp = (Autodesk.AutoCAD.Interop.IAcadApplication)System.Runtime.InteropServices.Marshal.GetActiveObject(m_sAcadProdID);
+            // Takes the COM application of the AutoCAD session this plug-in runs in.
+            m_oAcadApp = (Autodesk.AutoCAD.Interop.IAcadApplication)AcadApp.Application.AcadApplication;
             if (m_oAcadApp != null)
             {
                 m_oAeccApp = (Autodesk.AECC.Interop.UiLand.IAeccApplication)(m_oAcadApp.GetInterfaceObject(m_sAeccAppProgId));

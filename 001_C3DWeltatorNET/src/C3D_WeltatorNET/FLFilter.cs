@@ -129,10 +129,11 @@ namespace C3D_WeltatorNET
 
         private void btnOK_Click(object sender, EventArgs e)
         {
-            // With no matches, breaklineEntities is left as it was, yet the dialog still closes
-            // with DialogResult.OK.
+            // With no matches there is nothing to import, so no entities from an earlier run are
+            // left for the caller; the dialog still closes with DialogResult.OK.
             if (filteredIds.Count == 0)
             {
+                ImportBreaklines.breaklineEntities = null;
                 return;
             }
 

@@ -368,7 +368,7 @@ namespace C3D_WeltatorNET
                             if ((chkBoxWF.Checked) && (chkBoxDist.Checked))
                             {
                                 oSurf.Breaklines.AddStandardBreaklineWithSuppAndWeed(breaklineEntities, tbDesc.Text, dMidDist,
-                                    dDist, dDist2, dAngle);
+                                    dDist2, dDist, dAngle);
                             }
                             else
                             {

@@ -556,10 +556,10 @@ namespace C3D_WeltatorNET
             // Get the current document editor
             Editor acDocEd = acDoc.Editor;
 
-            // Ask the user to select a corridor surface
+            // Ask the user to select a corridor
             PromptEntityOptions opts = new PromptEntityOptions("\n" + LocalizedStrings.SelectObject);
             opts.SetRejectMessage("\n" + LocalizedStrings.SelectObjectError);
-            opts.AddAllowedClass(typeof(Autodesk.Civil.Roadway.DatabaseServices.CorridorSurface), true);
+            opts.AddAllowedClass(typeof(Autodesk.Civil.Roadway.DatabaseServices.Corridor), true);
 
             PromptEntityResult acPrompt = acDocEd.GetEntity(opts);
 
@@ -568,10 +568,10 @@ namespace C3D_WeltatorNET
             {
                 ts = tm.StartTransaction();
 
-                Autodesk.Civil.Roadway.DatabaseServices.CorridorSurface corrSurf = 
-                    (ts.GetObject(acPrompt.ObjectId, OpenMode.ForRead)).AcadObject as Autodesk.Civil.Roadway.DatabaseServices.CorridorSurface;
+                Autodesk.Civil.Roadway.DatabaseServices.Corridor corrSurf = 
+                    ts.GetObject(acPrompt.ObjectId, OpenMode.ForRead) as Autodesk.Civil.Roadway.DatabaseServices.Corridor;
                 ts.Commit();
-                cbProf.SelectedItem = corrSurf.Name;
+                cbCorr.SelectedItem = corrSurf.Name;
             }
 
         }

@@ -1,0 +1,40 @@
+// Stand-in for the Civil .NET application services (the Civil document of the active drawing and the ids of its
+// surfaces, sites, alignments and corridors) and for the base of the Civil entities.
+using System.Linq;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.Civil.Land.DatabaseServices;
+
+namespace Autodesk.Civil.DatabaseServices
+{
+    /// <summary>A Civil object drawn in the drawing: it has a name.</summary>
+    public abstract class Entity : Autodesk.AutoCAD.DatabaseServices.Entity
+    {
+        [Civil3DStandIn.Dwg] public string Name { get; set; } = "";
+    }
+}
+
+namespace Autodesk.Civil.ApplicationServices
+{
+    public static class CivilApplication
+    {
+        public static CivilDocument ActiveDocument =>
+            new CivilDocument(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database);
+    }
+
+    /// <summary>The Civil view of a drawing: the ids of its Civil objects, in drawing order.</summary>
+    public class CivilDocument
+    {
+        private readonly Database db;
+        internal CivilDocument(Database database) { db = database; }
+
+        private static ObjectIdCollection Ids<T>(System.Collections.Generic.IEnumerable<T> objects) where T : DBObject =>
+            new ObjectIdCollection(objects.Select(o => o.ObjectId).ToArray());
+
+        public ObjectIdCollection GetSurfaceIds() => Ids(db.Objects<Surface>());
+        public ObjectIdCollection GetSiteIds() => Ids(db.Objects<Site>());
+        /// <summary>Every alignment, in sites or not.</summary>
+        public ObjectIdCollection GetAlignmentIds() => Ids(db.Objects<Alignment>());
+        public ObjectIdCollection GetSitelessAlignmentIds() => Ids(db.Objects<Alignment>().Where(a => a.SiteId.IsNull));
+        public ObjectIdCollection CorridorCollection => Ids(db.Objects<Autodesk.Civil.Roadway.DatabaseServices.Corridor>());
+    }
+}

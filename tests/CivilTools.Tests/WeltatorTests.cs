@@ -1,0 +1,84 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using C3D_WeltatorNET;
+using Xunit;
+
+/// <summary>001: the Weltator tools run from their commands, their dialogs driven through their controls.</summary>
+public class WeltatorTests
+{
+    /// <summary>Queues the Import Breaklines dialog: surface, source (0 FL, 1 SF, 2 PL), type, factors, then OK.</summary>
+    private static void Import(string surface, int source, int type, bool weed = false, bool supplement = false) =>
+        Session.OnForm<ImportBreaklines>(f =>
+        {
+            Session.Control<ComboBox>(f, "cbSurf").SelectedItem = surface;
+            Session.Control<ComboBox>(f, "cbImport").SelectedIndex = source;
+            Session.Control<ComboBox>(f, "cbType").SelectedIndex = type;
+            Session.Control<CheckBox>(f, "chkBoxWF").Checked = weed;
+            Session.Control<CheckBox>(f, "chkBoxDist").Checked = supplement;
+            Session.Control<Button>(f, "btnOK").PerformClick();
+        });
+
+    private static void FeatureLines(string mask, string layer) => Session.OnForm<FLFilter>(f =>
+    {
+        Session.Control<ComboBox>(f, "cbLayer").SelectedItem = layer;
+        Session.Control<TextBox>(f, "tbFLName").Text = mask;
+        Session.Validate(Session.Control<TextBox>(f, "tbFLName"));
+        Session.Control<Button>(f, "btnOK").PerformClick();
+    });
+
+    [Fact]
+    public void ImportBreaklines_adds_feature_lines_figures_and_polylines_as_breaklines_of_the_chosen_type()
+    {
+        Session.Open("breaklines.txt");
+        Import("EG", 0, 0, true, true);
+        FeatureLines("Edge*", "FL-EDGE");
+        Session.Run("ImportBreaklines");
+        Import("FG", 1, 1);
+        Session.OnForm<SFFilter>(f =>
+        {
+            Session.Control<ComboBox>(f, "cbBreakline").SelectedIndex = 1;
+            Session.Control<Button>(f, "btnOK").PerformClick();
+        });
+        Session.Run("ImportBreaklines");
+        Import("EG", 2, 2);
+        Session.OnForm<PLFilter>(f =>
+        {
+            Session.Control<ComboBox>(f, "cbLayer").SelectedItem = "PL-TOP";
+            Session.Control<Button>(f, "btnOK").PerformClick();
+        });
+        Session.Run("ImportBreaklines");
+
+        var lines = Session.Saved("SurfaceBreakline");
+        Assert.Equal(3, lines.Length);
+        // Standard, from Edge1 and Edge2 (30, 31) on EG (20): weeding 15 / 4 degrees drops Edge1's vertex at
+        // 15,10; supplementing at 100 splits Edge1's 130-unit and Edge2's 180-unit segments in two.
+        Assert.StartsWith("SurfaceBreakline 20 ", lines[0]);
+        Assert.Contains("BreaklineType=Standard", lines[0]);
+        Assert.Contains("Sources=30;31", lines[0]);
+        Assert.Contains("MidOrdinateDistance=1 SupplementingDistance=100 WeedingDistance=15 WeedingAngle=4", lines[0]);
+        Assert.Contains("Vertices=10,10,100.5;60,10,101;125,10,101.5;190,10,102;10,190,104.2;100,190,105;190,190,105.8", lines[0]);
+        // Non-destructive, from the polylines on PL-TOP (40, 41) on EG; then proximity, from the breakline
+        // figures EP1 and EP2 (51, 53) on FG (21).
+        Assert.StartsWith("SurfaceBreakline 20 ", lines[1]);
+        Assert.Contains("BreaklineType=NonDestructive", lines[1]);
+        Assert.Contains("Sources=40;41", lines[1]);
+        Assert.Contains("Vertices=20,50,103;180,50,103;20,150,105;100,150,105;180,150,105", lines[1]);
+        Assert.StartsWith("SurfaceBreakline 21 ", lines[2]);
+        Assert.Contains("BreaklineType=Proximity", lines[2]);
+        Assert.Contains("Sources=51;53", lines[2]);
+    }
+
+    [Fact]
+    public void A_filter_that_finds_nothing_adds_nothing()
+    {
+        Session.Open("breaklines.txt");
+        Import("EG", 0, 0);
+        FeatureLines("Ditch*", "FL-DITCH");
+        Session.Run("ImportBreaklines");
+        Import("EG", 0, 0);
+        FeatureLines("NoSuchLine", "FL-DITCH");
+        Session.Run("ImportBreaklines");
+        Assert.Single(Session.Saved("SurfaceBreakline"));
+    }
+}
