@@ -1,56 +1,28 @@
-// Stand-in for the AECC COM interop of Civil 3D: the land and survey applications and documents (one document
-// object is also its database), surfaces with their breaklines and contours, styles, alignments and profiles,
-// sample line groups, survey projects and figures, and subassemblies. Each face is a view of the same objects as
-// the .NET API.
+// Stand-in for the AECC COM interop of Civil 3D: the land database's surfaces (with their breaklines and
+// contours) and styles, alignments and profiles, sample line groups, and subassemblies. Each face is a view of the
+// same objects as the .NET API.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using Autodesk.AECC.Interop.Land;
 using Autodesk.AECC.Interop.Roadway;
-using Autodesk.AECC.Interop.Survey;
-using Autodesk.AECC.Interop.UiLand;
-using Autodesk.AECC.Interop.UiSurvey;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.Interop.Common;
 using Autodesk.Civil.Land.DatabaseServices;
 using Autodesk.Civil.Roadway.DatabaseServices;
-using Autodesk.Civil.Survey.DatabaseServices;
 using Civil3DStandIn;
 using Civil3DStandIn.Faces;
 
-namespace Autodesk.AECC.Interop.UiLand
-{
-    public interface IAeccApplication
-    {
-        AeccDocument ActiveDocument { get; }
-        void Init(AcadApplication pApp);
-    }
-
-    public interface AeccApplication : IAeccApplication { }
-
-    public class AeccApplicationClass : AeccApplication
-    {
-        public AeccDocument ActiveDocument => (AeccDocument)AeccDocumentFace.Active;
-        public void Init(AcadApplication pApp) { }
-    }
-
-    public interface IAeccDocument : IAeccDatabase { }
-
-    public interface AeccDocument : IAeccDocument { }
-}
-
 namespace Autodesk.AECC.Interop.Land
 {
-    public interface IAeccDatabase
+    public partial interface IAeccDatabase
     {
         AeccSurfaces Surfaces { get; }
         AeccSurfaceStyles SurfaceStyles { get; }
         AeccSectionStyles SectionStyles { get; }
     }
-
-    public interface AeccDatabase : IAeccDatabase { }
 
     public interface AeccSurfaces : IEnumerable
     {
@@ -163,67 +135,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 }
 
-namespace Autodesk.AECC.Interop.UiSurvey
-{
-    public interface IAeccSurveyApplication
-    {
-        AeccSurveyDocument ActiveDocument { get; }
-        void Init(AcadApplication pApp);
-    }
-
-    public interface AeccSurveyApplication : IAeccSurveyApplication { }
-
-    public class AeccSurveyApplicationClass : AeccSurveyApplication
-    {
-        public AeccSurveyDocument ActiveDocument => (AeccSurveyDocument)AeccDocumentFace.Active;
-        public void Init(AcadApplication pApp) { }
-    }
-
-    public interface IAeccSurveyDocument
-    {
-        /// <summary>The current survey project, or null when none is current.</summary>
-        AeccSurveyProject CurrentProject { get; }
-        AeccSurveyProjects Projects { get; }
-    }
-
-    public interface AeccSurveyDocument : IAeccSurveyDocument { }
-}
-
-namespace Autodesk.AECC.Interop.Survey
-{
-    public interface IAeccSurveyDatabase { }
-
-    public interface AeccSurveyDatabase : IAeccSurveyDatabase { }
-
-    public interface AeccSurveyProjects : IEnumerable
-    {
-        int Count { get; }
-        AeccSurveyProject this[object index] { get; }
-    }
-
-    public interface AeccSurveyProject
-    {
-        string Name { get; }
-        void Open();
-        AeccSurveyFigures Figures { get; }
-    }
-
-    public interface AeccSurveyFigures : IEnumerable
-    {
-        int Count { get; }
-    }
-
-    public interface AeccSurveyFigure
-    {
-        string Name { get; }
-        bool IsBreakline { get; }
-        bool IsLotLine { get; }
-        /// <summary>The old-style id (the handle) of the figure's entity in the drawing.</summary>
-        long GetObjectId(AcadDatabase pDatabase);
-        bool IsInDrawing(AcadDatabase pDatabase);
-    }
-}
-
 namespace Autodesk.AECC.Interop.Roadway
 {
     public interface AeccParamLong { int Value { get; } }
@@ -269,20 +180,12 @@ namespace Civil3DStandIn.Faces
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
-    /// <summary>The land and survey document of the active drawing; it is also its own database.</summary>
-    public class AeccDocumentFace : AcadDocumentFace, AeccDocument, AeccDatabase, AeccSurveyDocument, AeccSurveyDatabase
+    /// <summary>The land database of the drawing: its surfaces and styles.</summary>
+    public partial class AcadDocumentFace
     {
-        public AeccDocumentFace(Autodesk.AutoCAD.ApplicationServices.Document d) : base(d) { }
-        internal static AeccDocumentFace Active => new AeccDocumentFace(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument);
-        private Database Db => doc.Database;
-
         public AeccSurfaces Surfaces => new SurfacesFace(Db);
         public AeccSurfaceStyles SurfaceStyles => new SurfaceStylesFace(Db.Objects<SurfaceStyle>());
         public AeccSectionStyles SectionStyles => new SectionStylesFace(Db.Objects<SectionStyle>());
-
-        public AeccSurveyProject CurrentProject =>
-            Db.Objects<SurveyProject>().Where(p => p.IsCurrent).Select(p => (AeccSurveyProject)new AeccSurveyProjectFace(p)).FirstOrDefault();
-        public AeccSurveyProjects Projects => new SurveyProjectsFace(Db.Objects<SurveyProject>().Select(p => (AeccSurveyProject)new AeccSurveyProjectFace(p)));
     }
 
     public class SurfaceStylesFace : FaceList<AeccSurfaceStyle>, AeccSurfaceStyles
@@ -402,35 +305,6 @@ namespace Civil3DStandIn.Faces
             set => group.sampled[Index] = Tuple.Create(Surface, value);
         }
         public AeccSectionStateType UpdateMode { get; set; }
-    }
-
-    public class SurveyProjectsFace : FaceList<AeccSurveyProject>, AeccSurveyProjects
-    {
-        internal SurveyProjectsFace(IEnumerable<AeccSurveyProject> projects) : base(projects, p => p.Name) { }
-    }
-
-    public class AeccSurveyProjectFace : AeccSurveyProject, AeccSurveyFigures
-    {
-        private readonly SurveyProject project;
-        internal AeccSurveyProjectFace(SurveyProject p) { project = p; }
-        public string Name => project.Name;
-        public void Open() { }
-        public AeccSurveyFigures Figures => this;
-        private IEnumerable<SurveyFigure> All => project.Database.Objects<SurveyFigure>().Where(f => f.ProjectId == project.ObjectId);
-        int AeccSurveyFigures.Count => All.Count();
-        IEnumerator IEnumerable.GetEnumerator() => All.Select(f => f.AcadObject).GetEnumerator();
-    }
-
-    public class AeccSurveyFigureFace : AcadEntityFace, AeccSurveyFigure
-    {
-        public AeccSurveyFigureFace(SurveyFigure f) : base(f) { }
-        private SurveyFigure Figure => (SurveyFigure)obj;
-        public override string ObjectName => "AeccDbSurveyFigure";
-        public string Name => Figure.Name;
-        public bool IsBreakline => Figure.IsBreakline;
-        public bool IsLotLine => Figure.IsLotLine;
-        public long GetObjectId(AcadDatabase pDatabase) => Figure.Handle.Value;
-        public bool IsInDrawing(AcadDatabase pDatabase) => !Figure.IsErased;
     }
 
     public class AeccSubassemblyFace : AcadEntityFace, IAeccSubassembly, AeccParamsLong, AeccParamsDouble

@@ -15,6 +15,9 @@ namespace Autodesk.AutoCAD.ApplicationServices
         /// <summary>The COM face of the application.</summary>
         public static object AcadApplication { get; } = new Civil3DStandIn.Faces.AcadApplicationFace();
         public static Version Version => new Version(18, 1);
+        public static UserConfigurationManager UserConfigurationManager { get; } = new UserConfigurationManager();
+        /// <summary>Opens a help file at a topic in the system's viewer for it.</summary>
+        public static void InvokeHelp(string helpFile, string topic) => System.Diagnostics.Process.Start(helpFile);
 
         public static DialogResult ShowModalDialog(Form formToShow) => formToShow.ShowDialog();
         public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow) => formToShow.ShowDialog(owner);
@@ -24,7 +27,10 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void ShowAlertDialog(string message) { Host.Output.WriteLine(message); MessageBox.Show(message, "AutoCAD"); }
 
         private static readonly Dictionary<string, object> variables = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-        public static object GetSystemVariable(string name) => variables.TryGetValue(name, out var v) ? v : (short)0;
+        /// <summary>VIEWSIZE is the height of the active document's current view.</summary>
+        public static object GetSystemVariable(string name) =>
+            variables.TryGetValue(name, out var v) ? v : name.Equals("VIEWSIZE", StringComparison.OrdinalIgnoreCase) ? (object)DocumentManager.MdiActiveDocument.Editor.GetCurrentView().Height : (short)0;
+        public static void UpdateScreen() { }
         public static void SetSystemVariable(string name, object value) => variables[name] = value;
     }
 
@@ -71,6 +77,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public Database Database { get; }
         public Editor Editor { get; }
         public TransactionManager TransactionManager { get; }
+        public Autodesk.AutoCAD.GraphicsSystem.Manager GraphicsManager { get; } = new Autodesk.AutoCAD.GraphicsSystem.Manager();
         public string Name => Database.Filename;
         public bool IsActive => Application.DocumentManager.MdiActiveDocument == this;
         public string CommandInProgress { get; internal set; } = "";

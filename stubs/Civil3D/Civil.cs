@@ -1,5 +1,5 @@
-// Stand-in for the Civil .NET application services (the Civil document of the active drawing and the ids of its
-// surfaces, sites, alignments and corridors) and for the base of the Civil entities.
+// Stand-in for the Civil .NET document's ids of surfaces, sites, alignments and corridors, and for the base of the
+// Civil entities.
 using System.Linq;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.Civil.Land.DatabaseServices;
@@ -15,18 +15,9 @@ namespace Autodesk.Civil.DatabaseServices
 
 namespace Autodesk.Civil.ApplicationServices
 {
-    public static class CivilApplication
+    /// <summary>The ids of the drawing's Civil objects, in drawing order.</summary>
+    public partial class CivilDocument
     {
-        public static CivilDocument ActiveDocument =>
-            new CivilDocument(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database);
-    }
-
-    /// <summary>The Civil view of a drawing: the ids of its Civil objects, in drawing order.</summary>
-    public class CivilDocument
-    {
-        private readonly Database db;
-        internal CivilDocument(Database database) { db = database; }
-
         private static ObjectIdCollection Ids<T>(System.Collections.Generic.IEnumerable<T> objects) where T : DBObject =>
             new ObjectIdCollection(objects.Select(o => o.ObjectId).ToArray());
 
