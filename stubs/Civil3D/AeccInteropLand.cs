@@ -30,7 +30,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public interface IAeccDatabase
+    public partial interface IAeccDatabase
     {
         AeccSettingsRoot Settings { get; }
         AeccPoints Points { get; }

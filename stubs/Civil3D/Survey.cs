@@ -28,8 +28,9 @@ namespace Civil3DStandIn
 namespace Autodesk.Civil.Survey.DatabaseServices
 {
     /// <summary>A survey figure drawn in the drawing: straight segments through its vertices.</summary>
-    public class SurveyFigure : Autodesk.AutoCAD.DatabaseServices.Curve
+    public class SurveyFigure : Autodesk.AutoCAD.DatabaseServices.Curve, ILinework
     {
+        IList<Point3d> ILinework.Vertices3d => Vertices;
         [Dwg] public string Name { get; set; } = "";
         [Dwg] internal List<Point3d> Vertices = new List<Point3d>();
         [Dwg] internal bool IsClosed;
