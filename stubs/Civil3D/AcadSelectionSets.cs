@@ -15,10 +15,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     public enum AcSelect { acSelectionSetWindow = 0, acSelectionSetCrossing = 1, acSelectionSetPrevious = 3, acSelectionSetLast = 4, acSelectionSetAll = 5 }
 
     /// <summary>A 3D polyline made through COM.</summary>
-    public interface Acad3DPolyline : AcadEntity
-    {
-        void Erase();
-    }
+    public interface Acad3DPolyline : AcadEntity { }
 
     public interface AcadModelSpace
     {
@@ -141,7 +138,6 @@ namespace Civil3DStandIn.Faces
     public class Acad3DPolylineFace : AcadEntityFace, Acad3DPolyline
     {
         internal Acad3DPolylineFace(Polyline3d p) : base(p) { }
-        public void Erase() => obj.Erase();
     }
 
     /// <summary>The COM side of a document: its named selection sets and its model space.</summary>

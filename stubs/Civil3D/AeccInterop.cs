@@ -24,7 +24,7 @@ namespace Autodesk.AECC.Interop.Land
         AeccSectionStyles SectionStyles { get; }
     }
 
-    public interface AeccSurfaces : IEnumerable
+    public partial interface AeccSurfaces : IEnumerable
     {
         int Count { get; }
         /// <summary>A surface by name or index.</summary>
@@ -32,13 +32,13 @@ namespace Autodesk.AECC.Interop.Land
         AeccTinSurface AddTinSurface(AeccTinCreationData pTinCreationData);
     }
 
-    public interface AeccSurface : AcadEntity
+    public partial interface AeccSurface : AcadEntity
     {
         string Name { get; set; }
         double FindElevationAtXY(double X, double Y);
     }
 
-    public interface AeccTinSurface : AeccSurface
+    public partial interface AeccTinSurface : AeccSurface
     {
         AeccSurfaceBreaklines Breaklines { get; }
         AeccSurfaceContours Contours { get; }
@@ -80,10 +80,10 @@ namespace Autodesk.AECC.Interop.Land
         public string BaseLayer { get; set; } = "0";
     }
 
-    public interface AeccSurfaceStyle { string Name { get; } }
+    public partial interface AeccSurfaceStyle { string Name { get; } }
     public interface AeccSectionStyle { string Name { get; } }
 
-    public interface AeccSurfaceStyles : IEnumerable
+    public partial interface AeccSurfaceStyles : IEnumerable
     {
         int Count { get; }
         AeccSurfaceStyle this[object index] { get; }
@@ -95,7 +95,7 @@ namespace Autodesk.AECC.Interop.Land
         AeccSectionStyle this[object index] { get; }
     }
 
-    public interface AeccAlignment : AcadEntity
+    public partial interface AeccAlignment : AcadEntity
     {
         string Name { get; set; }
         AeccProfiles Profiles { get; }
@@ -113,9 +113,9 @@ namespace Autodesk.AECC.Interop.Land
         string Name { get; set; }
     }
 
-    public enum AeccSectionStateType { aeccSectionStateStatic = 0, aeccSectionStateDynamic = 1 }
+    public enum AeccSectionStateType { aeccSectionStateStatic = 0, aeccSectionStateDynamic = 1, aeccSectionStateOnDemand = 2 }
 
-    public interface AeccSampleLineGroup : AcadEntity
+    public partial interface AeccSampleLineGroup : AcadEntity
     {
         string Name { get; set; }
         AeccSampledSurfaces SampledSurfaces { get; }
@@ -154,7 +154,7 @@ namespace Autodesk.AECC.Interop.Roadway
 namespace Civil3DStandIn
 {
     /// <summary>A style of the drawing, by name, for surfaces or sections.</summary>
-    public class SurfaceStyle : DBObject, AeccSurfaceStyle
+    public partial class SurfaceStyle : DBObject, AeccSurfaceStyle
     {
         [Dwg] public string Name { get; set; } = "";
     }
@@ -188,7 +188,7 @@ namespace Civil3DStandIn.Faces
         public AeccSectionStyles SectionStyles => new SectionStylesFace(Db.Objects<SectionStyle>());
     }
 
-    public class SurfaceStylesFace : FaceList<AeccSurfaceStyle>, AeccSurfaceStyles
+    public partial class SurfaceStylesFace : FaceList<AeccSurfaceStyle>, AeccSurfaceStyles
     {
         internal SurfaceStylesFace(IEnumerable<AeccSurfaceStyle> styles) : base(styles, s => s.Name) { }
     }
@@ -198,7 +198,7 @@ namespace Civil3DStandIn.Faces
         internal SectionStylesFace(IEnumerable<AeccSectionStyle> styles) : base(styles, s => s.Name) { }
     }
 
-    public class SurfacesFace : FaceList<AeccSurface>, AeccSurfaces
+    public partial class SurfacesFace : FaceList<AeccSurface>, AeccSurfaces
     {
         private readonly Database db;
         internal SurfacesFace(Database database) : base(database.Objects<Surface>().Select(s => (AeccSurface)s.AcadObject), s => s.Name) { db = database; }
@@ -211,7 +211,7 @@ namespace Civil3DStandIn.Faces
         }
     }
 
-    public class AeccTinSurfaceFace : AcadEntityFace, AeccTinSurface, AeccSurfaceBreaklines, AeccSurfaceContours
+    public partial class AeccTinSurfaceFace : AcadEntityFace, AeccTinSurface, AeccSurfaceBreaklines, AeccSurfaceContours
     {
         public AeccTinSurfaceFace(TinSurface s) : base(s) { }
         private TinSurface Surface => (TinSurface)obj;
@@ -247,7 +247,7 @@ namespace Civil3DStandIn.Faces
             }, Entities(e), weed, angle, supp);
     }
 
-    public class AeccAlignmentFace : AcadEntityFace, AeccAlignment, AeccProfiles
+    public partial class AeccAlignmentFace : AcadEntityFace, AeccAlignment, AeccProfiles
     {
         public AeccAlignmentFace(Alignment a) : base(a) { }
         private Alignment Alignment => (Alignment)obj;
@@ -276,7 +276,7 @@ namespace Civil3DStandIn.Faces
         public string Name { get => ((Profile)obj).Name; set => ((Profile)obj).Name = value; }
     }
 
-    public class AeccSampleLineGroupFace : AcadEntityFace, AeccSampleLineGroup, AeccSampledSurfaces
+    public partial class AeccSampleLineGroupFace : AcadEntityFace, AeccSampleLineGroup, AeccSampledSurfaces
     {
         public AeccSampleLineGroupFace(SampleLineGroup g) : base(g) { }
         private SampleLineGroup Group => (SampleLineGroup)obj;

@@ -98,7 +98,7 @@ namespace Autodesk.Civil.Land.DatabaseServices
         public string SiteName => (SiteId.Find() as Site)?.Name ?? "";
         public double Length => entities.Sum(e => e.Length);
         public double EndingStation => StartingStation + Length;
-        internal IList<AlignmentSubEntity> Entities => entities;
+        public AlignmentEntityCollection Entities => new AlignmentEntityCollection(this);
 
         public ObjectIdCollection GetProfileIds() =>
             new ObjectIdCollection(database.Objects<Profile>().Where(p => p.AlignmentId == ObjectId).Select(p => p.ObjectId).ToArray());
@@ -176,14 +176,14 @@ namespace Autodesk.Civil.Land.DatabaseServices
     }
 
     /// <summary>A symmetric parabolic vertical curve centred on its PVI.</summary>
-    public class ProfileParabolaSymmetric : ProfileEntity
+    public partial class ProfileParabolaSymmetric : ProfileEntity
     {
         public double GradeIn { get; internal set; }
         public double GradeOut { get; internal set; }
     }
 
     /// <summary>A point of vertical intersection; CurveLength above 0 puts a symmetric parabola on it.</summary>
-    public class ProfilePVI : IDrawingChild
+    public partial class ProfilePVI : IDrawingChild
     {
         internal Profile profile;
         [Dwg] public double Station { get; set; }
@@ -198,7 +198,7 @@ namespace Autodesk.Civil.Land.DatabaseServices
         public double GradeOut => Next is ProfilePVI n ? (n.Elevation - Elevation) / (n.Station - Station) : double.NaN;
         public ProfileEntityType PVIType => CurveLength > 0 ? ProfileEntityType.ParabolaSymmetric : ProfileEntityType.None;
         public ProfileEntity VerticalCurve => CurveLength > 0
-            ? new ProfileParabolaSymmetric { StartStation = Station - CurveLength / 2, EndStation = Station + CurveLength / 2, GradeIn = GradeIn, GradeOut = GradeOut }
+            ? new ProfileParabolaSymmetric { PVI = this, StartStation = Station - CurveLength / 2, EndStation = Station + CurveLength / 2, GradeIn = GradeIn, GradeOut = GradeOut }
             : null;
 
         /// <summary>The elevation at a station within reach of this PVI's tangents and curve.</summary>
@@ -225,7 +225,7 @@ namespace Autodesk.Civil.Land.DatabaseServices
     }
 
     /// <summary>A profile of an alignment, given by its PVIs in station order.</summary>
-    public class Profile : Autodesk.Civil.DatabaseServices.Entity
+    public partial class Profile : Autodesk.Civil.DatabaseServices.Entity
     {
         [Dwg] public ObjectId AlignmentId { get; set; }
         [Dwg] internal List<ProfilePVI> pvis = new List<ProfilePVI>();

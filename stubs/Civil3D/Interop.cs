@@ -59,6 +59,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     {
         string Layer { get; set; }
         string Linetype { get; set; }
+        void Erase();
         void Highlight(bool HighlightFlag);
         void Update();
     }
@@ -90,6 +91,7 @@ namespace Civil3DStandIn.Faces
         private Entity Ent => (Entity)obj;
         public string Layer { get => Ent.Layer; set => Ent.Layer = value; }
         public string Linetype { get => Ent.Linetype; set => Ent.Linetype = value; }
+        public void Erase() => Ent.Erase();
         public void Highlight(bool HighlightFlag) { if (HighlightFlag) Ent.Highlight(); else Ent.Unhighlight(); }
         public void Update() { }
     }

@@ -62,7 +62,7 @@ namespace Autodesk.Civil.Roadway.DatabaseServices
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
     }
 
-    public class AppliedSubassembly
+    public partial class AppliedSubassembly
     {
         [Dwg] public ObjectId SubassemblyId { get; set; }
         [Dwg] internal List<CalculatedLink> links = new List<CalculatedLink>();
@@ -82,11 +82,11 @@ namespace Autodesk.Civil.Roadway.DatabaseServices
         void IDrawingChild.Loaded() { }
     }
 
-    public class CalculatedPoint
+    public partial class CalculatedPoint
     {
         internal CalculatedPoint(Point3d p) { StationOffsetElevationToBaseline = p; }
         /// <summary>X the station, Y the offset, Z the elevation.</summary>
-        public Point3d StationOffsetElevationToBaseline { get; }
+        [Dwg] public Point3d StationOffsetElevationToBaseline { get; internal set; }
     }
 
     public class Assembly : Autodesk.Civil.DatabaseServices.Entity

@@ -38,6 +38,7 @@ namespace Autodesk.Civil.Land.DatabaseServices
     public partial class Alignment
     {
         [Dwg] internal List<StationEquation> stationEquations = new List<StationEquation>();
+        [Dwg] public string Description { get; set; } = "";
 
         public StationEquationCollection StationEquations => new StationEquationCollection(stationEquations);
 
