@@ -248,3 +248,30 @@ namespace Autodesk.Civil.Land.DatabaseServices
         }
     }
 }
+
+namespace Civil3DStandIn
+{
+    using Autodesk.Civil.Land.DatabaseServices;
+
+    /// <summary>What the native AeccDOT02 replacement asks the host for (through Mono's embedding API).</summary>
+    internal static class AeccDOT02Host
+    {
+        /// <summary>
+        /// The starting station of the alignment named in the site ("" for siteless), then 8 numbers per element:
+        /// type (0 line, 1 arc), start x, y, end x, y, centre x, y and signed radius (positive turns left).
+        /// </summary>
+        internal static double[] HorizontalElements(string site, string alignment)
+        {
+            var db = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database;
+            var a = db.Objects<Alignment>().First(x => x.Name == alignment && x.SiteName == site);
+            var values = new List<double> { a.StartingStation };
+            foreach (var e in a.Entities)
+            {
+                var arc = e as AlignmentArc;
+                values.AddRange(new[] { arc == null ? 0 : 1, e.StartPoint.X, e.StartPoint.Y, e.EndPoint.X, e.EndPoint.Y,
+                    arc?.Center.X ?? 0, arc?.Center.Y ?? 0, arc?.Radius ?? 0 });
+            }
+            return values.ToArray();
+        }
+    }
+}

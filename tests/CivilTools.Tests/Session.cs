@@ -55,22 +55,25 @@ internal static class Session
     /// <summary>The saved lines of one record type.</summary>
     public static string[] Saved(string type) => Saved().Where(l => l.StartsWith(type + " ")).ToArray();
 
-    private static readonly System.Collections.Generic.Queue<Tuple<Type, Action<Form>>> steps = new System.Collections.Generic.Queue<Tuple<Type, Action<Form>>>();
+    private static readonly System.Collections.Generic.Queue<Tuple<string, Action<Form>>> steps = new System.Collections.Generic.Queue<Tuple<string, Action<Form>>>();
     private static Timer driver;
 
     /// <summary>
     /// Queues a step for the next open form of type T (a dialog shown with ShowDialog): a timer finds it in
     /// Application.OpenForms and runs the step, which sets its controls and clicks. Steps run in order.
     /// </summary>
-    public static void OnForm<T>(Action<T> step) where T : Form
+    public static void OnForm<T>(Action<T> step) where T : Form => OnForm(typeof(T).Name, f => step((T)f));
+
+    /// <summary>The same for a form by its type's name (such as Mono's MessageBoxForm).</summary>
+    public static void OnForm(string typeName, Action<Form> step)
     {
-        steps.Enqueue(Tuple.Create(typeof(T), (Action<Form>)(f => step((T)f))));
+        steps.Enqueue(Tuple.Create(typeName, step));
         if (driver != null) return;
         driver = new Timer { Interval = 50 };
         driver.Tick += (s, e) =>
         {
             if (steps.Count == 0) { driver.Stop(); driver.Dispose(); driver = null; return; }
-            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.GetType() == steps.Peek().Item1 && f.Visible);
+            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.GetType().Name == steps.Peek().Item1 && f.Visible);
             if (form == null) return;
             // The step runs after this tick, so that the timer keeps driving a dialog it opens.
             var step = steps.Dequeue().Item2;

@@ -81,4 +81,53 @@ public class WeltatorTests
         Session.Run("ImportBreaklines");
         Assert.Single(Session.Saved("SurfaceBreakline"));
     }
+
+    private static void Export(string rd5, string tp5, bool vertical = false) => Session.OnForm<Rd5Tp5ExportForm>(f =>
+    {
+        Session.Control<Button>(f, "btnCorrSurf").PerformClick();
+        Session.Control<ComboBox>(f, "cbProf").SelectedItem = "Road FG";
+        Session.Control<TextBox>(f, "tbRD5").Text = rd5;
+        Session.Control<TextBox>(f, "tbTP5").Text = tp5;
+        Session.Validate(Session.Control<TextBox>(f, "tbTP5"));
+        Session.Control<RadioButton>(f, "radioBtnVertDist").Checked = vertical;
+        Session.Control<Button>(f, "btnOK").PerformClick();
+    });
+
+    [Fact]
+    public void Rd5Tp5Export_writes_the_alignment_profile_and_corridor_rows_and_the_tp5_files()
+    {
+        Session.Open("rd5.txt");
+        var dir = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString())).FullName;
+        Export(dir + "/road.rd5", dir, true);
+        // The pick button beside the corridor combo takes the corridor (handle 90).
+        Session.Run("Rd5Tp5Export", "90");
+        var plus = new string('+', 50);
+        Assert.Equal(new[]
+        {
+            "HR" + plus, "HL,90.00000,100.000", "HC,90.000000,200.000,157.080,L", "HL,-1,100.000",
+            "VR" + plus, "VG,0.000,0.020", "VC,140.000,0.020,-0.015",
+            "XR" + plus, "RT,0,.000,Typical", "RT,1,50.000,Wide",
+            "XL" + plus, "LT,0,.000,Typical", "LT,1,50.000,Wide",
+        }, System.IO.File.ReadAllLines(dir + "/road.rd5"));
+        // The Top links of the daylight subassemblies: 3-D length and vertical distance.
+        Assert.Equal(new[] { "TH,2,2.000,4.000", "TS,4.472,2.000,1,DaylightR" }, System.IO.File.ReadAllLines(dir + "/Typical_Right.tp5.txt"));
+        Assert.Equal(new[] { "TH,1,3,6", "TS,3.162,1.000,1,DaylightL" }, System.IO.File.ReadAllLines(dir + "/Typical_Left.tp5.txt"));
+        Assert.Equal(new[] { "TH,1,2.000,4.000", "TS,6.708,3.000,1,DaylightR" }, System.IO.File.ReadAllLines(dir + "/Wide_Right.tp5.txt"));
+        Assert.Equal(new[] { "TH,1,3,6", "TS,3.162,1.000,1,DaylightL" }, System.IO.File.ReadAllLines(dir + "/Wide_Left.tp5.txt"));
+    }
+
+    [Fact]
+    public void Rd5Tp5Export_with_an_empty_path_shows_its_message_and_writes_nothing()
+    {
+        Session.Open("rd5.txt");
+        var shown = "";
+        Export("", "/tmp");
+        Session.OnForm("MessageBoxForm", f =>
+        {
+            shown = string.Join("|", f.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Select(x => x.GetValue(f)).OfType<string>());
+            f.Close();
+        });
+        Session.Run("Rd5Tp5Export");
+        Assert.Contains("Select an alignment, a profile and a corridor", shown);
+    }
 }

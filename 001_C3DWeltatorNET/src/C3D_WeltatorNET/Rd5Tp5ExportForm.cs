@@ -353,7 +353,7 @@ namespace C3D_WeltatorNET
                                     {
                                         // Abs drops the sign, so rising and falling links give the
                                         // same value.
-                                        ver = Math.Abs(p1.Y - p2.Y);
+                                        ver = Math.Abs(p1.Z - p2.Z);
                                         v = '1';
                                     }
 
@@ -450,7 +450,7 @@ namespace C3D_WeltatorNET
                                         ver = Math.Atan(p1.GetVectorTo(p2).GetAngleTo(new Vector3d(0, 1, 0)));
                                     else
                                     {
-                                        ver = Math.Abs(p1.Y - p2.Y);
+                                        ver = Math.Abs(p1.Z - p2.Z);
                                         v = '1';
                                     }
 
