@@ -56,24 +56,18 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public void Dispose() { }
     }
 
-    /// <summary>The application's transaction manager: the same transactions as its database's.</summary>
-    public class TransactionManager : Autodesk.AutoCAD.DatabaseServices.TransactionManager
-    {
-        internal TransactionManager(Autodesk.AutoCAD.DatabaseServices.TransactionManager shared) : base(shared) { }
-    }
-
     public class Document
     {
         internal Document(Database db)
         {
             Database = db;
             Editor = new Editor(this);
-            TransactionManager = new TransactionManager(db.TransactionManager);
         }
 
         public Database Database { get; }
         public Editor Editor { get; }
-        public TransactionManager TransactionManager { get; }
+        /// <summary>The same transactions as its database's (one type: the plug-ins import both namespaces).</summary>
+        public Autodesk.AutoCAD.DatabaseServices.TransactionManager TransactionManager => Database.TransactionManager;
         public Autodesk.AutoCAD.GraphicsSystem.Manager GraphicsManager { get; } = new Autodesk.AutoCAD.GraphicsSystem.Manager();
         public string Name => Database.Filename;
         public bool IsActive => Application.DocumentManager.MdiActiveDocument == this;
