@@ -383,12 +383,12 @@ Partial Public Class DialogBase
             strType = arrFields(0)
             Select Case UCase(strType)
                 Case "C"
-                    strType = "Center Curve"
+                    strType = "Chord Curve"
                 Case "R"
-                    strType = "Right Curve"
+                    strType = "Chord Curve"
                     bCurve = True
                 Case "L"
-                    strType = "Left Curve"
+                    strType = "Chord Curve"
                     bCurve = True
                 Case "H"
                     strType = "Line"
@@ -410,7 +410,7 @@ Partial Public Class DialogBase
                 strRadius = ""
             End If
 
-            If strType Like "Version 3.2*" Then
+            If arrFields(0) Like "Version 3.2*" Then
                 strLine = Utilities.ReadLine(trvReader)
                 strLine = Utilities.ReadLine(trvReader)
                 Exit Do
@@ -428,7 +428,8 @@ Partial Public Class DialogBase
                     ' curves ("C") leave bCurve False, so like lines and side shots their fourth
                     ' field goes to column 5.
                     If bCurve Then
-                        gridTraverseData(3, iRow).Value = strRadius
+                        ' A right curve turns clockwise: a negative radius.
+                        gridTraverseData(3, iRow).Value = If(UCase(arrFields(0)) = "R", "-", "") & strRadius
                     Else
                         gridTraverseData(5, iRow).Value = strRadius
                     End If
@@ -441,5 +442,7 @@ Partial Public Class DialogBase
         ' The report output is reset to a single space once the file has been read.
         g_reportForm.SetTxtOutput(" ")
         trvReader.Close()
+        UpdateFullTraverse(True)
+        UpdateCellColor()
     End Sub
 End Class

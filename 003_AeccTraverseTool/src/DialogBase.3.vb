@@ -215,20 +215,17 @@ Partial Public Class DialogBase
                 gridTraverseData.Item(3, iLine).Value = sLegData(3)
                 gridTraverseData.Item(4, iLine).Value = sLegData(4)
 
-                ' Fields 5 through UBound - 2 are appended to column 5. A note that contains
-                ' commas arrives as several fields and is joined again here. RowsAdded set column
-                ' 5 to "", so ToString never meets Nothing.
-                For iColumn = 5 To UBound(sLegData) - 2
+                ' Fields 5 through UBound - 1 are the description. A note that contains commas
+                ' arrives as several fields and is joined again here.
+                gridTraverseData.Item(5, iLine).Value = sLegData(5)
+                For iColumn = 6 To UBound(sLegData) - 1
                     gridTraverseData.Item(5, iLine).Value = gridTraverseData.Item(5, iLine).Value.ToString() & "," & sLegData(iColumn)
                 Next
 
                 oValueCell = gridTraverseData.Item(6, iLine)
-                ' When the For loop ends, iColumn is one past its limit (UBound - 1), so this
-                ' reads the last field as the checkbox flag. If the loop runs zero times, iColumn
-                ' stays 5 and field 6 is read. Example: 9 fields (UBound 8) join fields 5 and 6
-                ' and read field 8. A line with only six fields (UBound 5) throws and ends the
-                ' load.
-                If CDbl(sLegData(iColumn + 1)) = 1 Then
+                ' The last field is the checkbox flag. A line with only six fields reads the
+                ' description as the flag, which throws and ends the load.
+                If CDbl(sLegData(UBound(sLegData))) = 1 Then
                     gridTraverseData.Item(6, iLine).Value = True
                 Else
                     gridTraverseData.Item(6, iLine).Value = False

@@ -26,7 +26,7 @@ Partial Public Class DialogBase
                 Exit Sub
             End If
 
-            Dim currRow As DataGridViewRow = gridTraverseData.CurrentRow
+            Dim currRow As DataGridViewRow = gridTraverseData.Rows(e.RowIndex)
 
             'change the color of the grid according to the selected type of variables
             If e.ColumnIndex = 0 Then

@@ -625,18 +625,19 @@ Public Class TraverseLeg
     End Function
     '***********************************************************************
     Public Function FileOut(Optional ByVal isOldStyle As Boolean = False) As String
-        ' The old style always writes "L" as the type and has four quoted fields. The last field
-        ' is the description for lines and side shots, otherwise the radius.
+        ' The old style writes H (line), S (side shot), or for curves R (right, a negative radius)
+        ' or L (left), and has four quoted fields. The last field is the description for lines
+        ' and side shots, otherwise the radius.
         If isOldStyle = True Then
             Dim s1 = ""
-            s1 += """L"","
+            s1 += """" + If(eSideType = SideType.eLine, "H", If(eSideType = SideType.eSideShot, "S", If(sRawRadius Like "-*", "R", "L"))) + ""","
 
             s1 += """" + sRawAngle + ""","
             s1 = s1 + """" + sRawDistance + ""","
             If Me.eSideType = SideType.eLine OrElse Me.eSideType = SideType.eSideShot Then
                 s1 = s1 + """" + Me.sDesc + """"
             Else
-                s1 = s1 + """" + Me.sRawRadius + """"
+                s1 = s1 + """" + Replace(Me.sRawRadius, "-", "") + """"
             End If
             Return (s1)
         End If
