@@ -15,6 +15,18 @@ namespace Autodesk.AutoCAD.Interop
         object GetInterfaceObject(string ProgID);
         AcadDocument ActiveDocument { get; }
         string Version { get; }
+        AcadPreferences Preferences { get; }
+    }
+
+    /// <summary>The application's preferences: the help file is Civil 3D's help beside the host.</summary>
+    public class AcadPreferences
+    {
+        public AcadPreferencesFiles Files { get; } = new AcadPreferencesFiles();
+    }
+
+    public class AcadPreferencesFiles
+    {
+        public string HelpFilePath { get; set; } = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "civil.chm");
     }
 
     public interface AcadApplication : IAcadApplication { }
@@ -24,6 +36,8 @@ namespace Autodesk.AutoCAD.Interop
         AcadDatabase Database { get; }
         string Name { get; }
         void SendCommand(string Command);
+        AcadSelectionSets SelectionSets { get; }
+        Autodesk.AutoCAD.Interop.Common.AcadModelSpace ModelSpace { get; }
     }
 
     public interface AcadDocument : IAcadDocument { }
@@ -44,6 +58,8 @@ namespace Autodesk.AutoCAD.Interop.Common
     public interface IAcadEntity : IAcadObject
     {
         string Layer { get; set; }
+        string Linetype { get; set; }
+        void Erase();
         void Highlight(bool HighlightFlag);
         void Update();
     }
@@ -74,6 +90,8 @@ namespace Civil3DStandIn.Faces
         public AcadEntityFace(Entity e) : base(e) { }
         private Entity Ent => (Entity)obj;
         public string Layer { get => Ent.Layer; set => Ent.Layer = value; }
+        public string Linetype { get => Ent.Linetype; set => Ent.Linetype = value; }
+        public void Erase() => Ent.Erase();
         public void Highlight(bool HighlightFlag) { if (HighlightFlag) Ent.Highlight(); else Ent.Unhighlight(); }
         public void Update() { }
     }
@@ -82,7 +100,11 @@ namespace Civil3DStandIn.Faces
     public class AcadApplicationFace : Autodesk.AutoCAD.Interop.AcadApplication
     {
         /// <summary>Factories for ProgIDs, matched without their version suffix.</summary>
-        internal static readonly Dictionary<string, Func<object>> InterfaceObjects = new Dictionary<string, Func<object>>(StringComparer.OrdinalIgnoreCase);
+        internal static readonly Dictionary<string, Func<object>> InterfaceObjects = new Dictionary<string, Func<object>>(StringComparer.OrdinalIgnoreCase)
+        {
+            ["AeccXUiLand.AeccApplication"] = () => new Autodesk.AECC.Interop.UiLand.AeccApplicationClass(),
+            ["AeccXUiSurvey.AeccSurveyApplication"] = () => new Autodesk.AECC.Interop.UiSurvey.AeccSurveyApplicationClass(),
+        };
 
         public object GetInterfaceObject(string ProgID)
         {
@@ -94,9 +116,10 @@ namespace Civil3DStandIn.Faces
         public Autodesk.AutoCAD.Interop.AcadDocument ActiveDocument =>
             (Autodesk.AutoCAD.Interop.AcadDocument)Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.AcadDocument;
         public string Version => "18.1s (LMS Tech)";
+        public Autodesk.AutoCAD.Interop.AcadPreferences Preferences { get; } = new Autodesk.AutoCAD.Interop.AcadPreferences();
     }
 
-    public class AcadDocumentFace : Autodesk.AutoCAD.Interop.AcadDocument, AcadDatabase
+    public partial class AcadDocumentFace : Autodesk.AutoCAD.Interop.AcadDocument, AcadDatabase
     {
         internal readonly Autodesk.AutoCAD.ApplicationServices.Document doc;
         public AcadDocumentFace(Autodesk.AutoCAD.ApplicationServices.Document d) { doc = d; }
