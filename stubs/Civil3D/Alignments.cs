@@ -265,7 +265,7 @@ namespace Civil3DStandIn
             var db = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database;
             var a = db.Objects<Alignment>().First(x => x.Name == alignment && x.SiteName == site);
             var values = new List<double> { a.StartingStation };
-            foreach (var e in a.Entities)
+            foreach (var e in a.entities)
             {
                 var arc = e as AlignmentArc;
                 values.AddRange(new[] { arc == null ? 0 : 1, e.StartPoint.X, e.StartPoint.Y, e.EndPoint.X, e.EndPoint.Y,
