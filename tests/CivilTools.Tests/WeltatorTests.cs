@@ -130,4 +130,34 @@ public class WeltatorTests
         Session.Run("Rd5Tp5Export");
         Assert.Contains("Select an alignment, a profile and a corridor", shown);
     }
+
+    private static void SampleSections() => Session.OnForm<SampleSectionsForm>(f =>
+    {
+        Session.Control<Button>(f, "btnPick").PerformClick();
+        Session.Control<Button>(f, "btnOK").PerformClick();
+    });
+
+    [Theory]
+    [InlineData("40 41 42", "")]
+    [InlineData("Y", "", "41", "", "")]
+    public void SampleSections_samples_the_polylines_at_each_sample_line_and_deletes_the_surface(params string[] picks)
+    {
+        Session.Open("sections.txt");
+        SampleSections();
+        Session.Run("SampleSections", picks);
+        var sections = Session.Saved("Section");
+        Assert.Equal(3, sections.Length);
+        // Across the contours at offsets -30, 0 and 30, and the triangle edges between them.
+        Assert.All(sections, s => Assert.Equal("Section 70 SurfaceName=d22_tmpSurface Points=-30,100;-15,101;0,102;15,101.5;30,101", s));
+        Assert.Empty(Session.Saved("TinSurface"));
+    }
+
+    [Fact]
+    public void SampleSections_with_fewer_than_two_polylines_does_nothing()
+    {
+        Session.Open("sections.txt");
+        SampleSections();
+        Session.Run("SampleSections", "40", "");
+        Assert.Empty(Session.Saved("Section"));
+    }
 }
