@@ -27,17 +27,6 @@ Public Class TraverseLegLine
         Return dDirection
     End Function
 
-    ''' <summary>
-    ''' Works a leg back from its end point, for legs after an unknown: the direction must be a
-    ''' bearing. Returns the start point.
-    ''' </summary>
-    Public Overridable Function ComputeBack(ByVal pEnd As Point3d) As Point3d
-        SetAngle(0.0, False)
-        ePt = pEnd
-        sPt = ePt - New Vector3d(dLength * Math.Cos(dDirection), dLength * Math.Sin(dDirection), 0)
-        vec = sPt.GetVectorTo(ePt)
-        Return sPt
-    End Function
 
     ''' <summary>
     ''' Sets the leg from a solved start and end point (unknowns), in its direction and length.
@@ -80,14 +69,6 @@ Public Class TraverseLegSideShot
         Return lastAng
     End Function
 
-    Public Overrides Function ComputeBack(ByVal pEnd As Point3d) As Point3d
-        SetAngle(0.0, False)
-        sPt = pEnd
-        ePt = pEnd
-        vec = New Vector3d(dLength * Math.Cos(dDirection), dLength * Math.Sin(dDirection), 0)
-        ePtSideShot = sPt + vec
-        Return pEnd
-    End Function
 
     Public Overrides Sub Draw()
         If bUnknownA OrElse bUnknownD Then Return
@@ -240,11 +221,6 @@ Public Class TraverseLegCurveChord
         Return Finish(dDirection)
     End Function
 
-    Public Overrides Function ComputeBack(ByVal pEnd As Point3d) As Point3d
-        MyBase.ComputeBack(pEnd)
-        Finish(dDirection)
-        Return sPt
-    End Function
 End Class
 
 ''' <summary>

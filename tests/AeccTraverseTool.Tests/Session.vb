@@ -71,7 +71,8 @@ Friend Module Session
                     For Each f In forms : f.Close() : Next
                     Return
                 End If
-                If queue.Count = 0 OrElse forms.Count = 0 Then Return
+                If queue.Count = 0 Then Return
+                If forms.Count = 0 Then Return
                 Dim top = forms.Last()
                 If top.GetType().Name <> queue.Peek().FormType Then Return
                 Dim s = queue.Dequeue()
