@@ -157,6 +157,9 @@ namespace Autodesk.Civil.Custom
             string initialStartingStationEquationString;
             string initialEndingStationEquationString;
 
+            // Mono's DataGridView raises CellValueChanged while Rows.Add fills a row (.NET does not),
+            // so the handler is off while the rows are added.
+            GridViewProfiles.CellValueChanged -= GridViewProfiles_CellValueChanged;
             foreach (ProfileItem item in profileItems)
             {
                 // Stations are shown with station equations applied, while the items keep raw
@@ -173,6 +176,7 @@ namespace Autodesk.Civil.Custom
                     item.AlignmentName
                     );
             }
+            GridViewProfiles.CellValueChanged += GridViewProfiles_CellValueChanged;
         }
 
         private void GridViewProfiles_CurrentCellDirtyStateChanged(object sender, EventArgs e)
