@@ -22,6 +22,7 @@ namespace Autodesk.Civil.Custom
         internal string BacksightCurrent { get; set; }
         internal string StationDescriptorCurrent { get; set; }
         internal List<string> FBKRowContents { get; set; }
+        internal List<DataRow> SideshotsWritten { get; set; }
         internal string HeightInstrument { get; set; }
         internal string HeightTarget { get; set; }
         internal StarNetAdjustmentType AdjustmentType { get; set; }
@@ -41,6 +42,7 @@ namespace Autodesk.Civil.Custom
             this.FBKDataTable = new DataTable("FBK");
             this.DATDataTable = _DATDataTable;
             this.FBKRowContents = new List<string>();
+            this.SideshotsWritten = new List<DataRow>();
             this.AdjustmentType = adjustmentType;
             this.CoordinateOrder = coordinateOrder;
             this.AngleDataStationOrder = angleDataStationOrder;
@@ -105,7 +107,7 @@ namespace Autodesk.Civil.Custom
                 case "P":
                     this.Convert_P();
                     break;
-                // Convert_SS, which T and TE call, writes these rows so the sideshots follow the
+                // Convert_SS, which M, T and TE call, writes these rows so the sideshots follow the
                 // setup they belong to.
                 case "SS":
                     // Handled outside of this loop
@@ -210,7 +212,7 @@ namespace Autodesk.Civil.Custom
             string[] angleDataStationSplit = SplitAngleDataStationOrder(this.RowCurrentDAT[1].ToString());
             switch (this.AngleDataStationOrder)
             {
-                case StarNetAngleDataStationOrder.FromAtTo:
+                case StarNetAngleDataStationOrder.AtFromTo:
                     this.StationCurrent = angleDataStationSplit[0];
                     this.BacksightCurrent = angleDataStationSplit[1];
                     break;
@@ -258,6 +260,8 @@ namespace Autodesk.Civil.Custom
             FBKRow_AngleDistance[instrumentHeightIndex] = this.FindDescriptor(this.RowCurrentDAT);
             AddRow(FBKRow_AngleDistance);
             #endregion Create Observation Row
+            // The sideshots taken from this setup follow it.
+            Convert_SS();
         }
 
         /// <summary>
@@ -307,13 +311,13 @@ namespace Autodesk.Civil.Custom
             int instrumentHeightIndex;
             object[] FBKRow_AngleDistance;
             // Scans the whole DAT table on every call, so an SS row is matched wherever it sits in
-            // the file.
+            // the file; it is written after the first setup it matches only.
             foreach (DataRow dr in this.DATDataTable.Rows)
             {
-                if (dr[0].ToString() == "SS")
+                if (dr[0].ToString() == "SS" && !this.SideshotsWritten.Contains(dr))
                 {
                     angleDataStationSplit = SplitAngleDataStationOrder(dr[1].ToString());
-                    if ((angleDataStationSplit[0] == this.StationCurrent && angleDataStationSplit[1] == this.BacksightCurrent && this.AngleDataStationOrder == StarNetAngleDataStationOrder.FromAtTo)
+                    if ((angleDataStationSplit[0] == this.StationCurrent && angleDataStationSplit[1] == this.BacksightCurrent && this.AngleDataStationOrder == StarNetAngleDataStationOrder.AtFromTo)
                         ||
                          (angleDataStationSplit[0] == this.BacksightCurrent && angleDataStationSplit[1] == this.StationCurrent && this.AngleDataStationOrder == StarNetAngleDataStationOrder.FromAtTo))
                     {
@@ -335,14 +339,15 @@ namespace Autodesk.Civil.Custom
                         FBKRow_AngleDistance[4] = this.GetZenithAngleOrVertDist(dr[4].ToString(), out instrumentHeightIndex);
                         FBKRow_AngleDistance[instrumentHeightIndex] = this.FindDescriptor(dr);
                         AddRow(FBKRow_AngleDistance);
+                        this.SideshotsWritten.Add(dr);
                     }
                 }
             }
         }
 
         /// <summary>
-        /// TB writes no rows. It looks ahead to the first following T row for the occupied station
-        /// and, in 3D, its heights, and makes the TB point the backsight. With no T row after it,
+        /// TB writes no rows. It looks ahead to the first following T row for the occupied station,
+        /// its descriptor and, in 3D, its heights, and makes the TB point the backsight. With no T row after it,
         /// the station stays as it was.
         /// </summary>
         private void Convert_TB()
@@ -352,6 +357,7 @@ namespace Autodesk.Civil.Custom
                 if (this.DATDataTable.Rows[i][0].ToString() == "T")
                 {
                     this.StationCurrent = this.DATDataTable.Rows[i][1].ToString();
+                    this.StationDescriptorCurrent = FindDescriptor(this.DATDataTable.Rows[i]);
                     if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
                     {
                         this.SetInstrumentAndTargetHeight(this.DATDataTable.Rows[i]);
@@ -359,7 +365,6 @@ namespace Autodesk.Civil.Custom
                     break;
                 }
             }
-            this.StationDescriptorCurrent = FindDescriptor(this.RowCurrentDAT);
             this.BacksightCurrent = this.RowCurrentDAT[1].ToString();
         }
 
@@ -442,7 +447,12 @@ namespace Autodesk.Civil.Custom
             object[] FBKRow_AngleDistance = new object[this.DATDataTable.Columns.Count];
             FBKRow_AngleDistance[0] = "STN";
             FBKRow_AngleDistance[1] = this.StationCurrent;
-            FBKRow_AngleDistance[2] = this.StationDescriptorCurrent;
+            // In 3D the instrument height comes first, as in Convert_T.
+            if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
+            {
+                FBKRow_AngleDistance[2] = this.HeightInstrument;
+            }
+            FBKRow_AngleDistance[this.AdjustmentType == StarNetAdjustmentType.ThreeD ? 3 : 2] = this.StationDescriptorCurrent;
             AddRow(FBKRow_AngleDistance);
             #endregion Create STN Row
             #region Create BS row

@@ -303,13 +303,24 @@ namespace Autodesk.Civil.Custom
                 //Add in the extra field text read from the DAT file
                 if (extraInfo != null)
                 {
-                    // The extra text goes in the table's current last column, not right after this
-                    // row's fields. With 6 columns and a line of 2 fields plus a quote, the fields
-                    // fill columns 0 and 1 and the quoted text lands in column 5.
                     dr[DATDataTable.Columns.Count - 1] = extraInfo; //Add in the text within single quotes as the last column
                 }
                 //Add completed datarow into datatable
                 DATDataTable.Rows.Add(dr);
+            }
+
+            // A line read before a wider one got its extra text in the then last column: move it to
+            // the last column of the finished table, where the conversion reads it.
+            foreach (DataRow row in DATDataTable.Rows)
+            {
+                for (i = 1; i < DATDataTable.Columns.Count - 1; i++)
+                {
+                    if (row[i].ToString().StartsWith("'") || row[i].ToString().StartsWith("\""))
+                    {
+                        row[DATDataTable.Columns.Count - 1] = row[i];
+                        row[i] = DBNull.Value;
+                    }
+                }
             }
         }
 
