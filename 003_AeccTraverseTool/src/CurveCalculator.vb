@@ -63,7 +63,8 @@ Public Class CurveCalculator
             ' Arc definition: a 100-unit arc subtends D degrees, so D = 36000 / (2 pi R). R = 1000
             ' gives D = 5.7296. With R = 0 the Double division gives infinity and does not throw.
             dDocArc = 360 * 100 / (Math.PI * 2 * dRadius)
-            dDocChord = 50 * Math.Sin(dDelta / 2.0)
+            ' Chord definition: a 100-unit chord subtends D degrees, so D = 2 asin(50 / R).
+            dDocChord = 2.0 * Math.Asin(50.0 / dRadius) * 180.0 / Math.PI
             DeltaText.Text = sDelta
             RadiusText.Text = dRadius.ToString("0.0000")
             TangentText.Text = dTangent.ToString("0.0000")
@@ -176,7 +177,7 @@ Public Class CurveCalculator
             If CurvatureDropDown.SelectedIndex = 1 Then
                 Try
                     dDocChord = CurvatureText.Text
-                    dRadius = Math.Abs(50.0 / Math.Sin(dDocChord / 2.0))
+                    dRadius = Math.Abs(50.0 / Math.Sin(dDocChord * Math.PI / 180.0 / 2.0))
                     FillText()
                 Catch ex As System.Exception
                     Utilities.PrintError("DegreeChord")

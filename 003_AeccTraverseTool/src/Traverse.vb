@@ -689,9 +689,86 @@ Public Class Traverse
     '***************************************************************
     ' output to the drawing
     '***************************************************************
+    ''' <summary>A point of the traverse as it goes into the drawing: adjusted (when an adjustment is applied), scaled and rotated.</summary>
+    Private Function OutputPoint(ByVal leg As TraverseLegLine, ByVal pt As Point3d, ByVal ptA As Point3d) As Point3d
+        Return leg.Output(If(eAdjust = eAdjustment.eNone, pt, ptA))
+    End Function
+
+    ''' <summary>
+    ''' Adds the traverse to the drawing as polylines, as the settings ask: the traverse legs as
+    ''' straight segments (DrawTraverse, on TraverseLayer), the parcel with its curves
+    ''' (DrawChain, on ChainLayer), and the side shots as lines (DrawSideShot, on SideShotLayer).
+    ''' </summary>
     Public Sub AddAsPolyline()
+        Dim legs = Chain()
+        If legs.Count = 0 Then Return
+        Dim pts As New List(Of Point3d) From {OutputPoint(legs(0), legs(0).sPt, legs(0).sPtA)}
+        Dim bulges As New List(Of Double)
+        For Each leg In legs
+            pts.Add(OutputPoint(leg, leg.ePt, leg.ePtA))
+            bulges.Add(If(TypeOf leg Is TraverseLegCurve, CType(leg, TraverseLegCurve).Bulge(), 0.0))
+        Next
+        bulges.Add(0.0)
+        If My.Settings.DrawTraverse Then AddPolyline(pts, Nothing, My.Settings.TraverseLayer)
+        If My.Settings.DrawChain Then AddPolyline(pts, bulges, My.Settings.ChainLayer)
+        If My.Settings.DrawSideShot Then
+            For Each leg As TraverseLegLine In cLegs
+                If leg.eSideType <> SideType.eSideShot Then Continue For
+                Dim shot As New Line(OutputPoint(leg, leg.sPt, leg.sPtA), OutputPoint(leg, CType(leg, TraverseLegSideShot).ePtSideShot, leg.ePtA))
+                SetEntityLayer(shot, My.Settings.SideShotLayer)
+                Utilities.CommitEnt(shot)
+            Next
+        End If
     End Sub
 
+    Private Shared Sub SetEntityLayer(ByVal ent As Entity, ByVal sLayer As String)
+        Dim id As ObjectId = Utilities.SetLayer(sLayer)
+        If id.IsValid Then ent.LayerId = id
+    End Sub
+
+    ''' <summary>A polyline through the points (closed where the last meets the first), with the bulges given.</summary>
+    Private Sub AddPolyline(ByVal pts As List(Of Point3d), ByVal bulges As List(Of Double), ByVal sLayer As String)
+        Dim n As Integer = pts.Count
+        Dim bClosed As Boolean = n > 2 AndAlso pts(0).DistanceTo(pts(n - 1)) < 0.000001
+        If bClosed Then n -= 1
+        Dim pl As New Polyline
+        For i As Integer = 0 To n - 1
+            pl.AddVertexAt(i, New Point2d(pts(i).X, pts(i).Y), If(bulges Is Nothing, 0.0, bulges(i)), 0.0, 0.0)
+        Next
+        pl.Closed = bClosed
+        SetEntityLayer(pl, sLayer)
+        Utilities.CommitEnt(pl)
+    End Sub
+
+    ''' <summary>
+    ''' Adds a COGO point (through the AECC COM API) at the point of beginning and at the end of each
+    ''' leg and side shot, adjusted, scaled and rotated as the output is, with the leg's
+    ''' description; where a point already stands (a control point from the drawing, or one just
+    ''' added) none is added.
+    ''' </summary>
     Public Sub AddCOGOPoints()
+        If Not InteropUtilities.InitCivil3D() OrElse cLegs.Count = 0 Then Return
+        Dim taken As New List(Of Point3d)
+        For Each p In {pPOB, pPOC}
+            If p.bValid AndAlso p.sName <> "" Then taken.Add(p.pt)
+        Next
+        Dim first As TraverseLegLine = cLegs(1)
+        AddCOGOPoint(taken, OutputPoint(first, first.sPt, first.sPtA), "")
+        For Each leg As TraverseLegLine In cLegs
+            If leg.eSideType = SideType.eSideShot Then
+                AddCOGOPoint(taken, OutputPoint(leg, CType(leg, TraverseLegSideShot).ePtSideShot, leg.ePtA), leg.sDesc)
+            Else
+                AddCOGOPoint(taken, OutputPoint(leg, leg.ePt, leg.ePtA), leg.sDesc)
+            End If
+        Next
+    End Sub
+
+    Private Sub AddCOGOPoint(ByVal taken As List(Of Point3d), ByVal pt As Point3d, ByVal sDesc As String)
+        For Each p In taken
+            If p.DistanceTo(pt) < 0.000001 Then Return
+        Next
+        taken.Add(pt)
+        Dim oPoint = InteropUtilities.AeccDb.Points.Add(New Double() {pt.X, pt.Y, pt.Z})
+        oPoint.RawDescription = Trim(sDesc)
     End Sub
 End Class

@@ -196,7 +196,7 @@ Public Class TraverseLeg
             'update the polyline
             If DialogBase.g_bUpdatePolyline AndAlso DialogBase.g_oidPolyline <> Nothing Then
                 If eSideType = SideType.eLine Then
-                    Dim pl As Autodesk.AutoCAD.DatabaseServices.Polyline = Nothing
+                    Dim pl As New Autodesk.AutoCAD.DatabaseServices.Polyline
                     Dim en As Entity = Nothing
                     Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
                     Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
