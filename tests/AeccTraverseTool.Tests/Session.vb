@@ -62,6 +62,7 @@ Friend Module Session
         Dim errors As New List(Of Exception)
         Dim deadline = DateTime.Now.AddSeconds(30)
         Dim timer As New Timer With {.Interval = 50}
+        Dim lastTop As Form = Nothing
         AddHandler timer.Tick,
             Sub()
                 Dim forms = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
@@ -74,7 +75,12 @@ Friend Module Session
                 If queue.Count = 0 Then Return
                 If forms.Count = 0 Then Return
                 Dim top = forms.Last()
-                If top.GetType().Name <> queue.Peek().FormType Then Return
+                ' A window runs the next step once it has stayed on top for a tick, so that the
+                ' handler that opened or closed a window above it has finished.
+                Dim settled As Boolean = top Is lastTop
+                lastTop = top
+                If Not settled OrElse top.GetType().Name <> queue.Peek().FormType Then Return
+                lastTop = Nothing
                 Dim s = queue.Dequeue()
                 ' Run from the window's message queue, so that a step that opens a modal window
                 ' leaves the timer free to drive it.
