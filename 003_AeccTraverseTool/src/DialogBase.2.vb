@@ -242,12 +242,12 @@ Partial Public Class DialogBase
                 Dim bClearGrid As MsgBoxResult = MsgBox(My.Resources.AECCTRT_STR_EXISTING_DATA_LOST + vbCrLf + My.Resources.AECCTRT_STR_DO_YOU_CONTINUE, _
                     MsgBoxStyle.YesNo, My.Resources.AECCTRT_STR_NEW_TRAVERSE)
 
-                If bClearGrid = MsgBoxResult.Yes Then
-                    ClearGrid()
-                Else
+                If bClearGrid <> MsgBoxResult.Yes Then
                     Exit Sub
                 End If
             End If
+            ' Without legs there is nothing to lose: the points, scale and title are cleared at once.
+            ClearGrid()
         Catch
             Utilities.PrintError("error new button")
         End Try

@@ -272,7 +272,8 @@ Partial Public Class DialogBase
         ' Grid row n is taken to hold leg n of cLegs. Only the distance column is reformatted.
         iRow = 0
         For Each oData In g_Traverse.cLegs
-            gridTraverseData.Item(2, iRow).Value = Format(CDbl(oData.sRawDistance), g_formatDist)
+            ' Only a plain number is reformatted; a curve without distance, "U" or an expression is kept.
+            If IsNumeric(oData.sRawDistance) Then gridTraverseData.Item(2, iRow).Value = Format(CDbl(oData.sRawDistance), g_formatDist)
             iRow = iRow + 1
         Next
 

@@ -380,6 +380,7 @@ Public Class TraverseLeg
                     ' + PI) and is subtracted from it. With lastAng = 0 and dAngle = PI/2,
                     ' dDirection = PI/2. All angles here are radians.
                     dDirection = lastAng + Math.PI - dAngle
+                    dDeflectionAngle = dAngle
                 Case AngleType.eDeflectionAngle
                     ' The sign of dAngle alone decides the turn side. With lastAng = 0.5 and
                     ' dAngle = -0.2, dDirection = 0.3.

@@ -631,7 +631,7 @@ gparse:
 
 
     ''' <summary>
-    ''' Returns the id of layer sLayer, creating the layer when the lookup gives an invalid id.
+    ''' Returns the id of layer sLayer, creating the layer when the drawing has none of that name.
     ''' Returns the default ObjectId on an exception.
     ''' </summary>
     Public Shared Function SetLayer(ByVal sLayer As String) As ObjectId
@@ -644,13 +644,16 @@ gparse:
             Using trans As Transaction = tm.StartTransaction()
                 Dim pNewLayer As LayerTable = tm.GetObject(db.LayerTableId, OpenMode.ForRead, False)
                 Dim ids As ObjectIdCollection = New ObjectIdCollection()
-                Dim id As ObjectId = pNewLayer.Item(sLayer)
+                Dim id As ObjectId = Nothing
+                If pNewLayer.Has(sLayer) Then id = pNewLayer.Item(sLayer)
                 If Not (id.IsValid) Then
                     Dim acLyrTblRec As LayerTableRecord = New LayerTableRecord()
                     acLyrTblRec.Name = sLayer
+                    pNewLayer.UpgradeOpen()
                     id = pNewLayer.Add(acLyrTblRec)
+                    tm.AddNewlyCreatedDBObject(acLyrTblRec, True)
                 End If
-
+                trans.Commit()
                 Return id
             End Using
         Catch

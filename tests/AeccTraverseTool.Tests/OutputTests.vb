@@ -26,7 +26,7 @@ Public Class OutputTests
         Settings.DrawChain = True
         Settings.ChainLayer = "V-CHAIN"
         Settings.DrawSideShot = True
-        Settings.SideShotLayer = "V-SHOT"
+        Settings.SideShotLayer = "V-SHOT-NEW"
         Session.Run("TraverseTool", {},
             InForm(Of DialogBase)(
                 Sub(d)
@@ -54,7 +54,8 @@ Public Class OutputTests
         Assert.Equal(corners, Values(lines(2), "Vertices"), New Close())
         Assert.Matches("Layer=V-CHAIN .*Bulges=0;-0\.26794919243\d*;0;0 IsClosed=true", lines(2))
         Dim shot = Session.Saved("Line").Single()
-        Assert.Contains("Layer=V-SHOT", shot)
+        Assert.Contains("Layer=V-SHOT-NEW", shot)
+        Assert.Single(Session.Saved("LayerTableRecord").Where(Function(l) l.Contains("Name=V-SHOT-NEW")))
         Assert.Equal({5100, 10099.99995, 0}, Values(shot, "StartPoint"), New Close())
         Assert.Equal({5100, 10109.99995, 0}, Values(shot, "EndPoint"), New Close())
         Dim points = Session.Saved("PointEntity")
@@ -218,7 +219,12 @@ Public Class OutputTests
         Session.Open("traverse.txt")
         Dim shown As String = ""
         Session.Run("TraverseTool", {},
-            InForm(Of DialogBase)(Sub(d) d.SettingsButton.PerformClick()),
+            InForm(Of DialogBase)(
+                Sub(d)
+                    T.AddLeg(d, "Tangent Curve", "", "", "100", "45")
+                    T.AddLeg(d, "Line", "N", "100")
+                    d.SettingsButton.PerformClick()
+                End Sub),
             InForm(Of SettingsForm)(
                 Sub(s)
                     s.cboDistance.SelectedIndex = 2
@@ -234,7 +240,7 @@ Public Class OutputTests
             InForm(Of SettingsForm)(Sub(s) s.OKButton.PerformClick()),
             InForm(Of DialogBase)(
                 Sub(d)
-                    shown = DialogBase.g_formatDist & "|"
+                    shown = d.gridTraverseData(2, 1).Value & "|"
                     d.CloseButton.PerformClick()
                 End Sub))
         Session.Run("TraverseTool", {},
@@ -245,7 +251,8 @@ Public Class OutputTests
                     s.CloseButton.PerformClick()
                 End Sub),
             T.Closing())
-        Assert.Equal("0.00|V-TRAV|True|255", shown)
+        ' The distances take the new precision (a curve without one is left alone).
+        Assert.Equal("100.00|V-TRAV|True|255", shown)
         Assert.Equal(3, Settings.TempGraphicsTraverse)
         Settings.Reset()
     End Sub

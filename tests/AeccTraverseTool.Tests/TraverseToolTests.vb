@@ -123,6 +123,7 @@ Public Class TraverseToolTests
     Public Sub New_clears_the_traverse()
         Session.Open("traverse.txt")
         Dim rows, legs As Integer
+        Dim pob As String = ""
         Session.Run("TraverseTool", {},
             InForm(Of DialogBase)(
                 Sub(d)
@@ -136,12 +137,16 @@ Public Class TraverseToolTests
                 Sub(d)
                     rows = d.gridTraverseData.RowCount
                     legs = d.g_Traverse.cLegs.Count
-                    Assert.Equal("", d.dataGridPoints(3, 0).Value)
-                    Assert.False(d.g_Traverse.pPOB.bValid)
+                    pob = d.dataGridPoints(3, 0).Value & "|" & d.g_Traverse.pPOB.bValid
+                    ' Without legs, New asks nothing and clears the points.
+                    TypePOB(d, "1000", "1000")
+                    d.NewButton.PerformClick()
+                    pob &= "|" & d.dataGridPoints(3, 0).Value & "|" & d.g_Traverse.pPOB.bValid
                     d.CloseButton.PerformClick()
                 End Sub))
         Assert.Equal(1, rows)
         Assert.Equal(0, legs)
+        Assert.Equal("|False||False", pob)
     End Sub
 
     <Fact>
