@@ -1375,13 +1375,13 @@ namespace Autodesk.Civil.Custom
             {
                 headerList.Add(item.Value);
             }
-            // Indexed in parallel with the grid rows. Entries for rows that are not Displayed stay
-            // null and are skipped when the table is written.
+            // Indexed in parallel with the grid rows. Entries for rows the filters hid stay null
+            // and are skipped when the table is written.
             List<string>[] rowList = new List<string>[gridViewPoints.RowCount];
             for (int a = 0; a < gridViewPoints.RowCount; a++)
             {
                 DataGridViewRow dvr = gridViewPoints.Rows[a];
-                if (dvr.Displayed == true)
+                if (dvr.Visible == true)
                 {
                     rowList[a] = new List<string>(); // prepare the row
                     foreach (KeyValuePair<string, string> item in displayColumns)

@@ -82,11 +82,45 @@ internal static class Session
         driver.Start();
     }
 
-    /// <summary>A control of a form by its field name.</summary>
-    public static T Control<T>(Form form, string name) where T : Control =>
+    /// <summary>A control of a form (or of a user control) by its field name.</summary>
+    public static T Control<T>(Control form, string name) where T : Control =>
         (T)form.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form);
 
     /// <summary>Raises Validated on a control, as leaving it does.</summary>
     public static void Validate(Control c) =>
         typeof(Control).GetMethod("OnValidated", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });
+
+    /// <summary>
+    /// Clicks a report form's Create Report button and returns the report it wrote (by default the file its
+    /// reportSettings name). Where no browser opener is installed the report's message box (the error and the
+    /// file's path) is closed; any other message box shown meanwhile fails the call with its text.
+    /// </summary>
+    public static string CreateReport(Form form, string file = null, string button = "btnCreateReport")
+    {
+        file = file ?? Control<Autodesk.Civil.Custom.Controls.ReportSettings>(form, "reportSettings").TempHTMLFile;
+        File.Delete(file);
+        var shown = new System.Collections.Generic.List<string>();
+        var closer = new Timer { Interval = 50 };
+        closer.Tick += (s, e) =>
+        {
+            foreach (var box in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm" && f.Visible).ToList())
+            {
+                shown.Add((string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box));
+                box.Close();
+            }
+        };
+        closer.Start();
+        try { Control<Button>(form, button).PerformClick(); }
+        finally { closer.Stop(); closer.Dispose(); }
+        var other = shown.FirstOrDefault(m => !m.EndsWith(file));
+        if (other != null) throw new InvalidOperationException("Message box: " + other);
+        return File.ReadAllText(file);
+    }
+
+    /// <summary>The cells of a report's table rows (header row first), as text.</summary>
+    public static string[][] ReportRows(string html) =>
+        System.Text.RegularExpressions.Regex.Matches(html, "<tr>(.*?)</tr>").Cast<System.Text.RegularExpressions.Match>()
+            .Select(r => System.Text.RegularExpressions.Regex.Matches(r.Groups[1].Value, "<td[^>]*>(?:<b>)?(.*?)(?:</b>)?</td>")
+                .Cast<System.Text.RegularExpressions.Match>().Select(c => System.Net.WebUtility.HtmlDecode(c.Groups[1].Value)).ToArray())
+            .ToArray();
 }

@@ -181,12 +181,9 @@ namespace Autodesk.Civil.Custom.Controls
             gridProperties.Rows.Insert(index, row);
             changingRows = false;
             gridProperties.CurrentCell = gridProperties.Rows[index].Cells[ColHeader];
-            for (int i = Math.Min(from, index); i <= Math.Max(from, index); i++)
+            if (RowEvent != null)
             {
-                if (RowEvent != null)
-                {
-                    RowEvent(this, new RowEventArgs(gridProperties.Rows[i].Cells[ColKey].Value.ToString(), i));
-                }
+                RowEvent(this, new RowEventArgs(row.Cells[ColKey].Value.ToString(), index));
             }
         }
 

@@ -95,13 +95,17 @@ namespace Autodesk.Civil.Custom.Utilities
             try
             {
                 // Process.Start with a file name opens it with whatever program the shell
-                // associates with it. Any failure is shown in an untitled message box and is not
-                // rethrown.
-                System.Diagnostics.Process.Start(fileName);
+                // associates with it; where the shell has none (Linux), xdg-open opens it with the
+                // desktop's browser. Any failure is shown, with the file's path, in an untitled
+                // message box and is not rethrown.
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                    System.Diagnostics.Process.Start("xdg-open", "\"" + fileName + "\"");
+                else
+                    System.Diagnostics.Process.Start(fileName);
             }
             catch (Exception ex)
             {
-                System.Windows.Forms.MessageBox.Show(ex.Message);
+                System.Windows.Forms.MessageBox.Show(ex.Message + Environment.NewLine + fileName);
             }
         }
         #endregion Command Related
