@@ -525,7 +525,10 @@ namespace Autodesk.Civil.Custom
                         DataGridViewRow dRow = gridViewPoints.Rows[i];
 
                         // Reads the formatted elevation string back from the cell, finding the
-                        // column by its property name.
+                        // column by its property name. A blank one (a point without elevation) is
+                        // left out.
+                        if (Convert.ToString(dRow.Cells[LocalizedStrings.PointReport_Property_Elevation].Value) == string.Empty)
+                            continue;
                         double newElevation = Convert.ToDouble(dRow.Cells[LocalizedStrings.PointReport_Property_Elevation].Value);
                         if (newElevation < LowestElevation)
                         {
@@ -548,6 +551,8 @@ namespace Autodesk.Civil.Custom
                     {
                         DataGridViewRow dRow = gridViewPoints.Rows[i];
 
+                        if (Convert.ToString(dRow.Cells[LocalizedStrings.PointReport_Property_Elevation].Value) == string.Empty)
+                            continue;
                         double newElevation = Convert.ToDouble(dRow.Cells[LocalizedStrings.PointReport_Property_Elevation].Value);
                         if (newElevation > HighestElevation)
                         {
@@ -783,7 +788,9 @@ namespace Autodesk.Civil.Custom
                     string ptNameValue = dRow.Cells[LocalizedStrings.PointReport_Property_PointName].Value.ToString();
                     double Northing = Convert.ToDouble(dRow.Cells[LocalizedStrings.PointReport_Property_Northing].Value.ToString());
                     double Easting = Convert.ToDouble(dRow.Cells[LocalizedStrings.PointReport_Property_Easting].Value.ToString());
-                    double Elevation = Convert.ToDouble(dRow.Cells[LocalizedStrings.PointReport_Property_Elevation].Value.ToString());
+                    // A blank elevation (a point without one) lies outside every range.
+                    string ElevationText = dRow.Cells[LocalizedStrings.PointReport_Property_Elevation].Value.ToString();
+                    double Elevation = ElevationText == string.Empty ? double.MinValue : Convert.ToDouble(ElevationText);
                     string Description = dRow.Cells[LocalizedStrings.PointReport_Property_Description].Value.ToString();
 
                     #region Point Name Filter

@@ -18,6 +18,11 @@ namespace Autodesk.Civil.Land.DatabaseServices
     {
         /// <summary>The user-defined property values by property name.</summary>
         [Dwg] internal Dictionary<string, string> Properties { get; set; } = new Dictionary<string, string>();
+        /// <summary>Grid coordinates and latitude/longitude as the host computed them in the drawing's zone (NaN: none).</summary>
+        [Dwg] internal double GridNorthing { get; set; } = double.NaN;
+        [Dwg] internal double GridEasting { get; set; } = double.NaN;
+        [Dwg] internal double Latitude { get; set; } = double.NaN;
+        [Dwg] internal double Longitude { get; set; } = double.NaN;
         protected internal override object CreateFace() => new Autodesk.AECC.Interop.Land.AeccPoint(this);
     }
 
@@ -82,12 +87,12 @@ namespace Autodesk.AECC.Interop.Land
         public double Elevation { get => Point.Location.Z; set => Point.Location = new Point3d(Point.Location.X, Point.Location.Y, value); }
         public string RawDescription { get => Point.RawDescription; set => Point.RawDescription = value; }
         public string FullDescription => Point.FullDescription;
-        /// <summary>Without a coordinate zone the grid coordinates are the local ones.</summary>
-        public double GridNorthing => Northing;
-        public double GridEasting => Easting;
-        /// <summary>Geographic coordinates need a coordinate zone; the stand-in's drawings have none.</summary>
-        public double Latitude => throw new System.Runtime.InteropServices.COMException("The drawing has no coordinate zone.");
-        public double Longitude => throw new System.Runtime.InteropServices.COMException("The drawing has no coordinate zone.");
+        /// <summary>The stored grid coordinates; without them (no coordinate zone) the local ones.</summary>
+        public double GridNorthing => double.IsNaN(Point.GridNorthing) ? Northing : Point.GridNorthing;
+        public double GridEasting => double.IsNaN(Point.GridEasting) ? Easting : Point.GridEasting;
+        /// <summary>The stored geographic coordinates; a point without them (no coordinate zone) throws, as the COM call fails.</summary>
+        public double Latitude => double.IsNaN(Point.Latitude) ? throw new System.Runtime.InteropServices.COMException("The drawing has no coordinate zone.") : Point.Latitude;
+        public double Longitude => double.IsNaN(Point.Longitude) ? throw new System.Runtime.InteropServices.COMException("The drawing has no coordinate zone.") : Point.Longitude;
 
         /// <summary>The point's value of the property; a point without one throws, as the COM call fails.</summary>
         public object GetUserDefinedPropertyValue(AeccUserDefinedProperty property) =>

@@ -1,4 +1,5 @@
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Autodesk.Civil.Custom;
 using Autodesk.Civil.Custom.Controls;
@@ -32,6 +33,8 @@ public class CivilCustomTests
             var groups = Session.Control<CheckedListBox>(f, "lstBoxPointGroups");
             groups.SetItemChecked(1, true);
             groups.SelectedIndex = 1; // Control: points 1, 2, 6
+            Session.Control<TextBox>(f, "txtDescription").Text = "GRD";
+            Session.Control<CheckBox>(f, "chkDescription").Checked = true; // point 6 (BM) hidden
             var settings = Session.Control<ReportSettings>(f, "reportSettings");
             var rows = Session.Control<DataGridView>(settings, "gridProperties");
             rows.Rows[3].Cells[1].Value = false; // Northing hidden
@@ -46,7 +49,42 @@ public class CivilCustomTests
         Session.Run("COGOPointReport");
         var header = new[] { "Elevation", "Point Number", "Easting", "Description" };
         Assert.Equal(header.OrderBy(h => h), gridColumns.OrderBy(h => h));
-        Assert.Equal(new[] { header, new[] { "100.000", "1", "5000.000", "GRD" }, new[] { "101.000", "2", "5010.000", "GRD" },
-            new[] { "105.000", "6", "5050.000", "BM" } }, Session.ReportRows(html));
+        Assert.Equal(new[] { header, new[] { "100.000", "1", "5000.000", "GRD" }, new[] { "101.000", "2", "5010.000", "GRD" } }, Session.ReportRows(html));
+    }
+
+    [Fact]
+    public void COGOPointReport_filters_keep_the_points_that_pass_each_filter()
+    {
+        Session.Open("cogopoints.txt");
+        var kept = new System.Collections.Generic.List<string>();
+        string refused = null;
+        Session.OnForm<CogoReporting>(f =>
+        {
+            var groups = Session.Control<CheckedListBox>(f, "lstBoxPointGroups");
+            groups.SetItemChecked(0, true);
+            groups.SelectedIndex = 0; // _All Points
+            Session.Control<TabControl>(f, "tabControl1").SelectedIndex = 1;
+            var grid = Session.Control<DataGridView>(f, "gridViewPoints");
+            void Filter(string box, string text, string check)
+            {
+                if (box != null) Session.Control<TextBox>(f, box).Text = text;
+                Session.Control<CheckBox>(f, check).Checked = true;
+                if (check == "chkArea") Session.Control<Button>(f, "btnSelectAreaObject").PerformClick();
+                kept.Add(string.Join(",", grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => r.Cells[0].Value)));
+                Session.Control<CheckBox>(f, check).Checked = false;
+            }
+            Filter("txtPointName", "IP*,ep9", "chkPointName");
+            Filter("txtDescription", "TREE", "chkDescription");
+            Filter("txtStartElevation", "100", "chkelevationRange"); // up to the highest, 105
+            Filter("txtEndElevation", "102", "chkelevationRange"); // point 11 has no elevation
+            Filter(null, null, "chkUserDefinedProperties");
+            Filter("txtPointName", "I*P*", "chkPointName"); // refused: one * a name
+            Filter(null, null, "chkArea");
+            f.Close();
+        });
+        Session.OnForm("MessageBoxForm", m => { refused = m.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(m) as string; m.Close(); });
+        Session.Run("COGOPointReport", "40");
+        Assert.Equal(new[] { "3,7,9", "4,5", "1,2,3,6,7,8,9", "1,2,8,9", "1,2,6", "1,2,3,4,5,11,6,7,8,9,10", "3,4,5" }, kept);
+        Assert.StartsWith("Point Name doesn", refused);
     }
 }
