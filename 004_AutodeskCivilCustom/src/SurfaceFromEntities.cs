@@ -63,12 +63,12 @@ namespace Autodesk.Civil.Custom
                 Document doc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
 
                 // defaultpath is built from every path segment except the last, each followed by a
-                // backslash. "C:\Jobs\Site.dwg" gives "C:\Jobs\". A name with no backslash leaves
+                // separator. "C:\Jobs\Site.dwg" gives "C:\Jobs\". A name with no separator leaves
                 // it empty, so point file names become relative paths.
-                string[] patharr = doc.Name.Split('\\');
+                string[] patharr = doc.Name.Split('\\', '/');
                 for (int i = 0; i < patharr.Count() - 1; i++)
                 {
-                    defaultpath = defaultpath + patharr[i] + "\\";
+                    defaultpath = defaultpath + patharr[i] + Path.DirectorySeparatorChar;
                 }
 
                 // Get existing TIN surfaces

@@ -205,7 +205,7 @@ namespace Civil3DStandIn.Faces
 
         public AeccTinSurface AddTinSurface(AeccTinCreationData data)
         {
-            var s = new TinSurface { Name = data.Name, StyleName = data.Style, Layer = data.Layer };
+            var s = new TinSurface { Name = data.Name, Description = data.Description, StyleName = data.Style, Layer = data.Layer };
             db.Add(s);
             return (AeccTinSurface)s.AcadObject;
         }

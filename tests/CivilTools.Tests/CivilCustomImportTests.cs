@@ -1,5 +1,6 @@
 using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using Autodesk.Civil.Custom;
 using Xunit;
@@ -72,5 +73,118 @@ public class CivilCustomImportTests
         Session.Run("ImportRawData", empty);
         Assert.Contains("DAT File is invalid", shown());
         File.Delete(empty);
+    }
+
+    /// <summary>Ticks a grid row by its layer and gives it a name in the given column.</summary>
+    private static void Tick(DataGridView grid, string layer, int nameColumn, string name)
+    {
+        var row = grid.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells[1].Value == layer);
+        row.Cells[0].Value = true;
+        row.Cells[nameColumn].Value = name;
+    }
+
+    /// <summary>Queues answering the next file dialog (Mono's) with a path.</summary>
+    private static void OnFileDialog(string path) => Session.OnForm("DialogForm", d =>
+    {
+        d.Controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
+        d.Controls.OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
+    });
+
+    /// <summary>The elevation of a TIN surface of the active drawing at a point.</summary>
+    private static double Elevation(string surface, double x, double y)
+    {
+        var db = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database;
+        using (var tr = db.TransactionManager.StartTransaction())
+            return Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.GetSurfaceIds().Cast<Autodesk.AutoCAD.DatabaseServices.ObjectId>()
+                .Select(id => tr.GetObject(id, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)).OfType<Autodesk.Civil.Land.DatabaseServices.TinSurface>()
+                .First(s => s.Name == surface).FindElevationAtXY(x, y);
+    }
+
+    [Fact]
+    public void ImportTopoFromDGN_builds_and_extends_a_TIN_surface_from_points_and_linework()
+    {
+        var dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
+        File.Copy(Session.Drawing("topo.txt"), Path.Combine(dir, "topo.txt"));
+        Session.Open(Path.Combine(dir, "topo.txt"));
+        string lines = null, points = null;
+        Session.OnForm<SurfaceFromEntities>(f =>
+        {
+            var gridLinework = Session.Control<DataGridView>(f, "gridLinework");
+            var gridPoints = Session.Control<DataGridView>(f, "gridPoints");
+            lines = string.Join(" ", gridLinework.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[1].Value));
+            points = string.Join(" ", gridPoints.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[1].Value));
+            // A new surface from both point layers and all the linework.
+            Tick(gridPoints, "SPOTS", 3, "Spots");
+            Tick(gridPoints, "GROUND", 3, "Ground");
+            foreach (var layer in new[] { "EDGE", "RIDGE", "DITCH" }) Tick(gridLinework, layer, 4, layer.ToLower());
+            Session.Control<TextBox>(f, "txt_Create").Text = "TOPO";
+            Session.Control<TextBox>(f, "txtSurfaceDesc").Text = "From DGN";
+            Session.Control<ComboBox>(f, "cmb_SurfaceStyle").Text = "Standard";
+            Session.Control<Button>(f, "btn_Import").PerformClick();
+            // Then the SPOTS points into the existing surface EG, through a point file.
+            foreach (DataGridViewRow r in gridLinework.Rows) r.Cells[0].Value = false;
+            gridPoints.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells[1].Value == "GROUND").Cells[0].Value = false;
+            Session.Control<RadioButton>(f, "rbtn_Existing").Checked = true;
+            Session.Control<ComboBox>(f, "cmb_Existing").Text = "EG";
+            Session.Control<CheckBox>(f, "chkCreatePointFiles").Checked = true;
+            Session.Control<Button>(f, "btn_Import").PerformClick();
+            f.Close();
+        });
+        Session.Run("ImportTopoFromDGN");
+        Assert.Equal("DITCH EDGE RIDGE", lines);
+        Assert.Equal("GROUND SPOTS", points);
+        var saved = Session.Saved();
+        var topo = saved.First(l => l.Contains("Name=TOPO"));
+        Assert.Contains("Points=200,0,108;200,150,112;0,0,100;100,0,110;0,100,120 ", topo);
+        Assert.Contains("StyleName=Standard Description=\"From DGN\" Name=TOPO", topo);
+        // The breaklines: the line and polyline on EDGE, the 3D polyline, the arc made a polyline by PEDIT.
+        Assert.Equal(new[] { "Sources=44 ditch", "Sources=40;41 edge", "Sources=42 ridge" },
+            saved.Where(l => l.StartsWith("SurfaceBreakline " + topo.Split(' ')[1])).Select(l => Regex.Match(l, "Sources=\\S+").Value + " " + Regex.Match(l, "Description=(\\w+)").Groups[1].Value));
+        Assert.Equal(106, Elevation("TOPO", 20, 20), 6); // 100 + 0.1 x + 0.2 y on the triangle of the SPOTS points
+        // The point file: northing, easting, elevation; read back into EG with X and Y in place.
+        Assert.Equal(new[] { "0 0 100", "0 100 110", "100 0 120" }, File.ReadAllLines(Path.Combine(dir, "Spots.pts")));
+        Assert.Contains("Points=-50,-50,90;450,-50,90;450,250,90;-50,250,90;0,0,100;100,0,110;0,100,120 ", saved.First(l => l.Contains("Name=EG")));
+        Directory.Delete(dir, true);
+    }
+
+    [Fact]
+    public void ImportTopoFromDGN_setup_files_and_refusals()
+    {
+        var setup = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".txt");
+        Session.Open("topo.txt");
+        string[] loaded = null;
+        Session.OnForm<SurfaceFromEntities>(f =>
+        {
+            var gridLinework = Session.Control<DataGridView>(f, "gridLinework");
+            var gridPoints = Session.Control<DataGridView>(f, "gridPoints");
+            var rows = gridLinework.Rows.Cast<DataGridViewRow>().Concat(gridPoints.Rows.Cast<DataGridViewRow>()).ToList();
+            Tick(gridLinework, "EDGE", 4, "edge");
+            gridLinework.Rows.Cast<DataGridViewRow>().First(r => (string)r.Cells[1].Value == "RIDGE").Cells[4].Value = "ridge";
+            Tick(gridPoints, "SPOTS", 3, "Spots");
+            Session.Control<Button>(f, "btn_SaveSetup").PerformClick();
+            // Loading ticks only the rows saved ticked, and gives back the names.
+            foreach (var r in rows) { r.Cells[0].Value = true; r.Cells[r.Cells.Count - 1].Value = null; }
+            Session.Control<Button>(f, "btn_LoadSetup").PerformClick();
+            loaded = rows.Select(r => r.Cells[1].Value + ":" + r.Cells[0].Value + ":" + r.Cells[r.Cells.Count - 1].Value).ToArray();
+            // A ticked breakline row without a name, then a new surface named as an existing one.
+            foreach (var r in rows) r.Cells[0].Value = false;
+            Tick(gridLinework, "DITCH", 4, null);
+            Session.Control<Button>(f, "btn_Import").PerformClick();
+            Tick(gridLinework, "DITCH", 4, "ditch");
+            Session.Control<TextBox>(f, "txt_Create").Text = "EG";
+            Session.Control<Button>(f, "btn_Import").PerformClick();
+            f.Close();
+        });
+        OnFileDialog(setup);
+        OnFileDialog(setup);
+        var noName = OnMessageBox();
+        var existing = OnMessageBox();
+        Session.Run("ImportTopoFromDGN");
+        Assert.Equal(new[] { "Breakline;EDGE;ByLayer;edge;True", "Breakline;RIDGE;ByLayer;ridge;False", "PointData;SPOTS;Spots" }, File.ReadAllLines(setup));
+        Assert.Equal(new[] { "DITCH:False:", "EDGE:True:edge", "RIDGE:False:ridge", "GROUND:True:", "SPOTS:True:Spots" }, loaded);
+        Assert.Contains("Breakline name can’t be empty", noName());
+        Assert.Contains("Surface name already exists!", existing());
+        Assert.Single(Session.Saved("TinSurface"));
+        File.Delete(setup);
     }
 }
