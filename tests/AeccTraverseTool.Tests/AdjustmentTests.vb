@@ -143,4 +143,32 @@ Public Class AdjustmentTests
         T.Near(1000 + Math.Sqrt(3900), 1050, solved)
         Assert.Equal(Math.PI + Math.Atan2(50, Math.Sqrt(3900)), direction, 6)
     End Sub
+
+    <Fact>
+    Public Sub Two_unknown_distances_or_two_unknown_directions_are_solved()
+        Session.Open("traverse.txt")
+        Dim found As New List(Of Point3d)
+        Dim legs = {({"N", "U"}), ({"E", "U"}), ({"U", "100"}), ({"U", "100"})}
+        Session.Run("TraverseTool", {},
+            InForm(Of DialogBase)(
+                Sub(d)
+                    For Each pair In {({0, 1}), ({2, 3})}
+                        d.NewButton.PerformClick()
+                        T.TypePOB(d, "1000", "1000")
+                        T.TypePoint(d, 3, 1, "1000")
+                        T.TypePoint(d, 4, 1, "1000")
+                        For Each i In pair : T.AddLeg(d, "Line", legs(i)(0), legs(i)(1)) : Next
+                        T.AddLeg(d, "Line", "S45W", "141.4213562")
+                        found.Add(T.Leg(d, 1).ePt)
+                        found.Add(T.Leg(d, 2).ePt)
+                        d.gridTraverseData.Rows.Clear()
+                    Next
+                    d.CloseButton.PerformClick()
+                End Sub))
+        ' N U and E U: 100 each. U 100 and U 100: north then east (the other solution is east then north).
+        T.Near(1000, 1100, found(0))
+        T.Near(1100, 1100, found(1))
+        T.Near(1000, 1100, found(2))
+        T.Near(1100, 1100, found(3))
+    End Sub
 End Class

@@ -98,7 +98,7 @@ Public Class OutputTests
                 End Sub))
         Assert.Equal("Line|E|100.000|;Line|N|100.000|;Chord Curve|W|100.000|70.711;", rows)
         ' Updating turns the 2D polyline into a lightweight one under its handle, as AutoCAD does.
-        Assert.Contains("Polyline 31 Layer=V-CHAIN Vertices=0,0;120,0;120,100;0,100 Bulges=0;0;0.41421356237309503;0 IsClosed=true", Session.Saved("Polyline"))
+        Assert.Contains("Polyline 31 Layer=V-CHAIN Vertices=1000,1000;1120,1000;1120,1100;1000,1100 Bulges=0;0;0.41421356237309503;0 IsClosed=true", Session.Saved("Polyline"))
     End Sub
 
     <Fact>
