@@ -454,7 +454,11 @@ Partial Public Class DialogBase
         End If
     End Sub
 
-    Private Sub dataGridPoints_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dataGridPoints.CellValidated
+    ''' <summary>
+    ''' Also run at the end of an edit: Mono's grid validates a cell before it stores the edited
+    ''' value. g_bDataGridChanged makes the second call do nothing where both come.
+    ''' </summary>
+    Private Sub dataGridPoints_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dataGridPoints.CellValidated, dataGridPoints.CellEndEdit
         Dim sPointHandle As String
         Dim bManuallyUpdate As Boolean
         Dim pnt As New Point3d

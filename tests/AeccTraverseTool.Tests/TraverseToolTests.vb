@@ -18,15 +18,12 @@ Public Class TraverseToolTests
         g(2, i).Value = dist
     End Sub
 
-    ''' <summary>
-    ''' Types a value into a cell of a grid and leaves it (Mono's grid validates a cell only when the
-    ''' user leaves it by hand, so the leaving is raised as the grid does).
-    ''' </summary>
-    Friend Shared Sub TypeCell(ByVal g As DataGridView, ByVal column As Integer, ByVal row As Integer, ByVal text As Object)
+    ''' <summary>Types a value into a cell of a grid as a user does: edit the cell, type, end the edit.</summary>
+    Friend Shared Sub TypeCell(ByVal g As DataGridView, ByVal column As Integer, ByVal row As Integer, ByVal text As String)
         g.CurrentCell = g(column, row)
-        g(column, row).Value = text
-        GetType(DataGridView).GetMethod("OnCellValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-            .Invoke(g, {New DataGridViewCellEventArgs(column, row)})
+        g.BeginEdit(True)
+        g.EditingControl.Text = text
+        g.EndEdit()
     End Sub
 
     Friend Shared Sub TypePoint(ByVal d As DialogBase, ByVal column As Integer, ByVal row As Integer, ByVal text As String)
