@@ -343,7 +343,7 @@ namespace Autodesk.Civil.Custom
                                 // variable.
                                 try
                                 {
-                                    GridEasting = Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(pt.GridEasting);
+                                    GridEasting = Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.GridEasting);
                                     outputdata[length].Add(GridEasting);
 
                                 }
@@ -355,7 +355,7 @@ namespace Autodesk.Civil.Custom
                                 // variable.
                                 try
                                 {
-                                    GridNorthing = Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(pt.GridNorthing);
+                                    GridNorthing = Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.GridNorthing);
                                     outputdata[length].Add(GridNorthing);
 
                                 }

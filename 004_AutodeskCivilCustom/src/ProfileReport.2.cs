@@ -577,10 +577,10 @@ namespace Autodesk.Civil.Custom
                                     break;
                             }
                         }
-                        // A crest shows a single status. The PSD result stands unless it is empty
-                        // or equals false.ToString(); then SSD is evaluated instead, when its
-                        // column is kept.
-                        if ((string.Equals(value, false.ToString()) || String.Equals(value,"")))
+                        // A crest shows a single status. The PSD result stands unless it is empty,
+                        // has no criteria, or SSD is violated; then SSD is evaluated instead, when
+                        // its column is kept.
+                        if (checkSSD && (String.Equals(value, "") || String.Equals(value, LocalizedStrings.Profile_NoCriteriaSpecified) || profileCurveItem.ViolationSSD == 2))
                         {
                             value = "";
                             if (checkSSD)

@@ -84,7 +84,7 @@ namespace Autodesk.Civil.Land.DatabaseServices
             swept = (swept % (2 * Math.PI) + 2 * Math.PI) % (2 * Math.PI);
             distance = swept * R;
             var d = c.DistanceTo(p);
-            offset = Clockwise ? d - R : R - d;
+            offset = Clockwise ? R - d : d - R;
             return swept <= Sweep + 1e-9;
         }
     }
