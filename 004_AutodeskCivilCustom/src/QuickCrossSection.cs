@@ -90,11 +90,12 @@ namespace Autodesk.Civil.Custom
                         return;
 
                     case "3p":
-                        // On failure, the polyline drawn between the first two picks is erased
+                        // On failure, the polyline drawn between the first two picks, if any, is erased
                         // again. The same happens after the point pause at the end of the method.
                         if (!ThreePointCrossSection())
                         {
                             tm = db.TransactionManager;
+                            if (!tempPolyObjectId.IsNull)
                             using (Transaction trans = tm.StartTransaction())
                             {
                                 tempPoly = (Polyline)trans.GetObject(tempPolyObjectId, OpenMode.ForWrite);
@@ -121,6 +122,7 @@ namespace Autodesk.Civil.Custom
                     case "Multiple":
                         if (!MultiplePointCrossSection())
                         {
+                            if (!tempPolyObjectId.IsNull)
                             using (Transaction trans = tm.StartTransaction())
                             {
                                 tempPoly = (Polyline)trans.GetObject(tempPolyObjectId, OpenMode.ForWrite);
@@ -133,6 +135,12 @@ namespace Autodesk.Civil.Custom
                         if (!DrawSections())
                         {
                             DeleteTemporaryAlignment();
+                            using (Transaction trans = tm.StartTransaction())
+                            {
+                                tempPoly = (Polyline)trans.GetObject(tempPolyObjectId, OpenMode.ForWrite);
+                                tempPoly.Erase();
+                                trans.Commit();
+                            }
                             return;
                         }
                         break;

@@ -138,6 +138,13 @@ namespace Autodesk.Civil.Land.DatabaseServices
             return db.Add(a);
         }
 
+        /// <summary>Its sample line groups go with it.</summary>
+        public override void Erase(bool erasing)
+        {
+            base.Erase(erasing);
+            foreach (var g in database.Objects<SampleLineGroup>().Where(g => g.AlignmentId == ObjectId)) g.Erase(erasing);
+        }
+
         /// <summary>The alignment's label groups: the stand-in draws no labels.</summary>
         public ObjectIdCollection GetLabelGroupIds() => new ObjectIdCollection();
 

@@ -20,6 +20,13 @@ namespace Autodesk.Civil.Land.DatabaseServices
         /// <summary>The surfaces sampled, with whether each one is sampled (in memory, as the group's settings).</summary>
         internal readonly List<Tuple<TinSurface, bool>> sampled = new List<Tuple<TinSurface, bool>>();
 
+        /// <summary>Its section views go with it.</summary>
+        public override void Erase(bool erasing)
+        {
+            base.Erase(erasing);
+            foreach (var v in database.Objects<SectionView>().Where(v => v.SampleLineGroupId == ObjectId)) v.Erase(erasing);
+        }
+
         /// <summary>For each sample line and each sampled surface, a section of the surface along the line.</summary>
         internal void CreateSections()
         {

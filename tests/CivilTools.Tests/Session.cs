@@ -42,6 +42,29 @@ internal static class Session
         return output.ToString();
     }
 
+    /// <summary>The same, where an answer may be a Func&lt;string&gt;: it runs when its prompt is answered (to look at
+    /// the drawing in the middle of the command) and gives the answer.</summary>
+    public static string Run(string command, params object[] answers)
+    {
+        var output = new StringWriter();
+        Host.Output = output;
+        Host.Input = new Answers(answers);
+        Host.Run(command);
+        return output.ToString();
+    }
+
+    private class Answers : TextReader
+    {
+        private readonly System.Collections.Generic.Queue<object> queue;
+        public Answers(object[] answers) { queue = new System.Collections.Generic.Queue<object>(answers); }
+        public override string ReadLine()
+        {
+            if (queue.Count == 0) return null;
+            var a = queue.Dequeue();
+            return a is Func<string> f ? f() : (string)a;
+        }
+    }
+
     /// <summary>The active drawing as the host saves it, split into lines.</summary>
     public static string[] Saved()
     {
