@@ -1188,6 +1188,10 @@ namespace Autodesk.Civil.Custom {
                 if (txtStartElevation.Text == string.Empty) {
                     for (int i = 0; i < gridViewPoints.Rows.Count; i++) {
                         DataGridViewRow row = gridViewPoints.Rows[i];
+                        // A blank elevation (a point without one) is left out.
+                        if (Convert.ToString(row.Cells[LocalizedStrings.PointReport_Property_Elevation].Value) == string.Empty) {
+                            continue;
+                        }
                         double elevation = Convert.ToDouble(row.Cells[LocalizedStrings.PointReport_Property_Elevation].Value);
                         if(elevation < MinElevation) {
                             MinElevation = elevation;
@@ -1203,6 +1207,10 @@ namespace Autodesk.Civil.Custom {
                 if (txtEndElevation.Text == string.Empty) {
                     for (int i = 0; i < gridViewPoints.Rows.Count; i++) {
                         DataGridViewRow row = gridViewPoints.Rows[i];
+                        // A blank elevation (a point without one) is left out.
+                        if (Convert.ToString(row.Cells[LocalizedStrings.PointReport_Property_Elevation].Value) == string.Empty) {
+                            continue;
+                        }
                         double elevation = Convert.ToDouble(row.Cells[LocalizedStrings.PointReport_Property_Elevation].Value);
                         if (elevation > MaxElevation) {
                             MaxElevation = elevation;
@@ -1375,7 +1383,9 @@ namespace Autodesk.Civil.Custom {
                     string PointName = row.Cells[LocalizedStrings.PointReport_Property_PointName].Value.ToString();
                     double Northing  = Convert.ToDouble(row.Cells[LocalizedStrings.PointReport_Property_Northing].Value.ToString());
                     double Easting   = Convert.ToDouble(row.Cells[LocalizedStrings.PointReport_Property_Easting].Value.ToString());
-                    double Elevation = Convert.ToDouble(row.Cells[LocalizedStrings.PointReport_Property_Elevation].Value.ToString());
+                    // A blank elevation (a point without one) lies outside every range.
+                    string ElevationText = row.Cells[LocalizedStrings.PointReport_Property_Elevation].Value.ToString();
+                    double Elevation = ElevationText == string.Empty ? double.MinValue : Convert.ToDouble(ElevationText);
                     string Description = row.Cells[LocalizedStrings.PointReport_Property_Description].Value.ToString();
                     bool bPointFound;
 

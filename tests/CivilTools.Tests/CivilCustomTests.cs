@@ -1,5 +1,4 @@
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Autodesk.Civil.Custom;
 using Autodesk.Civil.Custom.Controls;
@@ -78,13 +77,62 @@ public class CivilCustomTests
             Filter("txtStartElevation", "100", "chkelevationRange"); // up to the highest, 105
             Filter("txtEndElevation", "102", "chkelevationRange"); // point 11 has no elevation
             Filter(null, null, "chkUserDefinedProperties");
-            Filter("txtPointName", "I*P*", "chkPointName"); // refused: one * a name
+            refused = Session.Messages(() => Filter("txtPointName", "I*P*", "chkPointName")).Single(); // one * a name
             Filter(null, null, "chkArea");
             f.Close();
         });
-        Session.OnForm("MessageBoxForm", m => { refused = m.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(m) as string; m.Close(); });
         Session.Run("COGOPointReport", "40");
         Assert.Equal(new[] { "3,7,9", "4,5", "1,2,3,6,7,8,9", "1,2,8,9", "1,2,6", "1,2,3,4,5,11,6,7,8,9,10", "3,4,5" }, kept);
         Assert.StartsWith("Point Name doesn", refused);
+    }
+
+    [Fact]
+    public void PointProxReport_lists_the_pairs_within_the_tolerances_zooms_to_them_and_reports_them()
+    {
+        Session.Open("pointprox.txt");
+        var found = new System.Collections.Generic.List<string>();
+        string html = null, refused = null;
+        Autodesk.AutoCAD.DatabaseServices.ViewTableRecord view = null;
+        Session.OnForm<PointSearch>(f =>
+        {
+            var grid = Session.Control<DataGridView>(f, "gridViewPoints");
+            void Search(string tolerance, bool vertical)
+            {
+                Session.Control<TextBox>(f, "txtTolerance").Text = tolerance;
+                Session.Control<CheckBox>(f, "chkVertTolerance").Checked = vertical;
+                Session.Control<TextBox>(f, "txtVertTolerance").Text = "1.0";
+                Session.Control<Button>(f, "btnDuplicatePointsSearch").PerformClick();
+                found.Add(string.Join(" ", grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells[0].Value + "-" + r.Cells[1].Value)));
+            }
+            Search("0.1", false);
+            Search("1.0", true); // 3-4 differ by 1.5 in elevation
+            Session.Control<RadioButton>(f, "radioSurveyDatabasePoints").Checked = true;
+            Search("0.1", false);
+            Session.Control<RadioButton>(f, "radioDrawingPoints").Checked = true;
+            Search("1.0", false);
+            grid.ClearSelection();
+            grid.Rows[1].Cells[0].Selected = true; // points 1 (1000,1000) and 3 (1100,1050)
+            grid.Rows[2].Cells[0].Selected = true;
+            Session.Control<Button>(f, "btnZoomToPoints").PerformClick();
+            view = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.GetCurrentView();
+            html = Session.CreateReport(f);
+            refused = Session.Messages(() => Session.Control<TextBox>(f, "txtTolerance").Text = "abc").Single();
+            f.Close();
+        });
+        Session.Run("PointProxReport");
+        Assert.Equal(new[] { "1-2 3-4", "5-6 1-2", "1-2", "5-6 1-2 3-4" }, found);
+        Assert.Equal(new[] { 1050.0, 1025.0, 100.0, 50.0 }, new[] { view.CenterPoint.X, view.CenterPoint.Y, view.Width, view.Height });
+        var rows = Session.ReportRows(html);
+        Assert.Equal(new[] { "Point Number", "Closest Point Number", "Closest Point Name", "Northing", "Easting", "Elevation", "Description" }, rows[0]);
+        Assert.Equal(new[] { "5", "6", "P6", "900.000", "1200.000", "", "TREE" }, rows[1]);
+        Assert.Equal(new[] { "1-2", "3-4" }, rows.Skip(2).Select(r => r[0] + "-" + r[1]));
+        Assert.Equal("All values must be positve numbers", refused);
+    }
+
+    [Fact]
+    public void PointProxReport_refuses_a_drawing_without_survey_projects_or_COGO_points()
+    {
+        Session.Open("superelevation.txt");
+        Assert.Contains("No Survey Projects or COGO Points found", Session.Run("PointProxReport"));
     }
 }

@@ -91,6 +91,28 @@ internal static class Session
         typeof(Control).GetMethod("OnValidated", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });
 
     /// <summary>
+    /// Runs an action that may show message boxes (modal, so a timer finds them), closes each one and returns
+    /// their texts.
+    /// </summary>
+    public static System.Collections.Generic.List<string> Messages(Action action)
+    {
+        var shown = new System.Collections.Generic.List<string>();
+        var closer = new Timer { Interval = 50 };
+        closer.Tick += (s, e) =>
+        {
+            foreach (var box in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm" && f.Visible).ToList())
+            {
+                shown.Add(MessageText(box));
+                box.Close();
+            }
+        };
+        closer.Start();
+        try { action(); }
+        finally { closer.Stop(); closer.Dispose(); }
+        return shown;
+    }
+
+    /// <summary>
     /// Clicks a report form's Create Report button and returns the report it wrote (by default the file its
     /// reportSettings name). Where no browser opener is installed the report's message box (the error and the
     /// file's path) is closed; any other message box shown meanwhile fails the call with its text.
@@ -99,20 +121,7 @@ internal static class Session
     {
         file = file ?? Control<Autodesk.Civil.Custom.Controls.ReportSettings>(form, "reportSettings").TempHTMLFile;
         File.Delete(file);
-        var shown = new System.Collections.Generic.List<string>();
-        var closer = new Timer { Interval = 50 };
-        closer.Tick += (s, e) =>
-        {
-            foreach (var box in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm" && f.Visible).ToList())
-            {
-                shown.Add((string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box));
-                box.Close();
-            }
-        };
-        closer.Start();
-        try { Control<Button>(form, button).PerformClick(); }
-        finally { closer.Stop(); closer.Dispose(); }
-        var other = shown.FirstOrDefault(m => !m.EndsWith(file));
+        var other = Messages(() => Control<Button>(form, button).PerformClick()).FirstOrDefault(m => !m.EndsWith(file));
         if (other != null) throw new InvalidOperationException("Message box: " + other);
         return File.ReadAllText(file);
     }
@@ -123,4 +132,8 @@ internal static class Session
             .Select(r => System.Text.RegularExpressions.Regex.Matches(r.Groups[1].Value, "<td[^>]*>(?:<b>)?(.*?)(?:</b>)?</td>")
                 .Cast<System.Text.RegularExpressions.Match>().Select(c => System.Net.WebUtility.HtmlDecode(c.Groups[1].Value)).ToArray())
             .ToArray();
+
+    /// <summary>The text of a message box (Mono's MessageBoxForm).</summary>
+    public static string MessageText(Form box) =>
+        (string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box);
 }
