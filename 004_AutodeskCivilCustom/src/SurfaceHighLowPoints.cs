@@ -181,20 +181,17 @@ namespace Autodesk.Civil.Custom
                     {
                         //make a layertable object
                         LayerTable lt = (LayerTable) tm.GetObject(db.LayerTableId, OpenMode.ForWrite);
-                        // The two layers are checked in this order, and each branch returns
-                        // immediately after erasing.
+                        // The two layers are checked in this order, and each one found is erased.
                         if (lt.Has("tempLowSurface"))
                         {
                             // The third argument opens the record even if it is already erased.
                             LayerTableRecord lr = (LayerTableRecord) tr.GetObject(lt["tempLowSurface"], OpenMode.ForWrite, true);
                             lr.Erase();
-                            return;
                         }
-                        else if (lt.Has("tempHighSurface"))
+                        if (lt.Has("tempHighSurface"))
                         {
                             LayerTableRecord lr = (LayerTableRecord) tr.GetObject(lt["tempHighSurface"], OpenMode.ForWrite, true);
                             lr.Erase();
-                            return;
                         }
                         tr.Commit();
                     }
@@ -538,7 +535,7 @@ namespace Autodesk.Civil.Custom
                             // Surfaces are matched by name, so the temporary volume surface names
                             // must differ from any user surface. The loop stops at the first
                             // match.
-                            TinSurface surfFile = (TinSurface)tr.GetObject(id, OpenMode.ForWrite);
+                            Autodesk.Civil.Land.DatabaseServices.Surface surfFile = (Autodesk.Civil.Land.DatabaseServices.Surface)tr.GetObject(id, OpenMode.ForWrite);
                             if (surfFile.Name == surfaceName)
                             {
                                 // Explode the surface

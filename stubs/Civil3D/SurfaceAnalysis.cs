@@ -1,8 +1,9 @@
 // Stand-in for the parts of Civil 3D TIN surfaces that 004 uses: the surface type, definition (points added in
 // bulk or from NEZ point files, boundaries, definition options), bounding box, volume surfaces (the comparison
-// surface's elevation less the base's) with their watershed analysis (drain targets: the volume TIN's vertices that
-// no neighbour lies below), and surface styles with their display components. Triangulations are computed when
-// asked for, so Update and Rebuild have nothing left to do.
+// surface's elevation less the base's) with their watershed analysis (the plainest stand-in for the host's: the
+// drain targets are the volume TIN's vertices that no neighbour lies below, and exploding the surface gives them as
+// points; no watershed areas are traced), and surface styles with their display
+// components. Triangulations are computed when asked for, so Update and Rebuild have nothing left to do.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -261,6 +262,33 @@ namespace Autodesk.Civil.Land.DatabaseServices
 
         internal override IEnumerable<Point3d> ExtentPoints => TinPoints;
         protected internal override object CreateFace() => new AeccTinVolumeSurfaceFace(this);
+
+        /// <summary>
+        /// What its style draws, as one block on its layer: a node (a DBPoint) at each drain target of its last
+        /// watershed analysis where the style shows watersheds and draws their drain targets as nodes. The stand-in
+        /// draws no other component.
+        /// </summary>
+        public override void Explode(DBObjectCollection entitySet)
+        {
+            var style = database.Objects<SurfaceStyle>().FirstOrDefault(s => s.Name == StyleName);
+            var drain = style?.WatershedStyle.DepressionStyle;
+            var block = new BlockReference { Layer = Layer };
+            if (style != null && style.WatershedStyle.DisplayStylePlan.Visible && drain.DrawDrainTargetPoint
+                && drain.DrainTargetPointDisplayType == AeccDrainDisplayType.aeccDrainDisplayTypeNode)
+                block.Entities.AddRange(DrainTargets.Select(p => new DBPoint(p) { Layer = Layer }));
+            entitySet.Add(block);
+        }
+    }
+}
+
+namespace Autodesk.AutoCAD.DatabaseServices
+{
+    /// <summary>An exploded surface's drawing, as one block; exploding it gives its entities.</summary>
+    public class BlockReference : Entity
+    {
+        internal readonly List<Entity> Entities = new List<Entity>();
+        internal override string DxfName => "INSERT";
+        public override void Explode(DBObjectCollection entitySet) { foreach (var e in Entities) entitySet.Add(e); }
     }
 }
 

@@ -34,4 +34,29 @@ public class SurfaceToolsTests
 
         Assert.DoesNotContain("error", Session.Run("QuickCrossSection", "20", "3p", "*Cancel*"));
     }
+
+    /// <summary>The locations of the saved points in a point group.</summary>
+    private static string[] Group(string[] saved, string name)
+    {
+        var numbers = saved.Single(l => l.StartsWith("PointGroup ") && l.Contains("\"" + name + "\"")).Split(new[] { "IncludeNumbers=" }, StringSplitOptions.None)[1]
+            .Trim('"').Split(new[] { ", " }, StringSplitOptions.None);
+        return saved.Where(l => l.StartsWith("PointEntity ") && numbers.Any(n => l.Contains("PointNumber=" + n + " ")))
+            .Select(l => l.Split(new[] { "Location=" }, StringSplitOptions.None)[1].Split(' ')[0]).ToArray();
+    }
+
+    [Fact]
+    public void SurfaceHighLowPoints_puts_points_at_the_pits_and_peaks_inside_the_boundary_into_two_groups()
+    {
+        Session.Open("terrain.txt");
+        Session.Run("SurfaceHighLowPoints", "20", "40");
+        var saved = Session.Saved();
+        Assert.Equal(new[] { "30,40,96" }, Group(saved, "Low Points"));
+        Assert.Equal(new[] { "60,40,110" }, Group(saved, "High Points"));
+        Assert.DoesNotContain(saved, l => l.Contains("temp") || l.StartsWith("Polyline3d ") || l.StartsWith("TinVolumeSurface "));
+
+        // Without a boundary, the surface's extents: the pit outside polyline 40 too.
+        Session.Open("terrain.txt");
+        Session.Run("SurfaceHighLowPoints", "20", "None");
+        Assert.Equal(new[] { "30,40,96", "100,60,97" }, Group(Session.Saved(), "Low Points"));
+    }
 }
