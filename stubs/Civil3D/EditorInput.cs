@@ -365,7 +365,7 @@ namespace Autodesk.AutoCAD.EditorInput
                 if (s.Length == 0)
                 {
                     if (o.Keywords.Default != null) return other(PromptStatus.Keyword, o.Keywords.Default);
-                    if (allowNone || !(o is PromptNumericalOptions || o is PromptPointOptions)) return other(PromptStatus.None, "");
+                    if (allowNone || !(o is PromptNumericalOptions || o is PromptPointOptions || o is PromptKeywordOptions)) return other(PromptStatus.None, "");
                     continue;
                 }
                 var k = o.Keywords.Match(s);

@@ -33,14 +33,7 @@ internal static class Session
     }
 
     /// <summary>Runs a command with the given answers to its prompts; returns what it printed.</summary>
-    public static string Run(string command, params string[] answers)
-    {
-        var output = new StringWriter();
-        Host.Output = output;
-        Host.Input = new StringReader(string.Join("\n", answers));
-        Host.Run(command);
-        return output.ToString();
-    }
+    public static string Run(string command, params string[] answers) => Run(command, (object[])answers);
 
     /// <summary>The same, where an answer may be a Func&lt;string&gt;: it runs when its prompt is answered (to look at
     /// the drawing in the middle of the command) and gives the answer.</summary>
