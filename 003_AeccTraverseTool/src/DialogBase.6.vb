@@ -11,5 +11,7 @@ Partial Public Class DialogBase
             If e.Row.Cells(i).Value Is Nothing Then e.Row.Cells(i).Value = ""
         Next
         e.Row.Cells(0).Value = "Line"
+        e.Row.Cells(3).Style.BackColor = Color.FromArgb(255, 240, 240, 240)
+        e.Row.Cells(4).Style.BackColor = Color.FromArgb(255, 240, 240, 240)
     End Sub
 End Class
