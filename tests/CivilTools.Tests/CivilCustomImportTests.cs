@@ -86,6 +86,7 @@ public class CivilCustomImportTests
     /// <summary>Queues answering the next file dialog (Mono's) with a path.</summary>
     private static void OnFileDialog(string path) => Session.OnForm("DialogForm", d =>
     {
+        Session.Settle();
         d.Controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
         d.Controls.OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
     });
