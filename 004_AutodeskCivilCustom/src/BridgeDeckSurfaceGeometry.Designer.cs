@@ -539,12 +539,12 @@ namespace Autodesk.Civil.Custom
                 if (((System.Windows.Forms.TextBox)sender).Name == "txtStartStation")
                 {
                     //start/input station validation
-                    converter = new StationStringToRaw(txtStartStation_String, oAlignment, oAlignment.StartingStation, Convert.ToDouble(txtEndStation_String));
+                    converter = new StationStringToRaw(txtStartStation_String, oAlignment, oAlignment.StartingStation, new StationStringToRaw(txtEndStation_String, oAlignment).RawStation);
                 }
                 else
                 {
                     //end/input station validation
-                    converter = new StationStringToRaw(txtEndStation_String, oAlignment, Convert.ToDouble(txtStartStation_String), oAlignment.EndingStation);
+                    converter = new StationStringToRaw(txtEndStation_String, oAlignment, new StationStringToRaw(txtStartStation_String, oAlignment).RawStation, oAlignment.EndingStation);
                 }
 
                 if (converter.EquatedStation != "")
@@ -649,8 +649,9 @@ namespace Autodesk.Civil.Custom
 
             //oAlignment
             Alignment oAlignment = AlignmentUtilities.RetrieveAlignmentObjectFromName(this.cmbAlignmentFromCorridor.Text);
-            double startingStation = Convert.ToDouble(this.txtStartStation.Text.Replace("+", ""));
-            double endingStation = Convert.ToDouble(this.txtEndStation.Text.Replace("+", ""));
+            // The boxes show equated stations; the range is taken in raw stations.
+            double startingStation = new StationStringToRaw(this.txtStartStation.Text, oAlignment).RawStation;
+            double endingStation = new StationStringToRaw(this.txtEndStation.Text, oAlignment).RawStation;
 
             //oAssocAlignment
             Alignment oAssocAlignment = null;
@@ -829,7 +830,7 @@ namespace Autodesk.Civil.Custom
                             }
                             else
                             {
-                                oHTMLReport.RenderTd(align.GetStationStringWithEquations(pPoint.Station), false, "center", null, null, null, null);
+                                oHTMLReport.RenderTd(align.GetStationStringWithEquations(pPoint.InternalStation), false, "center", null, null, null, null);
                             }
                         }
                         if (settings.Key == LocalizedStrings.BridgeDeckSurfaceGeometry_ReportColumn_Offset)

@@ -223,8 +223,9 @@ namespace Autodesk.Civil.Custom
             // following the designer column order.
             String strName = row.Cells[1].Value.ToString();
             Autodesk.Civil.Land.DatabaseServices.Alignment alignment = Autodesk.Civil.Custom.Utilities.AlignmentUtilities.RetrieveAlignmentObjectFromName(strName);
-            double currStartingStation = Convert.ToDouble(row.Cells[3].Value.ToString().Replace("+", ""));
-            double currEndingStation = Convert.ToDouble(row.Cells[4].Value.ToString().Replace("+", ""));
+            // The cells show equated stations; the range is taken in raw stations.
+            double currStartingStation = new Utilities.StationStringToRaw(row.Cells[3].Value.ToString(), alignment).RawStation;
+            double currEndingStation = new Utilities.StationStringToRaw(row.Cells[4].Value.ToString(), alignment).RawStation;
 
             writer.RenderHr();
             writer.RenderLine(LocalizedStrings.AlignSta_Html_Align_Name + ":  " + strName,false);

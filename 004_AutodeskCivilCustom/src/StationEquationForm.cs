@@ -27,7 +27,9 @@ namespace Autodesk.Civil.Custom
                 double equatedStart = alignment.GetStationWithEquations(rawStart);
                 double direction = alignment.GetStationWithEquations(rawEnd) < equatedStart ? -1 : 1;
                 double raw = rawStart + direction * (station - equatedStart);
-                if (raw >= rawStart - 1e-9 && raw <= rawEnd + 1e-9)
+                // A station typed as shown, rounded to the station precision, still falls in its region.
+                double slack = 0.5 * Math.Pow(10, -Utilities.InitC3DCOM.AeccDb.Settings.AlignmentSettings.AmbientSettings.StationSettings.Precision.Value);
+                if (raw >= rawStart - slack && raw <= rawEnd + slack)
                 {
                     rawStations.Add(raw);
                 }

@@ -52,8 +52,8 @@ namespace Autodesk.Civil.Custom.Utilities
 
             // Both sides are rounded to the station display precision. This stops a value that
             // shows as equal to the start or end station from being rejected over tiny
-            // floating-point differences.
-            if (RawStation != -999999 && 
+            // floating-point differences. A station no equation region shows is refused too.
+            if (RawStation == -999999 || 
                 (Math.Round(RawStation, settingsStation.Precision.Value) < Math.Round(startStation, settingsStation.Precision.Value) || 
                 Math.Round(RawStation, settingsStation.Precision.Value) > Math.Round(endStation, settingsStation.Precision.Value)))
             {
