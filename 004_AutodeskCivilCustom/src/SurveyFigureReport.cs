@@ -56,7 +56,7 @@ namespace Autodesk.Civil.Custom
             reportSettings.AddPropertyRow(LocalizedStrings.SurveyFigureReport_Site, LocalizedStrings.SurveyFigureReport_Html_Site, true);
             GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Site, LocalizedStrings.SurveyFigureReport_Html_Site);
             reportSettings.AddPropertyRow(LocalizedStrings.SurveyFigureReport_Style, LocalizedStrings.SurveyFigureReport_Html_Style, false);
-            GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Style, LocalizedStrings.PointReport_Html_TblTitle_PointName);
+            GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Style, LocalizedStrings.SurveyFigureReport_Html_Style);
             GridViewFigureList.Columns[LocalizedStrings.SurveyFigureReport_Html_Style].Visible = false;
             reportSettings.AddPropertyRow(LocalizedStrings.SurveyFigureReport_Layer, LocalizedStrings.SurveyFigureReport_Html_Layer, true);
             GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Layer, LocalizedStrings.SurveyFigureReport_Html_Layer);
@@ -775,7 +775,7 @@ namespace Autodesk.Civil.Custom
             writer.RenderBr();
            
             // render survey project name
-            writer.RenderLine(LocalizedStrings.SurveyFigureReport_SurveyProject + ":  " + cmbSurveyDatabase.SelectedItem.ToString(), false);
+            writer.RenderLine(LocalizedStrings.SurveyFigureReport_SurveyProject + "  " + cmbSurveyDatabase.SelectedItem.ToString(), false);
             
             // Rendering break
             writer.RenderBr();
@@ -869,7 +869,7 @@ namespace Autodesk.Civil.Custom
         }
 
         /// <summary>
-        /// This writes to a fixed file name under %TEMP%, replaced on every run since File.Create
+        /// This writes to a fixed file name in the temp folder, replaced on every run since File.Create
         /// truncates an existing file. It then opens the file with the program associated with
         /// .txt.
         /// </summary>
@@ -882,8 +882,7 @@ namespace Autodesk.Civil.Custom
             int count = 0;
             
             //create file in temp directory
-            string tempFile = Environment.GetEnvironmentVariable(@"temp")
-                + @"\" + "civilAsciiOutput.txt";
+            string tempFile = Path.Combine(Path.GetTempPath(), "civilAsciiOutput.txt");
 
             // create a new file and files stream
             using (FileStream fs = File.Create(tempFile))

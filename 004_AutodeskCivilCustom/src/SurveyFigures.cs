@@ -896,7 +896,7 @@ namespace Autodesk.Civil.Custom
 			writer.RenderUserSetting();
 			writer.RenderDateInfo();
 			writer.RenderBr();
-			writer.RenderLine(LocalizedStrings.SurveyFigureReport_SurveyProject + ":  " + this.cmbSurveyDatabase.SelectedItem.ToString(), false);
+			writer.RenderLine(LocalizedStrings.SurveyFigureReport_SurveyProject + "  " + this.cmbSurveyDatabase.SelectedItem.ToString(), false);
 			foreach (AeccSurveyFigure surveyFigure in this.surveyFiguresFilter.FigureListFiltered)
 			{
 				AppendReport(surveyFigure, writer);
@@ -983,7 +983,7 @@ namespace Autodesk.Civil.Custom
 					}
                     else if (setting == LocalizedStrings.SurveyFigureReport_Elevation)
 					{
-						value = (FormatCoordSettings(this.surveyFiguresFilter.ScaleFigureCoordinate(node.Z))).ToString();
+						value = (FormatElevSettings(this.surveyFiguresFilter.ScaleFigureCoordinate(node.Z))).ToString();
 					}
 					else if (setting == LocalizedStrings.SurveyFigureReport_PointDescription)
 					{

@@ -131,6 +131,14 @@ namespace Autodesk.AECC.Interop.Land
             ElevationSettings = new AeccSettingsElevation(unit, s.ElevationPrecision);
             AngleSettings.Precision.Value = s.AnglePrecision;
             DirectionSettings.Precision.Value = s.DirectionPrecision;
+            // Angles and directions show in the drawing's direction format.
+            AngleSettings.Format.Value = DirectionSettings.Format.Value = s.DirectionFormat switch
+            {
+                AngleFormatType.Decimal => AeccFormatType.aeccFormatDecimal,
+                AngleFormatType.DecimalDegreesMinuteSecond => AeccFormatType.aeccFormatDecimalDegreeMinuteSecond,
+                AngleFormatType.DegreesMinuteSecondSpaced => AeccFormatType.aeccFormatDegreeMinuteSecondSpaced,
+                _ => AeccFormatType.aeccFormatDegreeMinuteSecond
+            };
             StationSettings.Precision.Value = s.StationPrecision;
             StationSettings.StationDelimiterCharacter.Value = s.StationDelimiter;
         }
@@ -153,7 +161,7 @@ namespace Autodesk.AECC.Interop.Land
     public class AeccSettingsUnitZone : IAeccSettingsUnitZone
     {
         public AeccDrawingUnitType DrawingUnits { get; set; }
-        public AeccFootToMeterConversionFlag FootToMeterConversionFlag { get; set; } = AeccFootToMeterConversionFlag.aeccUSSurveyFoot;
+        public AeccFootToMeterConversionFlag FootToMeterConversionFlag { get; set; }
     }
 
     /// <summary>The layers new objects go on, by object type.</summary>
@@ -188,6 +196,8 @@ namespace Autodesk.AECC.Interop.Land
         {
             var unit = s.DrawingUnits == AeccDrawingUnitType.aeccImperial ? AeccCoordinateUnitType.aeccCoordinateFeet : AeccCoordinateUnitType.aeccCoordinateMeters;
             DrawingSettings.UnitZoneSettings.DrawingUnits = s.DrawingUnits;
+            DrawingSettings.UnitZoneSettings.FootToMeterConversionFlag = s.DistanceUnit == LinearUnitType.SurveyFoot
+                ? AeccFootToMeterConversionFlag.aeccUSSurveyFoot : AeccFootToMeterConversionFlag.aeccInternationalFoot;
             DrawingSettings.AmbientSettings = new AeccSettingsAmbient(unit, s);
             PointSettings.AmbientSettings = new AeccSettingsAmbient(unit, s);
             ProfileSettings.AmbientSettings = new AeccSettingsAmbient(unit, s);

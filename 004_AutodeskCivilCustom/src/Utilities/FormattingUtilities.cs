@@ -69,13 +69,13 @@ namespace Autodesk.Civil.Custom.Utilities
 
 			switch (roundType) {
 				case AeccRoundingType.aeccRoundDown:
-					sVal = _sgn * Math.Floor((_abs + 0.5));
+					sVal = _sgn * Math.Floor(_abs);
 					break;
 				case AeccRoundingType.aeccRoundUp:
 					sVal = _sgn * Math.Ceiling(_abs);
 					break;
 				case AeccRoundingType.aeccRoundUpOrDown:
-					sVal = _sgn * Math.Floor(_abs);
+					sVal = _sgn * Math.Floor((_abs + 0.5));
 					break;
 			}
 
