@@ -196,7 +196,7 @@ Public Class TraverseLeg
             'update the polyline
             If DialogBase.g_bUpdatePolyline AndAlso DialogBase.g_oidPolyline <> Nothing Then
                 If eSideType = SideType.eLine Then
-                    Dim pl As Autodesk.AutoCAD.DatabaseServices.Polyline = Nothing
+                    Dim pl As New Autodesk.AutoCAD.DatabaseServices.Polyline
                     Dim en As Entity = Nothing
                     Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
                     Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
@@ -380,6 +380,7 @@ Public Class TraverseLeg
                     ' + PI) and is subtracted from it. With lastAng = 0 and dAngle = PI/2,
                     ' dDirection = PI/2. All angles here are radians.
                     dDirection = lastAng + Math.PI - dAngle
+                    dDeflectionAngle = dAngle
                 Case AngleType.eDeflectionAngle
                     ' The sign of dAngle alone decides the turn side. With lastAng = 0.5 and
                     ' dAngle = -0.2, dDirection = 0.3.
