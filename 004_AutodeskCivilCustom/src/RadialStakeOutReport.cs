@@ -28,6 +28,7 @@ namespace Autodesk.Civil.Custom
         private readonly Button btnSelectStakePoints = new Button();
         private readonly ComboBox cmbAngleType = new ComboBox();
         private readonly CheckBox chkConsecutive = new CheckBox();
+        private readonly Panel panelPoints = new Panel();
         private readonly ReportSettings reportSettings = new ReportSettings();
         private readonly Button btnCreateReport = new Button();
         private readonly Button btnDone = new Button();
@@ -66,8 +67,10 @@ namespace Autodesk.Civil.Custom
             chkConsecutive.Name = "chkConsecutive";
             chkConsecutive.SetBounds(195, y, 235, 22);
             resources.ApplyResources(chkConsecutive, "chkConsecutive");
-            Controls.Add(chkConsecutive);
+            panelPoints.Controls.Add(chkConsecutive);
             y += 30;
+            panelPoints.Name = "panelPoints";
+            panelPoints.SetBounds(0, 0, 440, y);
 
             reportSettings.Name = "reportSettings";
             reportSettings.SetBounds(10, y, 420, 470 - y - 45);
@@ -90,25 +93,25 @@ namespace Autodesk.Civil.Custom
             btnDone.SetBounds(350, 435, 80, 25);
             resources.ApplyResources(btnDone, "btnDone");
             btnDone.DialogResult = DialogResult.Cancel;
-            Controls.AddRange(new Control[] { reportSettings, btnCreateReport, btnDone });
+            Controls.AddRange(new Control[] { panelPoints, reportSettings, btnCreateReport, btnDone });
             CancelButton = btnDone;
         }
 
         /// <summary>
-        /// A labelled input row, with a pick button at its end when one is given.
+        /// A labelled input row of the points panel, with a pick button at its end when one is given.
         /// </summary>
         private void AddField(string label, Control control, string name, Button button, string buttonName, Image image, ref int y)
         {
-            Controls.Add(new Label { Text = label, AutoSize = false, Location = new Point(10, y + 3), Size = new Size(180, 20) });
+            panelPoints.Controls.Add(new Label { Text = label, AutoSize = false, Location = new Point(10, y + 3), Size = new Size(180, 20) });
             control.Name = name;
             control.SetBounds(195, y, 200, 22);
-            Controls.Add(control);
+            panelPoints.Controls.Add(control);
             if (button != null)
             {
                 button.Name = buttonName;
                 button.Image = image;
                 button.SetBounds(402, y - 1, 28, 24);
-                Controls.Add(button);
+                panelPoints.Controls.Add(button);
             }
             y += 30;
         }

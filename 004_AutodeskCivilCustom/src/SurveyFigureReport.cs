@@ -992,9 +992,9 @@ namespace Autodesk.Civil.Custom
             }
             catch (System.Exception e)
             {
-                // A failed launch is reported on the command line, and the file remains in the
-                // temp folder.
-                editor.WriteMessage("\n" + e.Message);
+                // A failed launch is reported on the command line with the file's path, and the
+                // file remains in the temp folder.
+                editor.WriteMessage("\n" + e.Message + " " + tempFile);
             }
         }
 
