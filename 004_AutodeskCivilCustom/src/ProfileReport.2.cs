@@ -168,7 +168,7 @@ namespace Autodesk.Civil.Custom
                 initialEndingStationEquationString = item.AlignmentObj.GetStationStringWithEquations(item.InitialEndingStation);
 
                 GridViewProfiles.Rows.Add(
-                    item.Include.ToString(),
+                    item.Include,
                     item.Name,
                     item.ProfileObj.Description,
                     initialStartingStationEquationString,
