@@ -110,6 +110,14 @@ namespace Civil3DStandIn
             File.WriteAllText(path, sb.ToString());
         }
 
+        /// <summary>Writes some objects of a drawing in the same format, after a comment line (the host's DGN export).</summary>
+        internal static void Save(IEnumerable<DBObject> objects, string path, string comment)
+        {
+            var sb = new StringBuilder(comment).AppendLine();
+            foreach (var o in objects) Write(sb, o, o.Handle.ToString());
+            File.WriteAllText(path, sb.ToString());
+        }
+
         private static void Write(StringBuilder sb, object o, string handle)
         {
             var type = o.GetType();

@@ -187,4 +187,47 @@ public class CivilCustomImportTests
         Assert.Single(Session.Saved("TinSurface"));
         File.Delete(setup);
     }
+
+    [Fact]
+    public void ExportLayoutToDGN_writes_the_chosen_layouts_entities()
+    {
+        var dgn = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".dgn");
+        Session.Open("layouts.txt");
+        string[] layouts = null;
+        Session.OnForm<LayoutToDGN>(f =>
+        {
+            var cmbLayout = Session.Control<ComboBox>(f, "cmbLayout");
+            layouts = cmbLayout.Items.Cast<string>().ToArray();
+            cmbLayout.SelectedItem = "*Paper_Space";
+            Session.Control<TextBox>(f, "txtDGNFile").Text = dgn;
+            f.Controls.OfType<Button>().First(b => b.Name == "btnExport").PerformClick();
+        });
+        var output = Session.Run("ExportLayoutToDGN");
+        Assert.Equal(new[] { "*Model_Space", "*Paper_Space", "*Paper_Space0" }, layouts);
+        Assert.Contains("2 entities exported", output);
+        var lines = File.ReadAllLines(dgn);
+        Assert.StartsWith("# DGN V8 export (stand-in) of ", lines[0]);
+        Assert.Equal(new[] { "Line 20", "Polyline 21" }, lines.Skip(1).Select(l => string.Join(" ", l.Split(' ').Take(2))));
+        File.Delete(dgn);
+    }
+
+    [Fact]
+    public void ExportLayoutToDGN_refuses_no_file_and_shows_an_exception()
+    {
+        Session.Open("layouts.txt");
+        Session.OnForm<LayoutToDGN>(f =>
+        {
+            Session.Control<TextBox>(f, "txtDGNFile").Text = " ";
+            f.Controls.OfType<Button>().First(b => b.Name == "btnExport").PerformClick();
+            f.Close();
+        });
+        var noFile = OnMessageBox();
+        Session.Run("ExportLayoutToDGN");
+        Assert.Contains("Enter the DGN file name.", noFile());
+        // With no drawing active the form cannot list layouts: the command shows the exception.
+        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument = null;
+        var exception = OnMessageBox();
+        Session.Run("ExportLayoutToDGN");
+        Assert.Contains("Object reference not set", exception());
+    }
 }
