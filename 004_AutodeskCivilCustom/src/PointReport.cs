@@ -100,7 +100,7 @@ namespace Autodesk.Civil.Custom
         {
             AECC.UiSurvey.IAeccSurveyDocument pDocSurvey = InitC3DCOM.AeccSurveyDoc;
             string str1 = pDocSurvey.Projects.GetWorkingFolder();
-            txtSurveyDatabase.Text = str1 + "\\" + cmbSurveyDatabase.Text;
+            txtSurveyDatabase.Text = str1 + System.IO.Path.DirectorySeparatorChar + cmbSurveyDatabase.Text;
         }
 
         private void btnCreateReport_Click(object sender, EventArgs e)

@@ -88,7 +88,7 @@ namespace Autodesk.Civil.Custom
 
             // get the working folder of the survey databases
             WorkingFolder = surveyDoc.Projects.GetWorkingFolder();
-            txtSurveyDatabase.Text = WorkingFolder + @"\" + cmbSurveyDatabase.SelectedItem.ToString();
+            txtSurveyDatabase.Text = WorkingFolder + Path.DirectorySeparatorChar + cmbSurveyDatabase.SelectedItem.ToString();
 
             // Assigning SelectedItem in code does not raise SelectionChangeCommitted, so no filter
             // pass runs here. The flag filters read the combo index when their check box is
@@ -112,7 +112,7 @@ namespace Autodesk.Civil.Custom
 
             //get the surveyproject based on selection in combobox
             surveyProject = surveyDoc.Projects.FindItem(cmbSurveyDatabase.SelectedItem);
-            txtSurveyDatabase.Text = WorkingFolder + @"\" + cmbSurveyDatabase.SelectedItem.ToString();
+            txtSurveyDatabase.Text = WorkingFolder + Path.DirectorySeparatorChar + cmbSurveyDatabase.SelectedItem.ToString();
             
             // create a new survey figure list
             surveyFiguresList = new SurveyFiguresList(surveyProject);

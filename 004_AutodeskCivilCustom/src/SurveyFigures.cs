@@ -452,7 +452,7 @@ namespace Autodesk.Civil.Custom
 			this.WorkingFolder = this.surveyDoc.Projects.GetWorkingFolder();
 			// Repeats the path set in the index handler, because WorkingFolder was still unset
 			// when that handler ran.
-			this.txtSurveyDatabase.Text = this.WorkingFolder + "\\" + this.cmbSurveyDatabase.SelectedItem.ToString();
+			this.txtSurveyDatabase.Text = this.WorkingFolder + System.IO.Path.DirectorySeparatorChar + this.cmbSurveyDatabase.SelectedItem.ToString();
 			// Setting SelectedItem in code does not raise SelectionChangeCommitted, so the Is*
 			// flags are not set here. The check-box handlers read the combo index when a filter is
 			// switched on.
@@ -471,7 +471,7 @@ namespace Autodesk.Civil.Custom
 			this.surveyFigureStylesList.Clear();
 			this.surveyFigureNamesList.Clear();
 			this.surveyProject = this.surveyDoc.Projects.FindItem(this.cmbSurveyDatabase.SelectedItem);
-			this.txtSurveyDatabase.Text = this.WorkingFolder + "\\" + this.cmbSurveyDatabase.SelectedItem.ToString();
+			this.txtSurveyDatabase.Text = this.WorkingFolder + System.IO.Path.DirectorySeparatorChar + this.cmbSurveyDatabase.SelectedItem.ToString();
 			// The list is rebuilt before the check boxes and text boxes are reset, because their
 			// change handlers call ApplyFilters on it.
 			this.surveyFiguresList = new SurveyFiguresList(this.surveyProject);

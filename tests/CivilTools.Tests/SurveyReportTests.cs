@@ -25,9 +25,10 @@ public class SurveyReportTests
     {
         Session.Open("survey.txt");
         string[] db = null, dwg = null, breaklines = null, closed = null, roadSites = null, pickedSites = null, inArea = null;
-        string html = null, ascii = null;
+        string html = null, ascii = null, database = null;
         Session.OnForm<SurveyFigureReport>(f =>
         {
+            database = Session.Control<TextBox>(f, "txtSurveyDatabase").Text;
             db = Figures(f);
             Session.Control<RadioButton>(f, "rbFiguresInDwg").Checked = true;
             dwg = Figures(f);
@@ -56,6 +57,7 @@ public class SurveyReportTests
             Session.Control<Button>(l, "btnOK").PerformClick();
         });
         Session.Run("SurveyFigureReport", "70");
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(Session.Drawing("survey.txt")), "Topo"), database);
         Assert.Equal(new[] { "EP", "LOT", "FENCE" }, db);
         Assert.Equal(new[] { "EP", "LOT" }, dwg);
         Assert.Equal(new[] { "EP" }, breaklines);
