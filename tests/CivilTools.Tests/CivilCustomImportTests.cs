@@ -120,6 +120,8 @@ public class CivilCustomImportTests
             Session.Control<TextBox>(f, "txt_Create").Text = "TOPO";
             Session.Control<TextBox>(f, "txtSurfaceDesc").Text = "From DGN";
             Session.Control<ComboBox>(f, "cmb_SurfaceStyle").Text = "Standard";
+            Session.Control<CheckBox>(f, "checkWeeding").Checked = true;
+            Session.Control<TextBox>(f, "txtSuppDistance").Text = "50";
             Session.Control<Button>(f, "btn_Import").PerformClick();
             // Then the SPOTS points into the existing surface EG, through a point file.
             foreach (DataGridViewRow r in gridLinework.Rows) r.Cells[0].Value = false;
@@ -140,6 +142,13 @@ public class CivilCustomImportTests
         // The breaklines: the line and polyline on EDGE, the 3D polyline, the arc made a polyline by PEDIT.
         Assert.Equal(new[] { "Sources=44 ditch", "Sources=40;41 edge", "Sources=42 ridge" },
             saved.Where(l => l.StartsWith("SurfaceBreakline " + topo.Split(' ')[1])).Select(l => Regex.Match(l, "Sources=\\S+").Value + " " + Regex.Match(l, "Description=(\\w+)").Groups[1].Value));
+        // Weeded and supplemented: segments of 100 get a vertex half way.
+        Assert.Contains("Vertices=300,0,104;300,50,105;300,100,106;320,0,105;320,50,105;320,100,105;340,120,105", saved.First(l => l.Contains("Description=edge")));
+        Assert.Contains("SupplementingDistance=50 WeedingDistance=15 WeedingAngle=4", saved.First(l => l.Contains("Description=edge")));
+        // The arc (radius 20) in chords within the mid-ordinate distance of 1: five of them.
+        var ditch = Regex.Match(saved.First(l => l.Contains("Description=ditch")), "Vertices=(\\S+)").Groups[1].Value.Split(';').Select(p => p.Split(',').Select(double.Parse).ToArray()).ToList();
+        Assert.Equal(6, ditch.Count);
+        Assert.All(ditch, p => Assert.Equal(20, System.Math.Sqrt((p[0] - 300) * (p[0] - 300) + (p[1] - 200) * (p[1] - 200)), 6));
         Assert.Equal(106, Elevation("TOPO", 20, 20), 6); // 100 + 0.1 x + 0.2 y on the triangle of the SPOTS points
         // The point file: northing, easting, elevation; read back into EG with X and Y in place.
         Assert.Equal(new[] { "0 0 100", "0 100 110", "100 0 120" }, File.ReadAllLines(Path.Combine(dir, "Spots.pts")));
