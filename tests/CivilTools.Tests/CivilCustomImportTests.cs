@@ -8,7 +8,13 @@ using Xunit;
 /// <summary>004: the import and export tools of CustomTools (ImportRawData, ImportTopoFromDGN, ExportLayoutToDGN), run from the host.</summary>
 public class CivilCustomImportTests
 {
-    /// <summary>Runs ImportRawData on a DAT file with the given settings set on the form, and returns the FBK written by OK.</summary>
+    /// <summary>The first cells of the rows the DAT and FBK views showed.</summary>
+    private static string[][] viewed = new string[2][];
+
+    /// <summary>
+    /// Runs ImportRawData on a DAT file with the given settings set on the form, and returns the FBK written by OK;
+    /// the setting "view" first opens the DAT and the FBK views.
+    /// </summary>
     private static string[] ConvertDAT(string dat, params string[] settings)
     {
         Session.Open("civilcustom.txt");
@@ -17,9 +23,19 @@ public class CivilCustomImportTests
         {
             Session.Control<Button>(f, "btnDATFileLocation").PerformClick();
             Session.Control<Button>(f, "btnFBKFileLocation").PerformClick();
-            foreach (var rb in settings) Session.Control<RadioButton>(f, rb).Checked = true;
+            foreach (var rb in settings.Where(x => x != "view")) Session.Control<RadioButton>(f, rb).Checked = true;
+            if (settings.Contains("view")) foreach (var b in new[] { "btnViewDATDataTable", "btnViewFBKDataTable" }) Session.Control<Button>(f, b).PerformClick();
             Session.Control<Button>(f, "btnOK").PerformClick();
         });
+        for (int i = 0; i < 2 && settings.Contains("view"); i++)
+        {
+            var n = i;
+            Session.OnForm<ViewDataTable>(v =>
+            {
+                viewed[n] = Session.Control<DataGridView>(v, "dgvDataTable").Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[0].Value?.ToString()).ToArray();
+                v.Close();
+            });
+        }
         Session.Run("ImportRawData", dat, fbk);
         var lines = File.ReadAllLines(fbk);
         File.Delete(fbk);
@@ -51,7 +67,9 @@ public class CivilCustomImportTests
             "STN 1 5.10 STA1", "PRISM 5.20", "BS 2", "AD VA 4 270.0000 300.00 90.0000 STA4",
             "STN 4 5.10 STA4", "PRISM 5.20", "BS 1", "AD VA 5 180.0000 200.00 89.4500 STA5", "AD VA 11 12.3000 55.10 90.1000 HYDRANT",
             "STN 5 5.10 STA5", "BS 4", "! Traverse ended at 5",
-        }, ConvertDAT(Session.Drawing("starnet.dat")));
+        }, ConvertDAT(Session.Drawing("starnet.dat"), "view"));
+        Assert.Equal(new[] { "C", "C", "P", "M", "SS", "#", "TB", "T", "T", "SS", "TE" }, viewed[0]);
+        Assert.Equal(24, viewed[1].Length);
     }
 
     [Fact]
