@@ -583,7 +583,7 @@ namespace Autodesk.Civil.Custom
                 if (startingStation != -1)
                 {
                     //Check if the start station is before the end station
-                    if (startingStation > Convert.ToDouble(txtEndStation.Text.Replace("+", "").Trim()))
+                    if (startingStation > new StationStringToRaw(txtEndStation.Text, oAlignment).RawStation)
                     {
                         MessageBox.Show(LocalizedStrings.BridgeDeckSurfaceGeometry_Msg_StartStationAfterEndStation, LocalizedStrings.ReportUtilities_Msg_Title, MessageBoxButtons.OK, MessageBoxIcon.Error);
                         txtStartStation.Text = oAlignment.GetStationStringWithEquations(oAlignment.StartingStation);
@@ -610,7 +610,7 @@ namespace Autodesk.Civil.Custom
                 if (endingStation != -1)
                 {
                     //Check if the end station is after the start station
-                    if (Convert.ToDouble(txtStartStation.Text.Replace("+", "").Trim()) > endingStation)
+                    if (new StationStringToRaw(txtStartStation.Text, oAlignment).RawStation > endingStation)
                     {
                         MessageBox.Show(LocalizedStrings.BridgeDeckSurfaceGeometry_Msg_EndStationbeforeStartStation, LocalizedStrings.ReportUtilities_Msg_Title, MessageBoxButtons.OK, MessageBoxIcon.Error);
                         txtEndStation.Text = oAlignment.GetStationStringWithEquations(oAlignment.EndingStation);
