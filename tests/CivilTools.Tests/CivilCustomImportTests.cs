@@ -8,7 +8,13 @@ using Xunit;
 /// <summary>004: the import and export tools of CustomTools (ImportRawData, ImportTopoFromDGN, ExportLayoutToDGN), run from the host.</summary>
 public class CivilCustomImportTests
 {
-    /// <summary>Runs ImportRawData on a DAT file with the given settings set on the form, and returns the FBK written by OK.</summary>
+    /// <summary>The first cells of the rows the DAT and FBK views showed.</summary>
+    private static string[][] viewed = new string[2][];
+
+    /// <summary>
+    /// Runs ImportRawData on a DAT file with the given settings set on the form, and returns the FBK written by OK;
+    /// the setting "view" first opens the DAT and the FBK views.
+    /// </summary>
     private static string[] ConvertDAT(string dat, params string[] settings)
     {
         Session.Open("civilcustom.txt");
@@ -17,9 +23,19 @@ public class CivilCustomImportTests
         {
             Session.Control<Button>(f, "btnDATFileLocation").PerformClick();
             Session.Control<Button>(f, "btnFBKFileLocation").PerformClick();
-            foreach (var rb in settings) Session.Control<RadioButton>(f, rb).Checked = true;
+            foreach (var rb in settings.Where(x => x != "view")) Session.Control<RadioButton>(f, rb).Checked = true;
+            if (settings.Contains("view")) foreach (var b in new[] { "btnViewDATDataTable", "btnViewFBKDataTable" }) Session.Control<Button>(f, b).PerformClick();
             Session.Control<Button>(f, "btnOK").PerformClick();
         });
+        for (int i = 0; i < 2 && settings.Contains("view"); i++)
+        {
+            var n = i;
+            Session.OnForm<ViewDataTable>(v =>
+            {
+                viewed[n] = Session.Control<DataGridView>(v, "dgvDataTable").Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[0].Value?.ToString()).ToArray();
+                v.Close();
+            });
+        }
         Session.Run("ImportRawData", dat, fbk);
         var lines = File.ReadAllLines(fbk);
         File.Delete(fbk);
@@ -51,7 +67,9 @@ public class CivilCustomImportTests
             "STN 1 5.10 STA1", "PRISM 5.20", "BS 2", "AD VA 4 270.0000 300.00 90.0000 STA4",
             "STN 4 5.10 STA4", "PRISM 5.20", "BS 1", "AD VA 5 180.0000 200.00 89.4500 STA5", "AD VA 11 12.3000 55.10 90.1000 HYDRANT",
             "STN 5 5.10 STA5", "BS 4", "! Traverse ended at 5",
-        }, ConvertDAT(Session.Drawing("starnet.dat")));
+        }, ConvertDAT(Session.Drawing("starnet.dat"), "view"));
+        Assert.Equal(new[] { "C", "C", "P", "M", "SS", "#", "TB", "T", "T", "SS", "TE" }, viewed[0]);
+        Assert.Equal(24, viewed[1].Length);
     }
 
     [Fact]
@@ -121,6 +139,8 @@ public class CivilCustomImportTests
             Session.Control<TextBox>(f, "txt_Create").Text = "TOPO";
             Session.Control<TextBox>(f, "txtSurfaceDesc").Text = "From DGN";
             Session.Control<ComboBox>(f, "cmb_SurfaceStyle").Text = "Standard";
+            Session.Control<CheckBox>(f, "checkWeeding").Checked = true;
+            Session.Control<TextBox>(f, "txtSuppDistance").Text = "50";
             Session.Control<Button>(f, "btn_Import").PerformClick();
             // Then the SPOTS points into the existing surface EG, through a point file.
             foreach (DataGridViewRow r in gridLinework.Rows) r.Cells[0].Value = false;
@@ -141,6 +161,13 @@ public class CivilCustomImportTests
         // The breaklines: the line and polyline on EDGE, the 3D polyline, the arc made a polyline by PEDIT.
         Assert.Equal(new[] { "Sources=44 ditch", "Sources=40;41 edge", "Sources=42 ridge" },
             saved.Where(l => l.StartsWith("SurfaceBreakline " + topo.Split(' ')[1])).Select(l => Regex.Match(l, "Sources=\\S+").Value + " " + Regex.Match(l, "Description=(\\w+)").Groups[1].Value));
+        // Weeded and supplemented: segments of 100 get a vertex half way.
+        Assert.Contains("Vertices=300,0,104;300,50,105;300,100,106;320,0,105;320,50,105;320,100,105;340,120,105", saved.First(l => l.Contains("Description=edge")));
+        Assert.Contains("SupplementingDistance=50 WeedingDistance=15 WeedingAngle=4", saved.First(l => l.Contains("Description=edge")));
+        // The arc (radius 20) in chords within the mid-ordinate distance of 1: five of them.
+        var ditch = Regex.Match(saved.First(l => l.Contains("Description=ditch")), "Vertices=(\\S+)").Groups[1].Value.Split(';').Select(p => p.Split(',').Select(double.Parse).ToArray()).ToList();
+        Assert.Equal(6, ditch.Count);
+        Assert.All(ditch, p => Assert.Equal(20, System.Math.Sqrt((p[0] - 300) * (p[0] - 300) + (p[1] - 200) * (p[1] - 200)), 6));
         Assert.Equal(106, Elevation("TOPO", 20, 20), 6); // 100 + 0.1 x + 0.2 y on the triangle of the SPOTS points
         // The point file: northing, easting, elevation; read back into EG with X and Y in place.
         Assert.Equal(new[] { "0 0 100", "0 100 110", "100 0 120" }, File.ReadAllLines(Path.Combine(dir, "Spots.pts")));
@@ -187,5 +214,48 @@ public class CivilCustomImportTests
         Assert.Contains("Surface name already exists!", existing());
         Assert.Single(Session.Saved("TinSurface"));
         File.Delete(setup);
+    }
+
+    [Fact]
+    public void ExportLayoutToDGN_writes_the_chosen_layouts_entities()
+    {
+        var dgn = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".dgn");
+        Session.Open("layouts.txt");
+        string[] layouts = null;
+        Session.OnForm<LayoutToDGN>(f =>
+        {
+            var cmbLayout = Session.Control<ComboBox>(f, "cmbLayout");
+            layouts = cmbLayout.Items.Cast<string>().ToArray();
+            cmbLayout.SelectedItem = "*Paper_Space";
+            Session.Control<TextBox>(f, "txtDGNFile").Text = dgn;
+            f.Controls.OfType<Button>().First(b => b.Name == "btnExport").PerformClick();
+        });
+        var output = Session.Run("ExportLayoutToDGN");
+        Assert.Equal(new[] { "*Model_Space", "*Paper_Space", "*Paper_Space0" }, layouts);
+        Assert.Contains("2 entities exported", output);
+        var lines = File.ReadAllLines(dgn);
+        Assert.StartsWith("# DGN V8 export (stand-in) of ", lines[0]);
+        Assert.Equal(new[] { "Line 20", "Polyline 21" }, lines.Skip(1).Select(l => string.Join(" ", l.Split(' ').Take(2))));
+        File.Delete(dgn);
+    }
+
+    [Fact]
+    public void ExportLayoutToDGN_refuses_no_file_and_shows_an_exception()
+    {
+        Session.Open("layouts.txt");
+        Session.OnForm<LayoutToDGN>(f =>
+        {
+            Session.Control<TextBox>(f, "txtDGNFile").Text = " ";
+            f.Controls.OfType<Button>().First(b => b.Name == "btnExport").PerformClick();
+            f.Close();
+        });
+        var noFile = OnMessageBox();
+        Session.Run("ExportLayoutToDGN");
+        Assert.Contains("Enter the DGN file name.", noFile());
+        // With no drawing active the form cannot list layouts: the command shows the exception.
+        Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument = null;
+        var exception = OnMessageBox();
+        Session.Run("ExportLayoutToDGN");
+        Assert.Contains("Object reference not set", exception());
     }
 }
