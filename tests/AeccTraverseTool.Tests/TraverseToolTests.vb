@@ -80,10 +80,7 @@ Public Class TraverseToolTests
         Return New Session.FormStep With {.FormType = "DialogForm", .Act =
             Sub(f)
                 ' Mono's file dialog lists its folder on a thread that fails the process when the dialog is gone first.
-                Dim until As Date = Date.Now.AddMilliseconds(500)
-                Do While Date.Now < until
-                    Application.DoEvents()
-                Loop
+                Threading.Thread.Sleep(500)
                 f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("*.")).Text = path
                 Session.Click(f, button)
             End Sub}

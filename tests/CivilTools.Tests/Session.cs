@@ -102,11 +102,7 @@ internal static class Session
     /// Lets a dialog's own background work end before the dialog is closed: Mono's file dialog lists its folder on
     /// a thread that fails the process when the dialog is gone first.
     /// </summary>
-    public static void Settle()
-    {
-        var until = DateTime.Now.AddMilliseconds(500);
-        while (DateTime.Now < until) Application.DoEvents();
-    }
+    public static void Settle() => System.Threading.Thread.Sleep(500);
 
     /// <summary>A control of a form (or of a user control) by its field name.</summary>
     public static T Control<T>(Control form, string name) where T : Control =>
