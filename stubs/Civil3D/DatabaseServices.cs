@@ -37,12 +37,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool IsNull => handle == 0;
         public bool IsValid => !IsNull && db?.Find(handle) != null;
         public bool IsErased => Find()?.IsErased ?? true;
-        public bool IsEffectivelyErased => IsErased;
         public Handle Handle => new Handle(handle);
         public Database Database => db;
-        public IntPtr OldIdPtr => (IntPtr)handle;
         public long OldId => handle;
-        public RXClass ObjectClass => Find() is DBObject o ? RXClass.GetClass(o.GetType()) : null;
         internal DBObject Find() => IsNull ? null : db?.Find(handle);
 
         public DBObject GetObject(OpenMode mode) => GetObject(mode, false);
@@ -134,12 +131,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return new ObjectId(this, objHandle.Value);
         }
 
-        public bool TryGetObjectId(Handle objHandle, out ObjectId id)
-        {
-            id = Find(objHandle.Value) != null ? new ObjectId(this, objHandle.Value) : ObjectId.Null;
-            return !id.IsNull;
-        }
-
         /// <summary>Adds an object to the database, giving it the next free handle or the one asked for.</summary>
         internal ObjectId Add(DBObject o, long handle = 0)
         {
@@ -181,14 +172,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
         protected TransactionManager(TransactionManager shared) { db = shared.db; stack = shared.stack; }
 
         public Transaction TopTransaction => stack.Count > 0 ? stack[stack.Count - 1] : null;
-        public int NumberOfActiveTransactions => stack.Count;
         public Transaction StartTransaction() { var t = new Transaction(this); stack.Add(t); return t; }
-        public Transaction StartOpenCloseTransaction() => StartTransaction();
         public DBObject GetObject(ObjectId id, OpenMode mode) => id.GetObject(mode);
         public DBObject GetObject(ObjectId id, OpenMode mode, bool openErased) => id.GetObject(mode, openErased);
         public void AddNewlyCreatedDBObject(DBObject obj, bool add) => TopTransaction?.AddNewlyCreatedDBObject(obj, add);
-        public void QueueForGraphicsFlush() { }
-        public void FlushGraphics() { }
         public void Dispose() { }
     }
 
@@ -217,7 +204,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             if (o == null) throw new Runtime.Exception(ErrorStatus.InvalidInput, "No object with handle " + id.Handle);
             if (o.IsErased && !openErased) throw new Runtime.Exception(ErrorStatus.WasErased);
             if (mode == OpenMode.ForWrite) t?.Saving(o);
-            o.writeEnabled = mode == OpenMode.ForWrite;
             return o;
         }
 
@@ -262,7 +248,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
     {
         internal Database database;
         internal long handle;
-        internal bool writeEnabled;
         private object face;
 
         internal void Attach(Database db, long h) { database = db; handle = h; }
@@ -273,9 +258,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Database Database => database;
         [Dwg] public ObjectId OwnerId { get; set; }
         public bool IsErased { get; internal set; }
-        public bool IsWriteEnabled => writeEnabled;
-        public bool IsReadEnabled => true;
-        public bool IsNewObject => false;
 
         /// <summary>The COM face of this object; it leads back through its ObjectID.</summary>
         public object AcadObject => face ?? (face = CreateFace());
@@ -287,8 +269,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             database?.TransactionManager.TopTransaction?.Saving(this);
             IsErased = erasing;
         }
-        public void UpgradeOpen() { database?.TransactionManager.TopTransaction?.Saving(this); writeEnabled = true; }
-        public void DowngradeOpen() => writeEnabled = false;
+        public void UpgradeOpen() => database?.TransactionManager.TopTransaction?.Saving(this);
         public void Close() { }
         public void Cancel() { }
         public override void Dispose() { }
@@ -310,7 +291,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             MinPoint = new Point3d(Math.Min(MinPoint.X, p.X), Math.Min(MinPoint.Y, p.Y), Math.Min(MinPoint.Z, p.Z));
             MaxPoint = new Point3d(Math.Max(MaxPoint.X, p.X), Math.Max(MaxPoint.Y, p.Y), Math.Max(MaxPoint.Z, p.Z));
         }
-        public void AddExtents(Extents3d e) { if (!e.empty) { AddPoint(e.MinPoint); AddPoint(e.MaxPoint); } }
     }
 
     /// <summary>An object drawn in a space, on a layer.</summary>
@@ -327,7 +307,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             get => database?.Objects<LayerTableRecord>().FirstOrDefault(l => l.Name.Equals(Layer, StringComparison.OrdinalIgnoreCase))?.ObjectId ?? ObjectId.Null;
             set => Layer = ((LayerTableRecord)value.Find()).Name;
         }
-        public ObjectId BlockId => OwnerId;
         public void Highlight() => Highlighted = true;
         public void Unhighlight() => Highlighted = false;
         public void SetDatabaseDefaults() { if (database != null || HostApplicationServices.WorkingDatabase is Database db) Layer = ((LayerTableRecord)(database ?? HostApplicationServices.WorkingDatabase).Clayer.Find())?.Name ?? "0"; }
@@ -386,7 +365,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public class BlockTableRecord : SymbolTableRecord, IEnumerable
     {
         public const string ModelSpace = "*Model_Space";
-        public const string PaperSpace = "*Paper_Space";
 
         public ObjectId AppendEntity(Entity entity)
         {
