@@ -31,15 +31,4 @@ namespace Autodesk.AutoCAD.Runtime
     {
         public virtual void Dispose() { }
     }
-
-    public class RXClass
-    {
-        private RXClass(Type type) { Type = type; }
-        internal Type Type { get; }
-        public string Name => Type.Name;
-        public static RXClass GetClass(Type type) => new RXClass(type);
-        public bool IsDerivedFrom(RXClass other) => other.Type.IsAssignableFrom(Type);
-        public override bool Equals(object obj) => obj is RXClass c && c.Type == Type;
-        public override int GetHashCode() => Type.GetHashCode();
-    }
 }
