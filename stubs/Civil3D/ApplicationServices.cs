@@ -20,18 +20,11 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void InvokeHelp(string helpFile, string topic) => System.Diagnostics.Process.Start(helpFile);
 
         public static DialogResult ShowModalDialog(Form formToShow) => formToShow.ShowDialog();
-        public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow) => formToShow.ShowDialog(owner);
-        public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow, bool persistSizeAndPosition) => formToShow.ShowDialog(owner);
-        public static void ShowModelessDialog(Form formToShow) => formToShow.Show();
-        public static void ShowModelessDialog(IWin32Window owner, Form formToShow) => formToShow.Show(owner);
-        public static void ShowAlertDialog(string message) { Host.Output.WriteLine(message); MessageBox.Show(message, "AutoCAD"); }
 
-        private static readonly Dictionary<string, object> variables = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         /// <summary>VIEWSIZE is the height of the active document's current view.</summary>
         public static object GetSystemVariable(string name) =>
-            variables.TryGetValue(name, out var v) ? v : name.Equals("VIEWSIZE", StringComparison.OrdinalIgnoreCase) ? (object)DocumentManager.MdiActiveDocument.Editor.GetCurrentView().Height : (short)0;
+            name.Equals("VIEWSIZE", StringComparison.OrdinalIgnoreCase) ? (object)DocumentManager.MdiActiveDocument.Editor.GetCurrentView().Height : (short)0;
         public static void UpdateScreen() { }
-        public static void SetSystemVariable(string name, object value) => variables[name] = value;
     }
 
     public class DocumentCollection : IEnumerable
@@ -40,8 +33,6 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public Document MdiActiveDocument { get; set; }
         public int Count => documents.Count;
         public IEnumerator GetEnumerator() => documents.GetEnumerator();
-        public bool IsApplicationContext => false;
-        public Document GetDocument(Database db) => documents.Find(d => d.Database == db);
 
         internal Document Add(Database db)
         {
@@ -52,7 +43,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         }
     }
 
-    public enum DocumentLockMode { NotLocked = 0, AutoWrite = 1, ProtectedAutoWrite = 2, Write = 4, ExclusiveWrite = 8 }
+    public enum DocumentLockMode { ProtectedAutoWrite = 2 }
 
     public class DocumentLock : IDisposable
     {
@@ -73,8 +64,6 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public Autodesk.AutoCAD.DatabaseServices.TransactionManager TransactionManager => Database.TransactionManager;
         public Autodesk.AutoCAD.GraphicsSystem.Manager GraphicsManager { get; } = new Autodesk.AutoCAD.GraphicsSystem.Manager();
         public string Name => Database.Filename;
-        public bool IsActive => Application.DocumentManager.MdiActiveDocument == this;
-        public string CommandInProgress { get; internal set; } = "";
         /// <summary>The COM face of the document.</summary>
         public object AcadDocument => acadDocument ?? (acadDocument = new Civil3DStandIn.Faces.AcadDocumentFace(this));
         private object acadDocument;
