@@ -56,14 +56,12 @@ namespace Autodesk.AutoCAD.EditorInput
         protected PromptOptions(string message) { Message = message; }
         public string Message { get; set; }
         public KeywordCollection Keywords { get; } = new KeywordCollection();
-        public bool AppendKeywordsToMessage { get; set; } = true;
-        public bool IsReadOnly => false;
         public void SetMessageAndKeywords(string messageAndKeywords, string globalKeywords)
         {
             Message = messageAndKeywords;
             foreach (var k in globalKeywords.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries)) Keywords.Add(k);
         }
-        internal string Text => (Message ?? "") + (AppendKeywordsToMessage ? Keywords.Listing : "") + ": ";
+        internal string Text => (Message ?? "") + Keywords.Listing + ": ";
     }
 
     public class PromptPointOptions : PromptOptions
@@ -75,7 +73,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public bool UseDashedLine { get; set; }
         public bool AllowNone { get; set; }
         public bool AllowArbitraryInput { get; set; }
-        public bool LimitsChecked { get; set; }
     }
 
     public class PromptCornerOptions : PromptPointOptions
@@ -103,8 +100,6 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         public PromptIntegerOptions(string message) : base(message) { }
         public int DefaultValue { get; set; }
-        public int LowerLimit { get; set; } = int.MinValue;
-        public int UpperLimit { get; set; } = int.MaxValue;
     }
 
     public class PromptDistanceOptions : PromptDoubleOptions
@@ -145,12 +140,10 @@ namespace Autodesk.AutoCAD.EditorInput
         private readonly List<Tuple<Type, bool>> allowed = new List<Tuple<Type, bool>>();
         public PromptEntityOptions(string message) : base(message) { }
         public bool AllowNone { get; set; }
-        public bool AllowObjectOnLockedLayer { get; set; }
         public string RejectMessage { get; private set; }
         public void SetRejectMessage(string message) => RejectMessage = message;
         /// <summary>With exactMatch false, classes derived from the type are allowed too.</summary>
         public void AddAllowedClass(Type type, bool exactMatch) => allowed.Add(Tuple.Create(type, exactMatch));
-        public void RemoveAllowedClass(Type type) => allowed.RemoveAll(a => a.Item1 == type);
         internal bool Allows(DBObject o) => allowed.Count == 0 || allowed.Any(a => a.Item2 ? o.GetType() == a.Item1 : a.Item1.IsInstanceOfType(o));
     }
 
@@ -158,33 +151,25 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         protected PromptFileOptions(string message) : base(message) { }
         public string Filter { get; set; }
-        public string DialogCaption { get; set; }
         public string InitialDirectory { get; set; }
         public string InitialFileName { get; set; }
         public int FilterIndex { get; set; }
-        public bool PreferCommandLine { get; set; }
-        public bool AllowUrls { get; set; }
     }
 
     public class PromptOpenFileOptions : PromptFileOptions
     {
         public PromptOpenFileOptions(string message) : base(message) { }
-        public bool SearchPath { get; set; }
     }
 
     public class PromptSaveFileOptions : PromptFileOptions
     {
         public PromptSaveFileOptions(string message) : base(message) { }
-        public bool DeriveInitialFilenameFromDrawingName { get; set; }
-        public bool DisplaySaveOptionsMenuItem { get; set; }
-        public bool ForceOverwriteWarningForScriptsAndLisp { get; set; }
     }
 
     public class SelectionTextInputEventArgs : EventArgs
     {
         internal SelectionTextInputEventArgs(string input) { Input = input; }
         public string Input { get; }
-        public void AddObjects(ObjectId[] ids) => Added.AddRange(ids);
         internal List<ObjectId> Added { get; } = new List<ObjectId>();
     }
 
@@ -195,10 +180,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public string MessageForAdding { get; set; }
         public string MessageForRemoval { get; set; }
         public bool SingleOnly { get; set; }
-        public bool SinglePickInSpace { get; set; }
-        public bool AllowDuplicates { get; set; }
-        public bool RejectObjectsOnLockedLayers { get; set; }
-        public bool RejectObjectsFromNonCurrentSpace { get; set; }
         public KeywordCollection Keywords { get; } = new KeywordCollection();
         public event SelectionTextInputEventHandler KeywordInput;
         public event SelectionTextInputEventHandler UnknownInput;
@@ -234,9 +215,8 @@ namespace Autodesk.AutoCAD.EditorInput
 
     public class PromptEntityResult : PromptResult
     {
-        internal PromptEntityResult(PromptStatus s, string text, ObjectId id, Point3d picked) : base(s, text) { ObjectId = id; PickedPoint = picked; }
+        internal PromptEntityResult(PromptStatus s, string text, ObjectId id) : base(s, text) { ObjectId = id; }
         public ObjectId ObjectId { get; }
-        public Point3d PickedPoint { get; }
     }
 
     public class PromptFileNameResult : PromptResult
@@ -266,7 +246,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public SelectedObject this[int index] => new SelectedObject(ids[index]);
         public ObjectId[] GetObjectIds() => ids.ToArray();
         public IEnumerator GetEnumerator() => ids.Select(i => new SelectedObject(i)).GetEnumerator();
-        public static SelectionSet FromObjectIds(ObjectId[] ids) => new SelectionSet(ids);
     }
 
     /// <summary>A DXF filter: type (0) and layer (8) names with wildcards and commas, and -4 and/or/not groups.</summary>
@@ -338,7 +317,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public void UpdateScreen() { }
         public ViewTableRecord GetCurrentView() => view.Copy();
         public void SetCurrentView(ViewTableRecord value) => view = value.Copy();
-        public Matrix3d CurrentUserCoordinateSystem { get; set; } = Matrix3d.Identity;
 
         private static string Ask(string text) => Host.Prompt(text);
 
@@ -398,7 +376,7 @@ namespace Autodesk.AutoCAD.EditorInput
 
         public PromptIntegerResult GetInteger(string message) => GetInteger(new PromptIntegerOptions(message));
         public PromptIntegerResult GetInteger(PromptIntegerOptions o) =>
-            Loop(o, o.AllowNone || o.UseDefaultValue, s => int.TryParse(s, NumberStyles.Integer, Inv, out var n) && n >= o.LowerLimit && n <= o.UpperLimit
+            Loop(o, o.AllowNone || o.UseDefaultValue, s => int.TryParse(s, NumberStyles.Integer, Inv, out var n)
                     && (o.AllowNegative || n >= 0) && (o.AllowZero || n != 0) ? new PromptIntegerResult(PromptStatus.OK, "", n) : null,
                 (st, k) => st == PromptStatus.None && o.UseDefaultValue ? new PromptIntegerResult(PromptStatus.OK, "", o.DefaultValue) : new PromptIntegerResult(st, k, 0));
 
@@ -440,11 +418,11 @@ namespace Autodesk.AutoCAD.EditorInput
             Loop(o, true, s =>
                 {
                     var e = document.Database.Pick(s) as Entity;
-                    if (e != null && o.Allows(e)) return new PromptEntityResult(PromptStatus.OK, "", e.ObjectId, e.ExtentPoints.FirstOrDefault());
+                    if (e != null && o.Allows(e)) return new PromptEntityResult(PromptStatus.OK, "", e.ObjectId);
                     Host.Output.WriteLine(e == null ? "No object found." : (o.RejectMessage ?? "Object not allowed."));
                     return null;
                 },
-                (st, k) => new PromptEntityResult(st == PromptStatus.None ? PromptStatus.Error : st, k, ObjectId.Null, Point3d.Origin));
+                (st, k) => new PromptEntityResult(st == PromptStatus.None ? PromptStatus.Error : st, k, ObjectId.Null));
 
         private IEnumerable<Entity> Space => document.Database.Objects<Entity>().Where(e => e.OwnerId.IsNull || e.OwnerId == document.Database.CurrentSpaceId);
 
@@ -454,7 +432,6 @@ namespace Autodesk.AutoCAD.EditorInput
 
         public PromptSelectionResult SelectImplied() => Result(implied);
         internal List<ObjectId> implied = new List<ObjectId>();
-        public void SetImpliedSelection(ObjectId[] ids) => implied = ids.ToList();
 
         public PromptSelectionResult SelectCrossingWindow(Point3d pt1, Point3d pt2) => SelectCrossingWindow(pt1, pt2, null);
         /// <summary>Entities with a bounding point inside the window.</summary>
