@@ -52,8 +52,6 @@ namespace Autodesk.AutoCAD.Geometry
         public double[] ToArray() => new[] { X, Y, Z };
         public Point3d Add(Vector3d v) => this + v;
         public Point3d TransformBy(Matrix3d m) => m.Transform(this);
-        public bool IsEqualTo(Point3d p) => DistanceTo(p) <= Tolerance.Global.EqualPoint;
-        public bool IsEqualTo(Point3d p, Tolerance t) => DistanceTo(p) <= t.EqualPoint;
         public static Point3d operator +(Point3d p, Vector3d v) => new Point3d(p.X + v.X, p.Y + v.Y, p.Z + v.Z);
         public static Point3d operator -(Point3d p, Vector3d v) => new Point3d(p.X - v.X, p.Y - v.Y, p.Z - v.Z);
         public static Vector3d operator -(Point3d a, Point3d b) => b.GetVectorTo(a);
@@ -97,7 +95,6 @@ namespace Autodesk.AutoCAD.Geometry
         public Vector3d RotateBy(double angle, Vector3d axis) => Matrix3d.Rotation(angle, axis, Point3d.Origin).Transform(this);
         public Vector3d TransformBy(Matrix3d m) => m.Transform(this);
         public Vector2d Convert2d() => new Vector2d(X, Y);
-        public Vector3d Negate() => -this;
         public static Vector3d operator +(Vector3d a, Vector3d b) => new Vector3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z);
         public static Vector3d operator -(Vector3d a, Vector3d b) => new Vector3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z);
         public static Vector3d operator -(Vector3d a) => new Vector3d(-a.X, -a.Y, -a.Z);
@@ -105,14 +102,6 @@ namespace Autodesk.AutoCAD.Geometry
         public static Vector3d operator *(double f, Vector3d v) => v * f;
         public static Vector3d operator /(Vector3d v, double f) => new Vector3d(v.X / f, v.Y / f, v.Z / f);
         public override string ToString() => $"({X},{Y},{Z})";
-    }
-
-    public class Tolerance
-    {
-        public Tolerance(double equalVector, double equalPoint) { EqualVector = equalVector; EqualPoint = equalPoint; }
-        public double EqualVector { get; }
-        public double EqualPoint { get; }
-        public static Tolerance Global => new Tolerance(1e-10, 1e-10);
     }
 
     /// <summary>A 4x4 affine transformation, rows by columns.</summary>
@@ -150,8 +139,6 @@ namespace Autodesk.AutoCAD.Geometry
                         r[i * 4 + j] += a[i, k] * b[k, j];
             return new Matrix3d(r);
         }
-        public Matrix3d PreMultiplyBy(Matrix3d left) => left * this;
-        public Matrix3d PostMultiplyBy(Matrix3d right) => this * right;
         public Matrix3d Inverse()
         {
             // The affine inverse: the transpose-free inverse of the 3x3 part by cofactors, then the translation.
@@ -183,14 +170,11 @@ namespace Autodesk.AutoCAD.Geometry
         public Point3dCollection(Point3d[] points) : base(points) { }
     }
 
-    public class Point2dCollection : List<Point2d> { }
-
     /// <summary>A plane through a point with a normal; its X axis is the world X axis projected on it (or Y where X is the normal).</summary>
     public class Plane
     {
         public Plane() : this(Point3d.Origin, Vector3d.ZAxis) { }
-        public Plane(Point3d origin, Vector3d normal) { PointOnPlane = origin; Normal = normal.GetNormal(); }
-        public Point3d PointOnPlane { get; }
+        public Plane(Point3d origin, Vector3d normal) { Normal = normal.GetNormal(); }
         public Vector3d Normal { get; }
         internal Vector3d XAxis
         {
