@@ -17,12 +17,10 @@ namespace Autodesk.AutoCAD.Colors
         public byte Green => ColorValue.G;
         public byte Blue => ColorValue.B;
         public bool IsByAci => ColorMethod == ColorMethod.ByAci;
-        public bool IsByLayer => ColorMethod == ColorMethod.ByLayer;
 
         public static Color FromColorIndex(ColorMethod colorMethod, short colorIndex) =>
             new Color(colorMethod, colorIndex, colorMethod == ColorMethod.ByAci ? Aci(colorIndex) : System.Drawing.Color.White);
         public static Color FromRgb(byte red, byte green, byte blue) => new Color(ColorMethod.ByColor, Nearest(red, green, blue), System.Drawing.Color.FromArgb(red, green, blue));
-        public static Color FromColor(System.Drawing.Color value) => FromRgb(value.R, value.G, value.B);
         public override string ToString() => IsByAci ? ColorIndex.ToString() : $"{Red},{Green},{Blue}";
 
         private static readonly int[] Values = { 255, 204, 153, 127, 76 };
