@@ -111,12 +111,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Vertices.Insert(index, pt);
             Bulges.Insert(index, bulge);
         }
-        public void RemoveVertexAt(int index) { Saving(); Vertices.RemoveAt(index); Bulges.RemoveAt(index); }
         public Point2d GetPoint2dAt(int index) => Vertices[index];
         public Point3d GetPoint3dAt(int index) => new Point3d(Vertices[index].X, Vertices[index].Y, Elevation);
         public void SetPointAt(int index, Point2d pt) { Saving(); Vertices[index] = pt; }
         public double GetBulgeAt(int index) => index < Bulges.Count ? Bulges[index] : 0;
-        public void SetBulgeAt(int index, double bulge) { Saving(); Bulges[index] = bulge; }
         public override Point3d StartPoint { get => GetPoint3dAt(0); set { } }
         public override Point3d EndPoint { get => Closed ? StartPoint : GetPoint3dAt(Vertices.Count - 1); set { } }
 
