@@ -10,7 +10,7 @@ namespace Autodesk.AutoCAD.GraphicsInterface
     /// <summary>Anything that can be drawn; the base of every database object.</summary>
     public abstract class Drawable : RXObject { }
 
-    public enum TransientDrawingMode { DirectShortTerm = 0, Highlight = 1, DirectTopmost = 2, Main = 3, Contrast = 4 }
+    public enum TransientDrawingMode { DirectTopmost = 2 }
 
     public class TransientManager
     {
@@ -28,7 +28,6 @@ namespace Autodesk.AutoCAD.GraphicsInterface
         }
         public void UpdateTransient(Drawable drawable, IntegerCollection viewportNumbers) { }
         public bool EraseTransient(Drawable drawable, IntegerCollection viewportNumbers) => drawables.Remove(drawable);
-        public void EraseTransients(TransientDrawingMode mode, int subDrawingMode, IntegerCollection viewportNumbers) => drawables.Clear();
     }
 }
 
