@@ -120,8 +120,7 @@ namespace Autodesk.AECC.Interop.Survey
         internal readonly SurveyProject project;
         internal AeccSurveyProject(SurveyProject p) { project = p; }
         public string Name => project.Name;
-        public bool IsOpen { get; private set; }
-        public void Open() => IsOpen = true;
+        public void Open() { }
         public IEnumerable Figures => project.Figures;
         public IEnumerable Networks => project.Networks;
         public object GetPointNumbers() => project.Points.Select(p => p.Number).ToArray();
