@@ -90,11 +90,7 @@ namespace Autodesk.AutoCAD.Runtime
             if (body.Length == 0 || used != body.Length) throw new Exception(ErrorStatus.InvalidInput, "Invalid angle: " + value);
             return (negative ? -deg : deg) * Math.PI / 180;
         }
-
-        public static string DistanceToString(double value, DistanceUnitFormat format, int precision) => value.ToString("F" + precision, Inv);
     }
-
-    public enum DistanceUnitFormat { Current = -1, Scientific = 1, Decimal = 2, Engineering = 3, Architectural = 4, Fractional = 5 }
 
     public static class UnitsConverter
     {
