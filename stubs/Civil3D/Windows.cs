@@ -12,7 +12,6 @@ namespace Autodesk.AutoCAD.Windows
 
         public ColorTabs Tabs { get; private set; } = ColorTabs.ACITab | ColorTabs.TrueColorTab | ColorTabs.ColorBookTab;
         public Autodesk.AutoCAD.Colors.Color Color { get; set; } = Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, 7);
-        public bool IncludeByBlockByLayer { get; set; }
         public void SetDialogTabs(ColorTabs value) => Tabs = value;
 
         /// <summary>Shows the window named "Select Color"; its NumericUpDown "aci" holds the index.</summary>
