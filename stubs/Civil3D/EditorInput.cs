@@ -21,7 +21,6 @@ namespace Autodesk.AutoCAD.EditorInput
         internal Keyword(string global, string local) { GlobalName = global.Split(' ')[0]; LocalName = local; }
         public string GlobalName { get; }
         public string LocalName { get; }
-        public string DisplayName => LocalName;
         public bool Visible { get; set; } = true;
         public bool Enabled { get; set; } = true;
     }
@@ -31,8 +30,6 @@ namespace Autodesk.AutoCAD.EditorInput
         private readonly List<Keyword> items = new List<Keyword>();
         public void Add(string globalName) => Add(globalName, globalName);
         public void Add(string globalName, string localName) => items.Add(new Keyword(globalName, localName));
-        public void Add(string globalName, string localName, string displayName) => Add(globalName, localName);
-        public void Add(string globalName, string localName, string displayName, bool visible, bool enabled) => Add(globalName, localName);
         public string Default { get; set; }
         public int Count => items.Count;
         public Keyword this[int index] => items[index];
@@ -56,18 +53,12 @@ namespace Autodesk.AutoCAD.EditorInput
         protected PromptOptions(string message) { Message = message; }
         public string Message { get; set; }
         public KeywordCollection Keywords { get; } = new KeywordCollection();
-        public void SetMessageAndKeywords(string messageAndKeywords, string globalKeywords)
-        {
-            Message = messageAndKeywords;
-            foreach (var k in globalKeywords.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries)) Keywords.Add(k);
-        }
         internal string Text => (Message ?? "") + Keywords.Listing + ": ";
     }
 
     public class PromptPointOptions : PromptOptions
     {
         public PromptPointOptions(string message) : base(message) { }
-        public PromptPointOptions(string message, string globalKeywords) : base(message) { SetMessageAndKeywords(message, globalKeywords); }
         public Point3d BasePoint { get; set; }
         public bool UseBasePoint { get; set; }
         public bool UseDashedLine { get; set; }
@@ -94,12 +85,6 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         public PromptDoubleOptions(string message) : base(message) { }
         public double DefaultValue { get; set; }
-    }
-
-    public class PromptIntegerOptions : PromptNumericalOptions
-    {
-        public PromptIntegerOptions(string message) : base(message) { }
-        public int DefaultValue { get; set; }
     }
 
     public class PromptDistanceOptions : PromptDoubleOptions
@@ -130,7 +115,6 @@ namespace Autodesk.AutoCAD.EditorInput
     public class PromptKeywordOptions : PromptOptions
     {
         public PromptKeywordOptions(string message) : base(message) { }
-        public PromptKeywordOptions(string message, string globalKeywords) : base(message) { SetMessageAndKeywords(message, globalKeywords); }
         public bool AllowNone { get; set; }
         public bool AllowArbitraryInput { get; set; }
     }
@@ -205,12 +189,6 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         internal PromptDoubleResult(PromptStatus s, string text, double value) : base(s, text) { Value = value; }
         public double Value { get; }
-    }
-
-    public class PromptIntegerResult : PromptResult
-    {
-        internal PromptIntegerResult(PromptStatus s, string text, int value) : base(s, text) { Value = value; }
-        public int Value { get; }
     }
 
     public class PromptEntityResult : PromptResult
@@ -373,12 +351,6 @@ namespace Autodesk.AutoCAD.EditorInput
             Loop(o, o.AllowNone || o.UseDefaultValue, s => Parse(s, out var d) && (o.AllowNegative || d >= 0) && (o.AllowZero || d != 0)
                     ? new PromptDoubleResult(PromptStatus.OK, "", d * factor) : null,
                 (st, k) => st == PromptStatus.None && o.UseDefaultValue ? new PromptDoubleResult(PromptStatus.OK, "", o.DefaultValue) : new PromptDoubleResult(st, k, 0));
-
-        public PromptIntegerResult GetInteger(string message) => GetInteger(new PromptIntegerOptions(message));
-        public PromptIntegerResult GetInteger(PromptIntegerOptions o) =>
-            Loop(o, o.AllowNone || o.UseDefaultValue, s => int.TryParse(s, NumberStyles.Integer, Inv, out var n)
-                    && (o.AllowNegative || n >= 0) && (o.AllowZero || n != 0) ? new PromptIntegerResult(PromptStatus.OK, "", n) : null,
-                (st, k) => st == PromptStatus.None && o.UseDefaultValue ? new PromptIntegerResult(PromptStatus.OK, "", o.DefaultValue) : new PromptIntegerResult(st, k, 0));
 
         public PromptResult GetKeywords(string message, params string[] globalKeywords)
         {
