@@ -384,9 +384,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public double Height { get; set; }
         public double Width { get; set; }
         public Point3d Target { get; set; }
-        public Vector3d ViewDirection { get; set; } = Vector3d.ZAxis;
-        public double ViewTwist { get; set; }
-        internal ViewTableRecord Copy() => new ViewTableRecord { CenterPoint = CenterPoint, Height = Height, Width = Width, Target = Target, ViewDirection = ViewDirection, ViewTwist = ViewTwist };
+        internal ViewTableRecord Copy() => new ViewTableRecord { CenterPoint = CenterPoint, Height = Height, Width = Width, Target = Target };
     }
 
     public enum DxfCode { Invalid = -9999, Operator = -4, Start = 0, Text = 1, BlockName = 2, LayerName = 8, LinetypeName = 6, Color = 62 }
