@@ -63,7 +63,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public bool UseBasePoint { get; set; }
         public bool UseDashedLine { get; set; }
         public bool AllowNone { get; set; }
-        public bool AllowArbitraryInput { get; set; }
     }
 
     public class PromptCornerOptions : PromptPointOptions
@@ -77,7 +76,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public bool AllowNone { get; set; }
         public bool AllowZero { get; set; } = true;
         public bool AllowNegative { get; set; } = true;
-        public bool AllowArbitraryInput { get; set; }
         public bool UseDefaultValue { get; set; }
     }
 
@@ -90,18 +88,12 @@ namespace Autodesk.AutoCAD.EditorInput
     public class PromptDistanceOptions : PromptDoubleOptions
     {
         public PromptDistanceOptions(string message) : base(message) { }
-        public Point3d BasePoint { get; set; }
-        public bool UseBasePoint { get; set; }
-        public bool UseDashedLine { get; set; }
         public bool Only2d { get; set; }
     }
 
     public class PromptAngleOptions : PromptDoubleOptions
     {
         public PromptAngleOptions(string message) : base(message) { }
-        public Point3d BasePoint { get; set; }
-        public bool UseBasePoint { get; set; }
-        public bool UseDashedLine { get; set; }
     }
 
     public class PromptStringOptions : PromptOptions
@@ -137,7 +129,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public string Filter { get; set; }
         public string InitialDirectory { get; set; }
         public string InitialFileName { get; set; }
-        public int FilterIndex { get; set; }
     }
 
     public class PromptOpenFileOptions : PromptFileOptions
@@ -231,7 +222,6 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         private readonly TypedValue[] values;
         public SelectionFilter(TypedValue[] value) { values = value; }
-        public TypedValue[] GetFilter() => values;
 
         internal bool Matches(Entity e)
         {
@@ -339,7 +329,6 @@ namespace Autodesk.AutoCAD.EditorInput
         public PromptPointResult GetCorner(string message, Point3d basePoint) => GetPoint(new PromptCornerOptions(message, basePoint));
         public PromptPointResult GetCorner(PromptCornerOptions options) => GetPoint(options);
 
-        public PromptDoubleResult GetDouble(string message) => GetDouble(new PromptDoubleOptions(message));
         public PromptDoubleResult GetDouble(PromptDoubleOptions options) => Number(options, 1);
         public PromptDoubleResult GetDistance(string message) => GetDistance(new PromptDistanceOptions(message));
         public PromptDoubleResult GetDistance(PromptDistanceOptions options) => Number(options, 1);
@@ -352,12 +341,6 @@ namespace Autodesk.AutoCAD.EditorInput
                     ? new PromptDoubleResult(PromptStatus.OK, "", d * factor) : null,
                 (st, k) => st == PromptStatus.None && o.UseDefaultValue ? new PromptDoubleResult(PromptStatus.OK, "", o.DefaultValue) : new PromptDoubleResult(st, k, 0));
 
-        public PromptResult GetKeywords(string message, params string[] globalKeywords)
-        {
-            var o = new PromptKeywordOptions(message);
-            foreach (var k in globalKeywords) o.Keywords.Add(k);
-            return GetKeywords(o);
-        }
         public PromptResult GetKeywords(PromptKeywordOptions o) =>
             Loop(o, o.AllowNone, s => o.AllowArbitraryInput ? new PromptResult(PromptStatus.OK, s) : null,
                 (st, k) => new PromptResult(st == PromptStatus.Keyword ? PromptStatus.OK : st, k));
@@ -372,9 +355,7 @@ namespace Autodesk.AutoCAD.EditorInput
             return new PromptResult(PromptStatus.OK, s);
         }
 
-        public PromptFileNameResult GetFileNameForOpen(string message) => GetFileNameForOpen(new PromptOpenFileOptions(message));
         public PromptFileNameResult GetFileNameForOpen(PromptOpenFileOptions o) => FileName(o);
-        public PromptFileNameResult GetFileNameForSave(string message) => GetFileNameForSave(new PromptSaveFileOptions(message));
         public PromptFileNameResult GetFileNameForSave(PromptSaveFileOptions o) => FileName(o);
 
         private static PromptFileNameResult FileName(PromptFileOptions o)
@@ -398,14 +379,12 @@ namespace Autodesk.AutoCAD.EditorInput
 
         private IEnumerable<Entity> Space => document.Database.Objects<Entity>().Where(e => e.OwnerId.IsNull || e.OwnerId == document.Database.CurrentSpaceId);
 
-        public PromptSelectionResult SelectAll() => SelectAll(null);
         public PromptSelectionResult SelectAll(SelectionFilter filter) =>
             Result(document.Database.Objects<Entity>().Where(e => filter == null || filter.Matches(e)).Select(e => e.ObjectId));
 
         public PromptSelectionResult SelectImplied() => Result(implied);
         internal List<ObjectId> implied = new List<ObjectId>();
 
-        public PromptSelectionResult SelectCrossingWindow(Point3d pt1, Point3d pt2) => SelectCrossingWindow(pt1, pt2, null);
         /// <summary>Entities with a bounding point inside the window.</summary>
         public PromptSelectionResult SelectCrossingWindow(Point3d pt1, Point3d pt2, SelectionFilter filter)
         {
@@ -419,8 +398,6 @@ namespace Autodesk.AutoCAD.EditorInput
             return list.Count == 0 ? new PromptSelectionResult(PromptStatus.Error, null) : new PromptSelectionResult(PromptStatus.OK, new SelectionSet(list));
         }
 
-        public PromptSelectionResult GetSelection() => GetSelection(new PromptSelectionOptions(), null);
-        public PromptSelectionResult GetSelection(SelectionFilter filter) => GetSelection(new PromptSelectionOptions(), filter);
         public PromptSelectionResult GetSelection(PromptSelectionOptions options) => GetSelection(options, null);
         /// <summary>
         /// One line of handles, or ALL; a keyword raises KeywordInput and the prompt goes on; other text raises
