@@ -3,19 +3,12 @@ using System;
 
 namespace Autodesk.AutoCAD.Runtime
 {
-    [Flags]
-    public enum CommandFlags { Modal = 0, Transparent = 1, UsePickSet = 2, Redraw = 4, NoInternalLock = 8, Session = 0x200000 }
-
     /// <summary>Marks a method the host registers as a command under its global name.</summary>
     [AttributeUsage(AttributeTargets.Method, AllowMultiple = true)]
     public class CommandMethodAttribute : Attribute
     {
         public CommandMethodAttribute(string globalName) { GlobalName = globalName; }
-        public CommandMethodAttribute(string globalName, CommandFlags flags) : this(globalName) { Flags = flags; }
-        public CommandMethodAttribute(string groupName, string globalName, CommandFlags flags) : this(globalName, flags) { GroupName = groupName; }
         public string GlobalName { get; }
-        public string GroupName { get; }
-        public CommandFlags Flags { get; }
     }
 
     public enum ErrorStatus { OK = 0, InvalidInput = 5, NullObjectId = 49, WasErased = 84, NotApplicable = 3, KeyNotFound = 125 }
