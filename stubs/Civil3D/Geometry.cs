@@ -15,7 +15,6 @@ namespace Autodesk.AutoCAD.Geometry
         public Vector2d GetVectorTo(Point2d p) => new Vector2d(p.X - X, p.Y - Y);
         public static Vector2d operator -(Point2d a, Point2d b) => b.GetVectorTo(a);
         public static Point2d operator +(Point2d p, Vector2d v) => new Point2d(p.X + v.X, p.Y + v.Y);
-        public static Point2d operator -(Point2d p, Vector2d v) => new Point2d(p.X - v.X, p.Y - v.Y);
         public static bool operator ==(Point2d a, Point2d b) => a.X == b.X && a.Y == b.Y;
         public static bool operator !=(Point2d a, Point2d b) => !(a == b);
         public override bool Equals(object obj) => obj is Point2d p && p == this;
@@ -94,12 +93,10 @@ namespace Autodesk.AutoCAD.Geometry
         }
         public Vector3d RotateBy(double angle, Vector3d axis) => Matrix3d.Rotation(angle, axis, Point3d.Origin).Transform(this);
         public Vector3d TransformBy(Matrix3d m) => m.Transform(this);
-        public Vector2d Convert2d() => new Vector2d(X, Y);
         public static Vector3d operator +(Vector3d a, Vector3d b) => new Vector3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z);
         public static Vector3d operator -(Vector3d a, Vector3d b) => new Vector3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z);
         public static Vector3d operator -(Vector3d a) => new Vector3d(-a.X, -a.Y, -a.Z);
         public static Vector3d operator *(Vector3d v, double f) => new Vector3d(v.X * f, v.Y * f, v.Z * f);
-        public static Vector3d operator *(double f, Vector3d v) => v * f;
         public static Vector3d operator /(Vector3d v, double f) => new Vector3d(v.X / f, v.Y / f, v.Z / f);
         public override string ToString() => $"({X},{Y},{Z})";
     }
@@ -167,7 +164,6 @@ namespace Autodesk.AutoCAD.Geometry
     public class Point3dCollection : List<Point3d>
     {
         public Point3dCollection() { }
-        public Point3dCollection(Point3d[] points) : base(points) { }
     }
 
     /// <summary>A plane through a point with a normal; its X axis is the world X axis projected on it (or Y where X is the normal).</summary>
