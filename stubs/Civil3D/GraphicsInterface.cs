@@ -17,9 +17,6 @@ namespace Autodesk.AutoCAD.GraphicsInterface
         private readonly List<Drawable> drawables = new List<Drawable>();
         public static TransientManager CurrentTransientManager { get; } = new TransientManager();
 
-        /// <summary>The drawables on screen now, in the order they were added.</summary>
-        internal IReadOnlyList<Drawable> Drawables => drawables;
-
         public bool AddTransient(Drawable drawable, TransientDrawingMode mode, int subDrawingMode, IntegerCollection viewportNumbers)
         {
             if (drawables.Contains(drawable)) return false;
