@@ -52,7 +52,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         /// <summary>Angles in radians, counter-clockwise from the X axis; the arc runs counter-clockwise.</summary>
         [Dwg] public double StartAngle { get; set; }
         [Dwg] public double EndAngle { get; set; }
-        public Vector3d Normal => Vector3d.ZAxis;
         public double TotalAngle { get { var a = EndAngle - StartAngle; while (a < 0) a += 2 * Math.PI; return a; } }
         private Point3d At(double a) => new Point3d(Center.X + Radius * Math.Cos(a), Center.Y + Radius * Math.Sin(a), Center.Z);
         public override Point3d StartPoint { get => At(StartAngle); set { } }
@@ -67,12 +66,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Circle(Point3d center, Vector3d normal, double radius) { Center = center; Radius = radius; }
         [Dwg] public Point3d Center { get; set; }
         [Dwg] public double Radius { get; set; }
-        public Vector3d Normal => Vector3d.ZAxis;
         public override Point3d StartPoint { get => new Point3d(Center.X + Radius, Center.Y, Center.Z); set { } }
         public override Point3d EndPoint { get => StartPoint; set { } }
         public override bool Closed => true;
         public override double Length => 2 * Math.PI * Radius;
-        public double Area => Math.PI * Radius * Radius;
         internal override IEnumerable<Point3d> ExtentPoints => new[] { Center - new Vector3d(Radius, Radius, 0), Center + new Vector3d(Radius, Radius, 0) };
     }
 
