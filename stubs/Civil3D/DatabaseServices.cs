@@ -66,12 +66,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public ObjectId this[int index] { get => ids[index]; set => ids[index] = value; }
         public int Add(ObjectId id) { ids.Add(id); return ids.Count - 1; }
         public void Remove(ObjectId id) => ids.Remove(id);
-        public void RemoveAt(int index) => ids.RemoveAt(index);
         public void Insert(int index, ObjectId id) => ids.Insert(index, id);
         public bool Contains(ObjectId id) => ids.Contains(id);
         public int IndexOf(ObjectId id) => ids.IndexOf(id);
         public void Clear() => ids.Clear();
-        public void CopyTo(ObjectId[] array, int index) => ids.CopyTo(array, index);
         public IEnumerator GetEnumerator() => ids.GetEnumerator();
     }
 
@@ -392,7 +390,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public struct TypedValue
     {
         public TypedValue(int typeCode, object value) { TypeCode = (short)typeCode; Value = value; }
-        public TypedValue(int typeCode) : this(typeCode, null) { }
         public short TypeCode { get; }
         public object Value { get; }
     }
