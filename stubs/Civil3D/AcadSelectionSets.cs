@@ -12,7 +12,7 @@ using Civil3DStandIn;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public enum AcSelect { acSelectionSetWindow = 0, acSelectionSetCrossing = 1, acSelectionSetPrevious = 3, acSelectionSetLast = 4, acSelectionSetAll = 5 }
+    public enum AcSelect { acSelectionSetAll = 5 }
 
     /// <summary>A 3D polyline made through COM.</summary>
     public interface Acad3DPolyline : AcadEntity { }
