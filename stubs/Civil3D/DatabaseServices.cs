@@ -10,7 +10,7 @@ using Civil3DStandIn;
 
 namespace Autodesk.AutoCAD.DatabaseServices
 {
-    public enum OpenMode { ForRead = 0, ForWrite = 1, ForNotify = 2 }
+    public enum OpenMode { ForRead = 0, ForWrite = 1 }
 
     public struct Handle
     {
@@ -385,7 +385,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         internal ViewTableRecord Copy() => new ViewTableRecord { CenterPoint = CenterPoint, Height = Height, Width = Width, Target = Target };
     }
 
-    public enum DxfCode { Invalid = -9999, Operator = -4, Start = 0, Text = 1, BlockName = 2, LayerName = 8, LinetypeName = 6, Color = 62 }
+    public enum DxfCode { Invalid = -9999, Operator = -4, Start = 0, Text = 1, LayerName = 8, LinetypeName = 6, Color = 62 }
 
     public struct TypedValue
     {
