@@ -7,7 +7,7 @@ using Civil3DStandIn;
 
 namespace Autodesk.Civil.Land.DatabaseServices
 {
-    public enum ProfileType { EG = 0, FG = 1, CorridorFeature = 2, File = 3, SuperimposedProfile = 4 }
+    public enum ProfileType { EG = 0, FG = 1, File = 3 }
     public enum VerticalCurveType { Crest = 0, Sag = 1 }
 
     /// <summary>The PVI types the plug-ins compare: VC is a PVI with a vertical curve (here a symmetric parabola).</summary>
