@@ -18,7 +18,7 @@ using Civil3DStandIn.Faces;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public enum AeccSurfaceType { aeccTinSurface = 1, aeccGridSurface = 2, aeccTinVolumeSurface = 3, aeccGridVolumeSurface = 4 }
+    public enum AeccSurfaceType { aeccTinSurface = 1, aeccTinVolumeSurface = 3 }
     public enum AeccBoundaryType { aeccBoundaryHide = 1, aeccBoundaryShow = 2, aeccBoundaryDataClip = 3, aeccBoundaryOuter = 4 }
     public enum AeccDrainDisplayType { aeccDrainDisplayTypeNone = 0, aeccDrainDisplayTypeNode = 1, aeccDrainDisplayTypeMarker = 2 }
 
