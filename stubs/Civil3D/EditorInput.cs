@@ -327,13 +327,10 @@ namespace Autodesk.AutoCAD.EditorInput
             Loop(options, options.AllowNone, s => ParsePoint(s, out var p) ? new PromptPointResult(PromptStatus.OK, "", p) : null,
                 (st, k) => new PromptPointResult(st, k, Point3d.Origin));
         public PromptPointResult GetCorner(string message, Point3d basePoint) => GetPoint(new PromptCornerOptions(message, basePoint));
-        public PromptPointResult GetCorner(PromptCornerOptions options) => GetPoint(options);
 
         public PromptDoubleResult GetDouble(PromptDoubleOptions options) => Number(options, 1);
-        public PromptDoubleResult GetDistance(string message) => GetDistance(new PromptDistanceOptions(message));
         public PromptDoubleResult GetDistance(PromptDistanceOptions options) => Number(options, 1);
         /// <summary>Angles are typed in degrees and returned in radians.</summary>
-        public PromptDoubleResult GetAngle(string message) => GetAngle(new PromptAngleOptions(message));
         public PromptDoubleResult GetAngle(PromptAngleOptions options) => Number(options, Math.PI / 180);
 
         private PromptDoubleResult Number(PromptDoubleOptions o, double factor) =>
@@ -345,7 +342,6 @@ namespace Autodesk.AutoCAD.EditorInput
             Loop(o, o.AllowNone, s => o.AllowArbitraryInput ? new PromptResult(PromptStatus.OK, s) : null,
                 (st, k) => new PromptResult(st == PromptStatus.Keyword ? PromptStatus.OK : st, k));
 
-        public PromptResult GetString(string message) => GetString(new PromptStringOptions(message));
         public PromptResult GetString(PromptStringOptions o)
         {
             var s = Ask(o.Text);
@@ -366,7 +362,6 @@ namespace Autodesk.AutoCAD.EditorInput
         }
 
         /// <summary>An entity picked by its hex handle; one the options do not allow prints the reject message.</summary>
-        public PromptEntityResult GetEntity(string message) => GetEntity(new PromptEntityOptions(message));
         public PromptEntityResult GetEntity(PromptEntityOptions o) =>
             Loop(o, true, s =>
                 {
