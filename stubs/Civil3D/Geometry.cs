@@ -9,7 +9,6 @@ namespace Autodesk.AutoCAD.Geometry
         public Point2d(double x, double y) { X = x; Y = y; }
         public double X { get; }
         public double Y { get; }
-        public static Point2d Origin => new Point2d(0, 0);
         public double DistanceTo(Point2d p) => Math.Sqrt((p.X - X) * (p.X - X) + (p.Y - Y) * (p.Y - Y));
         public double GetDistanceTo(Point2d p) => DistanceTo(p);
         public Vector2d GetVectorTo(Point2d p) => new Vector2d(p.X - X, p.Y - Y);
@@ -136,21 +135,6 @@ namespace Autodesk.AutoCAD.Geometry
                         r[i * 4 + j] += a[i, k] * b[k, j];
             return new Matrix3d(r);
         }
-        public Matrix3d Inverse()
-        {
-            // The affine inverse: the transpose-free inverse of the 3x3 part by cofactors, then the translation.
-            var a = M;
-            double det = a[0] * (a[5] * a[10] - a[6] * a[9]) - a[1] * (a[4] * a[10] - a[6] * a[8]) + a[2] * (a[4] * a[9] - a[5] * a[8]);
-            var i = new double[16];
-            i[0] = (a[5] * a[10] - a[6] * a[9]) / det; i[1] = (a[2] * a[9] - a[1] * a[10]) / det; i[2] = (a[1] * a[6] - a[2] * a[5]) / det;
-            i[4] = (a[6] * a[8] - a[4] * a[10]) / det; i[5] = (a[0] * a[10] - a[2] * a[8]) / det; i[6] = (a[2] * a[4] - a[0] * a[6]) / det;
-            i[8] = (a[4] * a[9] - a[5] * a[8]) / det; i[9] = (a[1] * a[8] - a[0] * a[9]) / det; i[10] = (a[0] * a[5] - a[1] * a[4]) / det;
-            i[3] = -(i[0] * a[3] + i[1] * a[7] + i[2] * a[11]);
-            i[7] = -(i[4] * a[3] + i[5] * a[7] + i[6] * a[11]);
-            i[11] = -(i[8] * a[3] + i[9] * a[7] + i[10] * a[11]);
-            i[15] = 1;
-            return new Matrix3d(i);
-        }
         internal Point3d Transform(Point3d p) => new Point3d(
             this[0, 0] * p.X + this[0, 1] * p.Y + this[0, 2] * p.Z + this[0, 3],
             this[1, 0] * p.X + this[1, 1] * p.Y + this[1, 2] * p.Z + this[1, 3],
@@ -169,7 +153,6 @@ namespace Autodesk.AutoCAD.Geometry
     /// <summary>A plane through a point with a normal; its X axis is the world X axis projected on it (or Y where X is the normal).</summary>
     public class Plane
     {
-        public Plane() : this(Point3d.Origin, Vector3d.ZAxis) { }
         public Plane(Point3d origin, Vector3d normal) { Normal = normal.GetNormal(); }
         public Vector3d Normal { get; }
         internal Vector3d XAxis
@@ -186,6 +169,5 @@ namespace Autodesk.AutoCAD.Geometry
     public class IntegerCollection : List<int>
     {
         public IntegerCollection() { }
-        public IntegerCollection(int[] values) : base(values) { }
     }
 }
