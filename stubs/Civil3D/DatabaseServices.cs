@@ -279,7 +279,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public class Extents3d
     {
         public Extents3d() { }
-        public Extents3d(Point3d min, Point3d max) { MinPoint = min; MaxPoint = max; empty = false; }
         private bool empty = true;
         public Point3d MinPoint { get; private set; }
         public Point3d MaxPoint { get; private set; }
