@@ -142,6 +142,10 @@ Friend Class SettingsForm
             My.Settings.TraverseLayer = TraverseLayerCombo.SelectedItem.ToString
             My.Settings.SideShotLayer = SideShotCombo.SelectedItem.ToString
 
+            ' Mono writes a user setting that still holds its default as empty, so each is set to its own value first.
+            For Each prop As System.Configuration.SettingsProperty In My.Settings.Properties
+                My.Settings(prop.Name) = My.Settings(prop.Name)
+            Next
             My.Settings.Save()
         Catch
         End Try

@@ -161,7 +161,7 @@ namespace Autodesk.Civil.Custom
                     if (row.Cells[4].Value == null)
                     {
                         MessageBox.Show(LocalizedStrings.SurfaceFromEntities_Msg_NoBreaklineName, LocalizedStrings.MsgForm_Title);
-                        gridLinework.CurrentCell = row.Cells[3];
+                        gridLinework.CurrentCell = row.Cells[4];
                         return;
                     }
                     bAtLeastOneRowSelected = true;

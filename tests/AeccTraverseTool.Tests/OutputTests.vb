@@ -254,6 +254,10 @@ Public Class OutputTests
         ' The distances take the new precision (a curve without one is left alone).
         Assert.Equal("100.00|V-TRAV|True|255", shown)
         Assert.Equal(3, Settings.TempGraphicsTraverse)
+        ' A new session reads the saved settings again: a changed one and one the form never touched.
+        Settings.Reload()
+        Assert.Equal(3, Settings.TempGraphicsTraverse)
+        Assert.Equal("1,2,3,4,5", Settings.ReportSections)
         Settings.Reset()
     End Sub
 

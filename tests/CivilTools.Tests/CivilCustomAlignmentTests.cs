@@ -20,7 +20,7 @@ public class CivilCustomAlignmentTests
     public void AlignPointsReport_lists_the_points_within_the_tolerance_and_station_range_by_station()
     {
         Session.Open("alignpoints.txt");
-        string all = null, narrowed = null, reverted = null;
+        string all = null, narrowed = null, reverted = null, file = null;
         string[] refused = null;
         Session.OnForm<HorizontalAlignmentReport>(f =>
         {
@@ -30,6 +30,7 @@ public class CivilCustomAlignmentTests
             var settings = Session.Control<ReportSettings>(f, "reportSettings");
             Session.Control<DataGridView>(settings, "gridProperties").Rows[6].Cells[1].Value = true; // Grid Northing
             all = Session.CreateReport(f);
+            file = settings.TempHTMLFile;
             refused = Session.Messages(() => Edit(grid, 0, "StartingStation", "9+00")).ToArray();
             reverted = (string)grid.Rows[0].Cells["StartingStation"].Value;
             Edit(grid, 0, "StartingStation", "21+00");
@@ -43,6 +44,7 @@ public class CivilCustomAlignmentTests
         Assert.Equal(new[] { header, new[] { "10+50.00", "1", "5003.000", "5050.000", "5003.000", "100.100", "EP" }, p3,
             new[] { "24+07.08", "4", "5250.000", "5296.000", "5250.000", "100.400", "EP" }, p6 }, Session.ReportRows(all));
         Assert.Contains("Alignment Name:  Route", all);
+        Assert.Equal("HorizontalAlignmentReport.html", System.IO.Path.GetFileName(file));
         Assert.Equal(LocalizedStrings.HorizontalAlignmentReport_Msg_NotValidStation, refused.Single());
         Assert.Equal("10+00.00", reverted);
         Assert.Equal(new[] { header, p3, p6 }, Session.ReportRows(narrowed));

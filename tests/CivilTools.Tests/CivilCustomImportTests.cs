@@ -181,6 +181,7 @@ public class CivilCustomImportTests
         var setup = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".txt");
         Session.Open("topo.txt");
         string[] loaded = null;
+        string current = null;
         Session.OnForm<SurfaceFromEntities>(f =>
         {
             var gridLinework = Session.Control<DataGridView>(f, "gridLinework");
@@ -198,6 +199,7 @@ public class CivilCustomImportTests
             foreach (var r in rows) r.Cells[0].Value = false;
             Tick(gridLinework, "DITCH", 4, null);
             Session.Control<Button>(f, "btn_Import").PerformClick();
+            current = gridLinework.CurrentCell.OwningRow.Cells[1].Value + ":" + gridLinework.CurrentCell.ColumnIndex;
             Tick(gridLinework, "DITCH", 4, "ditch");
             Session.Control<TextBox>(f, "txt_Create").Text = "EG";
             Session.Control<Button>(f, "btn_Import").PerformClick();
@@ -211,6 +213,7 @@ public class CivilCustomImportTests
         Assert.Equal(new[] { "Breakline;EDGE;ByLayer;edge;True", "Breakline;RIDGE;ByLayer;ridge;False", "PointData;SPOTS;Spots" }, File.ReadAllLines(setup));
         Assert.Equal(new[] { "DITCH:False:", "EDGE:True:edge", "RIDGE:False:ridge", "GROUND:True:", "SPOTS:True:Spots" }, loaded);
         Assert.Contains("Breakline name can’t be empty", noName());
+        Assert.Equal("DITCH:4", current);
         Assert.Contains("Surface name already exists!", existing());
         Assert.Single(Session.Saved("TinSurface"));
         File.Delete(setup);

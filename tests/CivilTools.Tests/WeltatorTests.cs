@@ -82,14 +82,20 @@ public class WeltatorTests
         Assert.Single(Session.Saved("SurfaceBreakline"));
     }
 
+    // The mode buttons checked after the click on one of them.
+    private static string checkedModes;
+
     private static void Export(string rd5, string tp5, bool vertical = false) => Session.OnForm<Rd5Tp5ExportForm>(f =>
     {
         Session.Control<Button>(f, "btnCorrSurf").PerformClick();
         Session.Control<ComboBox>(f, "cbProf").SelectedItem = "Road FG";
         Session.Control<TextBox>(f, "tbRD5").Text = rd5;
         Session.Control<TextBox>(f, "tbTP5").Text = tp5;
+        Session.Validate(Session.Control<TextBox>(f, "tbRD5"));
         Session.Validate(Session.Control<TextBox>(f, "tbTP5"));
-        Session.Control<RadioButton>(f, "radioBtnVertDist").Checked = vertical;
+        Session.Control<RadioButton>(f, "radioBtnVertDist").PerformClick();
+        if (!vertical) Session.Control<RadioButton>(f, "radioBtnSlope").PerformClick();
+        checkedModes = string.Join(",", new[] { "radioBtnSlope", "radioBtnVertDist" }.Where(n => Session.Control<RadioButton>(f, n).Checked));
         Session.Control<Button>(f, "btnOK").PerformClick();
     });
 
@@ -114,6 +120,14 @@ public class WeltatorTests
         Assert.Equal(new[] { "TH,1,3,6", "TS,3.162,1.000,1,DaylightL" }, System.IO.File.ReadAllLines(dir + "/Typical_Left.tp5.txt"));
         Assert.Equal(new[] { "TH,1,2.000,4.000", "TS,6.708,3.000,1,DaylightR" }, System.IO.File.ReadAllLines(dir + "/Wide_Right.tp5.txt"));
         Assert.Equal(new[] { "TH,1,3,6", "TS,3.162,1.000,1,DaylightL" }, System.IO.File.ReadAllLines(dir + "/Wide_Left.tp5.txt"));
+        Assert.Equal("radioBtnVertDist", checkedModes);
+
+        // In slope mode each link gives its rise over run, whichever side it falls to.
+        Export(dir + "/road.rd5", dir);
+        Session.Run("Rd5Tp5Export", "90");
+        Assert.Equal("radioBtnSlope", checkedModes);
+        Assert.Equal("TS,4.472,0.500,0,DaylightR", System.IO.File.ReadAllLines(dir + "/Typical_Right.tp5.txt")[1]);
+        Assert.Equal("TS,3.162,0.333,0,DaylightL", System.IO.File.ReadAllLines(dir + "/Typical_Left.tp5.txt")[1]);
     }
 
     [Fact]
@@ -121,6 +135,7 @@ public class WeltatorTests
     {
         Session.Open("rd5.txt");
         var shown = "";
+        System.IO.File.Delete(".rd5");
         Export("", "/tmp");
         Session.OnForm("MessageBoxForm", f =>
         {
@@ -129,6 +144,7 @@ public class WeltatorTests
         });
         Session.Run("Rd5Tp5Export");
         Assert.Contains("Select an alignment, a profile and a corridor", shown);
+        Assert.False(System.IO.File.Exists(".rd5"));
     }
 
     private static void SampleSections() => Session.OnForm<SampleSectionsForm>(f =>

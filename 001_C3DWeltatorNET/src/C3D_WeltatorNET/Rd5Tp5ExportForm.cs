@@ -348,7 +348,7 @@ namespace C3D_WeltatorNET
                                     // The mode flag is '0' for slope and '1' for vertical
                                     // distance.
                                     if (radioBtnSlope.Checked == true)
-                                        ver = Math.Atan(p1.GetVectorTo(p2).GetAngleTo(new Vector3d(0, 1, 0)));
+                                        ver = Math.Abs(Math.Tan(p1.GetVectorTo(p2).GetAngleTo(new Vector3d(0, 1, 0))));
                                     else
                                     {
                                         // Abs drops the sign, so rising and falling links give the
@@ -447,7 +447,7 @@ namespace C3D_WeltatorNET
                                     double ver = 0;
                                     char v = '0';
                                     if (radioBtnSlope.Checked == true)
-                                        ver = Math.Atan(p1.GetVectorTo(p2).GetAngleTo(new Vector3d(0, 1, 0)));
+                                        ver = Math.Abs(Math.Tan(p1.GetVectorTo(p2).GetAngleTo(new Vector3d(0, 1, 0))));
                                     else
                                     {
                                         ver = Math.Abs(p1.Z - p2.Z);
@@ -594,12 +594,14 @@ namespace C3D_WeltatorNET
 
         private void radioBtnSlope_CheckedChanged(object sender, EventArgs e)
         {
-            radioBtnVertDist.Checked = false;
+            if (radioBtnSlope.Checked)
+                radioBtnVertDist.Checked = false;
         }
 
         private void radioBtnVertDist_CheckedChanged(object sender, EventArgs e)
         {
-            radioBtnSlope.Checked = false;
+            if (radioBtnVertDist.Checked)
+                radioBtnSlope.Checked = false;
         }
 
         private void btnTP5_Click(object sender, EventArgs e)
@@ -627,14 +629,14 @@ namespace C3D_WeltatorNET
         {
             // Typed paths get the same trailing backslash, but only once the box passes validation
             // on losing focus.
-            if(!tbTP5.Text.EndsWith(@"\"))
+            if(tbTP5.Text != "" && !tbTP5.Text.EndsWith(@"\"))
                 tbTP5.Text+=@"\";
         }
 
         private void tbRD5_Validated(object sender, EventArgs e)
         {
             // EndsWith is case-sensitive, so a name ending in ".RD5" still gets ".rd5" appended.
-            if (!tbRD5.Text.EndsWith(@".rd5"))
+            if (tbRD5.Text != "" && !tbRD5.Text.EndsWith(@".rd5"))
                 tbRD5.Text += @".rd5";
         }
 

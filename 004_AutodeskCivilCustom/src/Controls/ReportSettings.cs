@@ -104,7 +104,7 @@ namespace Autodesk.Civil.Custom.Controls
         {
             get
             {
-                string name = ParentForm != null ? ParentForm.Name : Name;
+                string name = ParentForm != null ? ParentForm.GetType().Name : Name;
                 return Path.Combine(Path.GetTempPath(), name + ".html");
             }
         }
