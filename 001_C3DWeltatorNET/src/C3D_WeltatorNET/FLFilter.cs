@@ -75,8 +75,8 @@ namespace C3D_WeltatorNET
                 {
                     // get the transaction manager
                     transactionManager = C3DUtilities.WorkingDB.TransactionManager;
-                    transaction = transactionManager.StartTransaction();
-
+                    using (transaction = transactionManager.StartTransaction())
+                    {
                     FeatureLine featureLine = transaction.GetObject(id, OpenMode.ForRead) as FeatureLine;
 
                     // The name test is case-sensitive, because no RegexOptions are given.
@@ -87,6 +87,7 @@ namespace C3D_WeltatorNET
                     }
 
                     transaction.Commit();
+                    }
                 }
                 // The singular text is used only for exactly 1. A count of 0 gets the plural text.
                 lblStatus.Text = string.Format("\n{0} {1}", filteredIds.Count, filteredIds.Count == 1 ? LocalizedStrings.Common_Form_Status1 : LocalizedStrings.Common_Form_Status2);
@@ -141,7 +142,8 @@ namespace C3D_WeltatorNET
 
             // get the transaction manager
             transactionManager = C3DUtilities.WorkingDB.TransactionManager;
-            transaction = transactionManager.StartTransaction();
+            using (transaction = transactionManager.StartTransaction())
+            {
             for (int i = 0; i < filteredIds.Count; i++)
             {
                 // The import takes COM entities, so each id is turned into its AcadObject wrapper
@@ -150,6 +152,7 @@ namespace C3D_WeltatorNET
                 ImportBreaklines.breaklineEntities.SetValue(featureLine, i);
             }
             transaction.Commit();
+            }
         }
 
         private void cbLayer_KeyDown(object sender, KeyEventArgs e)
