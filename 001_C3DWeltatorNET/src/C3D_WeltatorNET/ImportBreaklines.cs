@@ -121,7 +121,7 @@ namespace C3D_WeltatorNET
 
             if (strTokens.Length == 1)
             {
-                if (isNumeric(strTokens[0]))
+                if (strTokens[0].Length > 0 && isNumeric(strTokens[0]))
                 {
                     s = strTokens[0];
                 }
@@ -174,7 +174,7 @@ namespace C3D_WeltatorNET
 
             if (strTokens.Length == 1)
             {
-                if (isNumeric(strTokens[0]))
+                if (strTokens[0].Length > 0 && isNumeric(strTokens[0]))
                 {
                     s = strTokens[0];
                 }
