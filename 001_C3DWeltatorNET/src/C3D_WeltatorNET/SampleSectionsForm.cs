@@ -78,8 +78,7 @@ namespace C3D_WeltatorNET
         /// <summary>
         /// Collects alignments from every site plus siteless ones, and every sample line group of
         /// those alignments. Both dictionaries are keyed by name, so Dictionary.Add throws on a
-        /// duplicate alignment name. It also throws on a duplicate sample line group name, even
-        /// across different alignments.
+        /// duplicate alignment name. A duplicate sample line group name keeps the last group read.
         /// </summary>
         private void GetData()
         {
@@ -122,10 +121,25 @@ namespace C3D_WeltatorNET
                 foreach (ObjectId sid in SLGids)
                 {
                     SampleLineGroup sg = ts.GetObject(sid, OpenMode.ForRead) as SampleLineGroup;
-                    m_SLGs.Add(sg.Name, sg);
+                    m_SLGs[sg.Name] = sg;
                 }
                 ts.Commit();
             }
+        }
+
+        private SampleLineGroup GetSelectedSLG()
+        {
+            SampleLineGroup found = null;
+            tm = C3DUtilities.WorkingDB.TransactionManager;
+            ts = tm.StartTransaction();
+            foreach (ObjectId sid in m_alignments[this.cbAlign.Text].GetSampleLineGroupIds())
+            {
+                SampleLineGroup sg = ts.GetObject(sid, OpenMode.ForRead) as SampleLineGroup;
+                if (sg.Name == this.cbSLG.Text)
+                    found = sg;
+            }
+            ts.Commit();
+            return found;
         }
 
         private void btnAlign_Click(object sender, EventArgs e)
@@ -371,16 +385,18 @@ namespace C3D_WeltatorNET
 
                 AECC.AeccSurfaces surfaces = C3DUtilities.m_oAeccDb.Surfaces;
                 AECC.AeccSectionStyle sectionStyle = C3DUtilities.m_oAeccDb.SectionStyles[0];
-                // The sample line group is found by the combo text, so the combo entries must
-                // match the keys stored in m_SLGs.
-                AECC.AeccSampleLineGroup sampleLineGroup = ((this.m_SLGs[this.cbSLG.Text]).AcadObject as AECC.AeccSampleLineGroup);
+                // The sample line group is found by the combo text among the groups of the
+                // selected alignment.
+                AECC.AeccSampleLineGroup sampleLineGroup = ((GetSelectedSLG()).AcadObject as AECC.AeccSampleLineGroup);
                 AECC.AeccSampledSurface sampledSrf = sampleLineGroup.SampledSurfaces.Add(surfaces[surface.Name], sectionStyle);
                 sampledSrf.Sample = true;
                 sampledSrf.UpdateMode = AECC.AeccSectionStateType.aeccSectionStateDynamic;
                 sampleLineGroup.CreateSectionsAtSampleLines();
             }
-            catch
+            catch (System.Exception ex)
             {
+                System.Windows.Forms.MessageBox.Show(ex.Message);
+                this.DialogResult = System.Windows.Forms.DialogResult.None;
             }
             // Any exception from contour adding or sampling is caught above, so the temporary
             // surface is still deleted and COM released.
