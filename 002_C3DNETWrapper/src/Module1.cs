@@ -101,6 +101,10 @@ internal class Module1
         {
             result = 0;
         }
+        finally
+        {
+            pTransaction?.Dispose();
+        }
 
         return result;
     }
@@ -111,7 +115,7 @@ internal class Module1
         var objectID = GetObjectIdFromHandle(*((char**) t));
         var db = HostApplicationServices.WorkingDatabase;
         var pTM = db.TransactionManager;
-        var pTransaction = pTM.StartTransaction();
+        using var pTransaction = pTM.StartTransaction();
         var pDBObj = pTransaction.GetObject(objectID, OpenMode.ForWrite);
         var alignment = pDBObj as Alignment;
         result = 0;
@@ -143,10 +147,17 @@ internal class Module1
         doc = documents.MdiActiveDocument;
         database = doc.Database;
         tm = database.TransactionManager.StartTransaction();
-        // The handle text is parsed as hexadecimal, so for example "1A3" gives handle 419.
-        result = database.GetObjectId(false,
-            new Handle(long.Parse(str, NumberStyles.AllowHexSpecifier)), 0);
-        tm.Commit();
+        try
+        {
+            // The handle text is parsed as hexadecimal, so for example "1A3" gives handle 419.
+            result = database.GetObjectId(false,
+                new Handle(long.Parse(str, NumberStyles.AllowHexSpecifier)), 0);
+            tm.Commit();
+        }
+        finally
+        {
+            tm.Dispose();
+        }
         var native_result = result;
         return native_result;
     }
