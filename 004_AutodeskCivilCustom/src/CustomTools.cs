@@ -114,7 +114,7 @@ namespace Autodesk.Civil.Custom
                         foreach (ObjectId align_id in aln_ids)
                         {
                             Autodesk.Civil.Land.DatabaseServices.Alignment thisAlignment =
-                                (Autodesk.Civil.Land.DatabaseServices.Alignment)tr.GetObject(align_id, OpenMode.ForWrite);
+                                (Autodesk.Civil.Land.DatabaseServices.Alignment)tr.GetObject(align_id, OpenMode.ForRead);
                             ObjectIdCollection prof_ids = thisAlignment.GetProfileIds();
                             if (prof_ids.Count > 0)
                             {
