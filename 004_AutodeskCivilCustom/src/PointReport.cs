@@ -228,7 +228,7 @@ namespace Autodesk.Civil.Custom
                                     }
                                     catch
                                     {
-                                        pData[jj].Add(strLatitude);
+                                        pData[jj].Add(" ");
                                     }
                                     break;
 
@@ -240,7 +240,7 @@ namespace Autodesk.Civil.Custom
                                     }
                                     catch
                                     {
-                                        pData[jj].Add(strLongitude);
+                                        pData[jj].Add(" ");
                                     }
                                     break;
 
@@ -294,8 +294,9 @@ namespace Autodesk.Civil.Custom
                         jj++;
                     }
                 }
-                catch
+                catch (Exception ex)
                 {
+                    MessageBox.Show(ex.Message);
                 }
             }
 
@@ -313,7 +314,7 @@ namespace Autodesk.Civil.Custom
             wr.TrEnd();
 
             //render table data
-            for (int i = 0; point_numbers != null && i < point_numbers.Length; i++)
+            for (int i = 0; pData != null && i < pData.Length && pData[i] != null; i++)
             {
                 wr.TrBegin();
                 foreach (string ss in pData[i])
