@@ -57,7 +57,7 @@ namespace Autodesk.Civil.Custom
             GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Site, LocalizedStrings.SurveyFigureReport_Html_Site);
             reportSettings.AddPropertyRow(LocalizedStrings.SurveyFigureReport_Style, LocalizedStrings.SurveyFigureReport_Html_Style, false);
             GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Style, LocalizedStrings.SurveyFigureReport_Html_Style);
-            GridViewFigureList.Columns[LocalizedStrings.SurveyFigureReport_Html_Style].Visible = false;
+            GridViewFigureList.Columns[LocalizedStrings.SurveyFigureReport_Style].Visible = false;
             reportSettings.AddPropertyRow(LocalizedStrings.SurveyFigureReport_Layer, LocalizedStrings.SurveyFigureReport_Html_Layer, true);
             GridViewFigureList.Columns.Add(LocalizedStrings.SurveyFigureReport_Layer, LocalizedStrings.SurveyFigureReport_Html_Layer);
             reportSettings.AddPropertyRow(LocalizedStrings.SurveyFigureReport_Nodes, LocalizedStrings.SurveyFigureReport_Html_Nodes, true);
