@@ -55,7 +55,7 @@ namespace Autodesk.Civil.Custom.Utilities
                         foreach (ObjectId aliId in aliIds)
                         {
                             //open the alignment and read its name.
-                            Alignment align = (Alignment)trans.GetObject(aliId, OpenMode.ForWrite);
+                            Alignment align = (Alignment)trans.GetObject(aliId, OpenMode.ForRead);
                             cAliList.Add(align.Name.ToString());
                         }//foreach
                     }
@@ -207,9 +207,8 @@ namespace Autodesk.Civil.Custom.Utilities
         /// </summary>
         internal static Autodesk.Civil.Land.DatabaseServices.Alignment RetrieveAlignmentObjectFromName(string alignmentName)
         {
-            // If the name is not found, the loop ends with align holding the last alignment read,
-            // not null; a null result comes only when there are no alignments or the first read
-            // fails.
+            // If the name is not found, or reading an alignment fails before a match, null is
+            // returned.
             Autodesk.Civil.Land.DatabaseServices.Alignment align = null;
 
             CivilDocument civilDoc = CivilApplication.ActiveDocument;
@@ -230,14 +229,15 @@ namespace Autodesk.Civil.Custom.Utilities
                         foreach (ObjectId aliId in aliIds)
                         {
                             //open the alignment and compare its name.
-                            align = (Autodesk.Civil.Land.DatabaseServices.Alignment)trans.GetObject(aliId, OpenMode.ForWrite);
+                            Autodesk.Civil.Land.DatabaseServices.Alignment candidate = (Autodesk.Civil.Land.DatabaseServices.Alignment)trans.GetObject(aliId, OpenMode.ForRead);
                             // Exact, case-sensitive match; the first alignment with that name
                             // wins.
-                            if (alignmentName == align.Name) break;
+                            if (alignmentName == candidate.Name) { align = candidate; break; }
                         }//foreach
                     }
-                    catch
+                    catch (System.Exception e)
                     {
+                        doc.Editor.WriteMessage("\n" + e.Message);
                     }
                     trans.Commit();
 
@@ -278,7 +278,7 @@ namespace Autodesk.Civil.Custom.Utilities
                     sStaDelimiter = "-";
                     break;
                 case Autodesk.AECC.Interop.Land.AeccStationDelimiterCharacterType.AeccPlusSignWithSpaces:
-                    sStaDelimiter = "+";
+                    sStaDelimiter = " + ";
                     break;
                 case Autodesk.AECC.Interop.Land.AeccStationDelimiterCharacterType.AeccUnderscore:
                     sStaDelimiter = "_";
