@@ -29,22 +29,22 @@ namespace Autodesk.Civil.Custom.Utilities
         {
             foreach (string s in GetSectionStyles())
             {
-                ComboSectionStyle.Items.Add(s);
+                if (s != null) ComboSectionStyle.Items.Add(s);
             }
             foreach (string s in GetSectionViewStyles())
             {
-                ComboSectionViewStyle.Items.Add(s);
+                if (s != null) ComboSectionViewStyle.Items.Add(s);
             }
             foreach (string s in GetSectionViewBandStyleSets())
             {
-                ComboBandStyleSet.Items.Add(s);
+                if (s != null) ComboBandStyleSet.Items.Add(s);
             }
 
             // Preselects the alphabetically first name in each list, so pressing OK without
             // touching a combo still returns a value.
-            ComboSectionStyle.SelectedIndex = 0;
-            ComboSectionViewStyle.SelectedIndex = 0;
-            ComboBandStyleSet.SelectedIndex = 0;
+            if (ComboSectionStyle.Items.Count > 0) ComboSectionStyle.SelectedIndex = 0;
+            if (ComboSectionViewStyle.Items.Count > 0) ComboSectionViewStyle.SelectedIndex = 0;
+            if (ComboBandStyleSet.Items.Count > 0) ComboBandStyleSet.SelectedIndex = 0;
 
         }
 
