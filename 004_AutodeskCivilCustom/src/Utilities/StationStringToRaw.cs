@@ -83,7 +83,7 @@ namespace Autodesk.Civil.Custom.Utilities
             stationDelimiter = "+";
 
             // Before parsing, the delimiter is stripped out, so with "+" the text "12+34.50"
-            // becomes "1234.50". Pipe maps to "+" here, not "|".
+            // becomes "1234.50". Pipe maps to "|".
             switch (settingsStation.StationDelimiterCharacter.Value)
             {
                 case AeccStationDelimiterCharacterType.aeccCharacterPlus:
@@ -93,7 +93,7 @@ namespace Autodesk.Civil.Custom.Utilities
                     stationDelimiter = "-";
                     break;
                 case AeccStationDelimiterCharacterType.aeccCharacterPipe:
-                    stationDelimiter = "+";
+                    stationDelimiter = "|";
                     break;
                 case AeccStationDelimiterCharacterType.aeccCharacterUnderscore:
                     stationDelimiter = "_";
