@@ -270,6 +270,14 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void UpgradeOpen() => database?.TransactionManager.TopTransaction?.Saving(this);
         public void Close() { }
         public void Cancel() { }
+
+        /// <summary>A copy of the object that belongs to no drawing.</summary>
+        public object Clone()
+        {
+            var copy = (DBObject)MemberwiseClone();
+            copy.database = null; copy.handle = 0; copy.face = null;
+            return copy;
+        }
         public override void Dispose() { }
 
         /// <summary>The DXF name that selection filters compare.</summary>

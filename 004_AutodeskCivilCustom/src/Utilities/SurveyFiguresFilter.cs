@@ -431,9 +431,9 @@ namespace Autodesk.Civil.Custom.Utilities
                         }
                         else
                         {
-                            // The entity is opened inside a transaction that is then committed.
-                            // The returned object is used after the transaction has ended.
-                            Entity resultEnt = (Entity)myT.GetObject(per.ObjectId, OpenMode.ForRead);
+                            // A copy of the entity is kept, as the entity itself is closed when
+                            // the transaction ends and the copy is read after that.
+                            Entity resultEnt = (Entity)myT.GetObject(per.ObjectId, OpenMode.ForRead).Clone();
                             areaObject = resultEnt;
                         }
 
