@@ -691,7 +691,7 @@ namespace Autodesk.Civil.Custom
                             foreach (Baseline selBaseLine in selCorridor.Baselines)
                             {
                                 //find the reference alignment
-                                Alignment oTargetAlignment = (Alignment)trans.GetObject(selBaseLine.AlignmentId, OpenMode.ForWrite);
+                                Alignment oTargetAlignment = (Alignment)trans.GetObject(selBaseLine.AlignmentId, OpenMode.ForRead);
 
                                 if (oAlignment.Name == oTargetAlignment.Name)
                                 {

@@ -50,9 +50,7 @@ namespace Autodesk.Civil.Custom
                         Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection alignmentIds = civDoc.GetAlignmentIds();
                         foreach (Autodesk.AutoCAD.DatabaseServices.ObjectId objectId in alignmentIds)
                         {
-                            // Objects are opened for write inside this transaction, which is why
-                            // the document is locked around it.
-                            Autodesk.Civil.Land.DatabaseServices.Alignment alignment = (Autodesk.Civil.Land.DatabaseServices.Alignment)ad2C3DTrans.GetObject(objectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite);
+                            Autodesk.Civil.Land.DatabaseServices.Alignment alignment = (Autodesk.Civil.Land.DatabaseServices.Alignment)ad2C3DTrans.GetObject(objectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead);
 
                             String[] result = null;
 

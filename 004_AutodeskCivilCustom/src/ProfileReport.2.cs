@@ -83,7 +83,7 @@ namespace Autodesk.Civil.Custom
                         foreach (ObjectId alignmentId in alignmentIds)
                         {
                             // Get the alignment object
-                            Alignment alignmentObj = (Alignment)tr.GetObject(alignmentId, OpenMode.ForWrite);
+                            Alignment alignmentObj = (Alignment)tr.GetObject(alignmentId, OpenMode.ForRead);
 
                             // Get the profile ids
                             ObjectIdCollection profileIds = alignmentObj.GetProfileIds();
