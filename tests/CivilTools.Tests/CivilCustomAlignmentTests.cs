@@ -52,6 +52,28 @@ public class CivilCustomAlignmentTests
     }
 
     [Fact]
+    public void AlignPointsReport_takes_a_station_typed_with_the_drawings_pipe_delimiter()
+    {
+        var drawing = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(drawing, "SettingsAmbient 1 StationDelimiter=aeccCharacterPipe\n" + System.IO.File.ReadAllText(Session.Drawing("alignpoints.txt")));
+        Session.Open(drawing);
+        string[] refused = null;
+        string typed = null;
+        Session.OnForm<HorizontalAlignmentReport>(f =>
+        {
+            var grid = Session.Control<DataGridView>(f, "GridViewAlignmentList");
+            Session.Control<Button>(f, "btnSelectFromDrawing").PerformClick(); // picks Route
+            refused = Session.Messages(() => Edit(grid, 0, "StartingStation", "21|00")).ToArray();
+            typed = (string)grid.Rows[0].Cells["StartingStation"].Value;
+            f.Close();
+        });
+        Session.Run("AlignPointsReport", "20");
+        System.IO.File.Delete(drawing);
+        Assert.Empty(refused);
+        Assert.Equal("21|00.00", typed);
+    }
+
+    [Fact]
     public void ProfGeomReport_gives_each_vertical_curves_K_and_its_sight_distance_violations()
     {
         Session.Open("profgeom.txt");

@@ -82,6 +82,26 @@ public class WeltatorTests
         Assert.Single(Session.Saved("SurfaceBreakline"));
     }
 
+    [Fact]
+    public void An_emptied_distance_box_gets_its_last_value_back()
+    {
+        Session.Open("breaklines.txt");
+        string dist = null;
+        Session.OnForm<ImportBreaklines>(f =>
+        {
+            var box = Session.Control<TextBox>(f, "tbDist");
+            box.Text = "";
+            try
+            {
+                Session.Validate(box);
+                dist = box.Text;
+            }
+            finally { Session.Control<Button>(f, "btnCancel").PerformClick(); }
+        });
+        Session.Run("ImportBreaklines");
+        Assert.Equal("15.000'", dist);
+    }
+
     // The mode buttons checked after the click on one of them.
     private static string checkedModes;
 
@@ -166,6 +186,20 @@ public class WeltatorTests
         // Across the contours at offsets -30, 0 and 30, and the triangle edges between them.
         Assert.All(sections, s => Assert.Equal("Section 70 SurfaceName=d22_tmpSurface Points=-30,100;-15,101;0,102;15,101.5;30,101", s));
         Assert.Empty(Session.Saved("TinSurface"));
+    }
+
+    [Fact]
+    public void SampleSections_samples_the_group_of_the_chosen_alignment_where_another_has_a_group_of_that_name()
+    {
+        var drawing = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(drawing, System.IO.File.ReadAllText(Session.Drawing("sections.txt")) +
+            "Alignment 80 Name=Side\nAlignmentLine 80 StartPoint=0,400 EndPoint=300,400\nSampleLineGroup 90 Name=SLG1 AlignmentId=80\n" +
+            "SampleLine 90 Name=SL-100 Station=100 LeftWidth=40 RightWidth=40\n");
+        Session.Open(drawing);
+        SampleSections();
+        Session.Run("SampleSections", "40 41 42", "");
+        System.IO.File.Delete(drawing);
+        Assert.Equal(new[] { "70", "70", "70" }, Session.Saved("Section").Select(s => s.Split(' ')[1]));
     }
 
     [Fact]
