@@ -130,8 +130,7 @@ internal class Module1
 
         pTransaction.Commit();
         // The return value equals the number of stations removed, 0 for an empty collection.
-        var native_result = result;
-        return native_result;
+        return result;
     }
 
     internal unsafe static ObjectId GetObjectIdFromHandle(char* handle)
@@ -158,7 +157,6 @@ internal class Module1
         {
             tm.Dispose();
         }
-        var native_result = result;
-        return native_result;
+        return result;
     }
 }
