@@ -84,7 +84,7 @@ namespace C3D_WeltatorNET
         {
             CivilDocument doc = C3DUtilities.ActiveDoc;
             tm = db.TransactionManager;
-            ObjectIdCollection sitelessAlignIds = new ObjectIdCollection();
+            ObjectIdCollection allAlignIds = new ObjectIdCollection();
             ObjectIdCollection alignIds;
             ObjectIdCollection siteIds = doc.GetSiteIds();
 	        foreach(ObjectId siteId in siteIds)
@@ -95,17 +95,17 @@ namespace C3D_WeltatorNET
                 alignIds = st.GetAlignmentIds();
                 foreach (ObjectId alignId in alignIds)
                 {
-                    sitelessAlignIds.Add(alignId);
+                    allAlignIds.Add(alignId);
                 }
 	        }
 
             alignIds = doc.GetSitelessAlignmentIds();
 	        foreach(ObjectId alignId in alignIds)
 	        {
-                sitelessAlignIds.Add(alignId);
+                allAlignIds.Add(alignId);
 	        }
 
-	        foreach(ObjectId alignId in sitelessAlignIds)
+	        foreach(ObjectId alignId in allAlignIds)
             {
                 ts = tm.StartTransaction();
                 Alignment al = ts.GetObject(alignId, OpenMode.ForRead) as Alignment;
