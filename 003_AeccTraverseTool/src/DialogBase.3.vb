@@ -25,9 +25,9 @@ Partial Public Class DialogBase
         Dim sLine As String
         Dim sSplit As String()
         Dim sLegData As String()
-        Dim sNorthingString, sEastingString As String
+        Dim sEastingPOB, sNorthingPOB As String
         Dim spltCord() As String
-        Dim scStart, scEnd As String
+        Dim sEastingPOC, sNorthingPOC As String
         Dim oRowColor As System.Drawing.Color
         Dim dNorthPOB, dEastPOB As Double
         Dim sNString, sEString As String
@@ -62,14 +62,14 @@ Partial Public Class DialogBase
             Else
                 If sLine Like "*,*" Then
                     sSplit = Split(sLine, ",")
-                    sNorthingString = CDbl(sSplit(0)).ToString(g_formatCoordXY)
-                    sEastingString = CDbl(sSplit(1)).ToString(g_formatCoordXY)
-                    dataGridPoints.Item(3, 0).Value = sNorthingString
-                    dataGridPoints.Item(4, 0).Value = sEastingString
+                    sEastingPOB = CDbl(sSplit(0)).ToString(g_formatCoordXY)
+                    sNorthingPOB = CDbl(sSplit(1)).ToString(g_formatCoordXY)
+                    dataGridPoints.Item(3, 0).Value = sEastingPOB
+                    dataGridPoints.Item(4, 0).Value = sNorthingPOB
                     ' The point is built from the formatted strings, so it holds only the
                     ' precision of g_formatCoordXY. Example: format "0.00" turns 1000.1234 from
                     ' the file into 1000.12.
-                    g_Traverse.SetPOB(New Point3d(sNorthingString, sEastingString, 0), "")
+                    g_Traverse.SetPOB(New Point3d(sEastingPOB, sNorthingPOB, 0), "")
                 End If
             End If
 
@@ -84,11 +84,11 @@ Partial Public Class DialogBase
             Else
                 If sLine Like "*,*" Then
                     spltCord = Split(sLine, ",")
-                    scStart = CDbl(spltCord(0)).ToString(g_formatCoordXY)
-                    scEnd = CDbl(spltCord(1)).ToString(g_formatCoordXY)
-                    dataGridPoints.Item(3, 1).Value = scStart
-                    dataGridPoints.Item(4, 1).Value = scEnd
-                    g_Traverse.SetPOC(New Point3d(scStart, scEnd, 0), "")
+                    sEastingPOC = CDbl(spltCord(0)).ToString(g_formatCoordXY)
+                    sNorthingPOC = CDbl(spltCord(1)).ToString(g_formatCoordXY)
+                    dataGridPoints.Item(3, 1).Value = sEastingPOC
+                    dataGridPoints.Item(4, 1).Value = sNorthingPOC
+                    g_Traverse.SetPOC(New Point3d(sEastingPOC, sNorthingPOC, 0), "")
                 End If
             End If
 
