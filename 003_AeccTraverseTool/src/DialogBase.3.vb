@@ -29,8 +29,8 @@ Partial Public Class DialogBase
         Dim spltCord() As String
         Dim sEastingPOC, sNorthingPOC As String
         Dim oRowColor As System.Drawing.Color
-        Dim dNorthPOB, dEastPOB As Double
-        Dim sNString, sEString As String
+        Dim dStartAngle, dEndAngle As Double
+        Dim sStartAngle, sEndAngle As String
         Dim oValueCell As DataGridViewCheckBoxCell
         Dim iColumn As Integer
         Dim row As DataGridViewRow
@@ -149,14 +149,14 @@ Partial Public Class DialogBase
                     End If
                 End If
 
-                dNorthPOB = 0
-                dEastPOB = 0
-                sNString = ScaleRotateDataGridView.Item(2, 0).Value.ToString
-                sEString = ScaleRotateDataGridView.Item(4, 0).Value.ToString
+                dStartAngle = 0
+                dEndAngle = 0
+                sStartAngle = ScaleRotateDataGridView.Item(2, 0).Value.ToString
+                sEndAngle = ScaleRotateDataGridView.Item(4, 0).Value.ToString
                 ' The difference is stored only when both strings parse. Example: 10 and 25 give
                 ' 15, in whatever units GetAngleFromString returns.
-                If (Utilities.GetAngleFromString(sNString, dNorthPOB) AndAlso Utilities.GetAngleFromString(sEString, dEastPOB)) Then
-                    g_dblRotationAngle = dEastPOB - dNorthPOB
+                If (Utilities.GetAngleFromString(sStartAngle, dStartAngle) AndAlso Utilities.GetAngleFromString(sEndAngle, dEndAngle)) Then
+                    g_dblRotationAngle = dEndAngle - dStartAngle
                 End If
 
                 If Not CBool(ScaleRotateDataGridView.Item(0, 0).Value) Then
