@@ -298,14 +298,14 @@ Partial Public Class DialogBase
     Private Sub DeleteMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
         Try
 
-            Dim currPt As DataGridViewRow = gridTraverseData.CurrentRow
-            Dim iseg As Integer = currPt.Index
+            Dim currRow As DataGridViewRow = gridTraverseData.CurrentRow
+            Dim iseg As Integer = currRow.Index
 
             ' The last grid row is never offered for deletion.
             If (iseg < (gridTraverseData.RowCount - 1)) Then
                 Dim rez As MsgBoxResult = MsgBox(My.Resources.AECCTRT_STR_ARE_YOU_SURE_TO_DELETE_THE_ROW, MsgBoxStyle.YesNo, My.Resources.AECCTRT_STR_DELETE_ROW)
                 If rez = MsgBoxResult.Yes Then
-                    gridTraverseData.Rows.Remove(currPt)
+                    gridTraverseData.Rows.Remove(currRow)
                     UpdateFullTraverse(True)
                     g_Traverse.UpdatePolyline()
                 End If
@@ -496,37 +496,37 @@ Partial Public Class DialogBase
 
     Private Sub GridCalculatorButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GridCalculatorButton.Click
         Try
-            Dim currPt As DataGridViewRow = gridTraverseData.CurrentRow
+            Dim currRow As DataGridViewRow = gridTraverseData.CurrentRow
 
-            If currPt Is Nothing Then
+            If currRow Is Nothing Then
                 Exit Sub
             End If
 
             Dim myCurCalc As New CurveCalculator
             ' Column 3 is preferred as the import source, with False. Column 4 is used only when
             ' column 3 is empty, with True.
-            If currPt.Cells(3).Value.ToString() <> "" Then
-                myCurCalc.ImportData(currPt.Cells(3).Value.ToString, False)
-            ElseIf currPt.Cells(4).Value.ToString() <> "" Then
-                myCurCalc.ImportData(currPt.Cells(4).Value.ToString, True)
+            If currRow.Cells(3).Value.ToString() <> "" Then
+                myCurCalc.ImportData(currRow.Cells(3).Value.ToString, False)
+            ElseIf currRow.Cells(4).Value.ToString() <> "" Then
+                myCurCalc.ImportData(currRow.Cells(4).Value.ToString, True)
             End If
-            If currPt.Cells(2).Value.ToString() <> "" Then
-                myCurCalc.ChordText.Text = currPt.Cells(2).Value.ToString()
+            If currRow.Cells(2).Value.ToString() <> "" Then
+                myCurCalc.ChordText.Text = currRow.Cells(2).Value.ToString()
             End If
 
             If (myCurCalc.ShowDialog(Me) = DialogResult.OK) Then
                 ' Which cells get the calculator results depends on the row type. Line and Side
                 ' Shot rows get nothing written. Each write raises CellValueChanged, which
                 ' recomputes the leg.
-                If currPt.Cells(0).Value.ToString() = "Radial Curve" Then
-                    currPt.Cells(3).Value = myCurCalc.RadiusText.Text
-                    currPt.Cells(4).Value = myCurCalc.DeltaText.Text
-                ElseIf currPt.Cells(0).Value.ToString() = "Tangent Curve" Then
-                    currPt.Cells(3).Value = myCurCalc.RadiusText.Text
-                    currPt.Cells(4).Value = myCurCalc.DeltaText.Text
-                ElseIf currPt.Cells(0).Value.ToString() = "Chord Curve" Then
-                    currPt.Cells(2).Value = myCurCalc.ChordText.Text.ToString()
-                    currPt.Cells(3).Value = myCurCalc.RadiusText.Text.ToString()
+                If currRow.Cells(0).Value.ToString() = "Radial Curve" Then
+                    currRow.Cells(3).Value = myCurCalc.RadiusText.Text
+                    currRow.Cells(4).Value = myCurCalc.DeltaText.Text
+                ElseIf currRow.Cells(0).Value.ToString() = "Tangent Curve" Then
+                    currRow.Cells(3).Value = myCurCalc.RadiusText.Text
+                    currRow.Cells(4).Value = myCurCalc.DeltaText.Text
+                ElseIf currRow.Cells(0).Value.ToString() = "Chord Curve" Then
+                    currRow.Cells(2).Value = myCurCalc.ChordText.Text.ToString()
+                    currRow.Cells(3).Value = myCurCalc.RadiusText.Text.ToString()
                 End If
 
             End If
