@@ -258,9 +258,9 @@ gparse:
 
             Dim CogoPT As PointEntity = Nothing
             Dim id As ObjectId
-            Dim db As Document = _
+            Dim acDoc As Document = _
                 Application.DocumentManager.MdiActiveDocument
-            Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
+            Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = acDoc.TransactionManager
             Using tr As Transaction = tm.StartTransaction()
                 For Each id In ids
                     CogoPT = tr.GetObject(id, OpenMode.ForRead)
