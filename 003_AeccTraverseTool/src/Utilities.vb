@@ -642,15 +642,15 @@ gparse:
             Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
 
             Using trans As Transaction = tm.StartTransaction()
-                Dim pNewLayer As LayerTable = tm.GetObject(db.LayerTableId, OpenMode.ForRead, False)
+                Dim acLyrTbl As LayerTable = tm.GetObject(db.LayerTableId, OpenMode.ForRead, False)
                 Dim ids As ObjectIdCollection = New ObjectIdCollection()
                 Dim id As ObjectId = Nothing
-                If pNewLayer.Has(sLayer) Then id = pNewLayer.Item(sLayer)
+                If acLyrTbl.Has(sLayer) Then id = acLyrTbl.Item(sLayer)
                 If Not (id.IsValid) Then
                     Dim acLyrTblRec As LayerTableRecord = New LayerTableRecord()
                     acLyrTblRec.Name = sLayer
-                    pNewLayer.UpgradeOpen()
-                    id = pNewLayer.Add(acLyrTblRec)
+                    acLyrTbl.UpgradeOpen()
+                    id = acLyrTbl.Add(acLyrTblRec)
                     tm.AddNewlyCreatedDBObject(acLyrTblRec, True)
                 End If
                 trans.Commit()
