@@ -552,12 +552,12 @@ gparse:
             End If
 
             ' Anything else goes to the expression evaluator. An evaluation error returns False.
-            Dim sho As New FloatMathApp()
+            Dim evaluator As New FloatMathApp()
             If Not (strCurDistance Like "(*) then") Then
                 strCurDistance = "(" & strCurDistance & ")"
             End If
             Try
-                dblDistance = sho.EvalNumExpr(strCurDistance, 0, 0)
+                dblDistance = evaluator.EvalNumExpr(strCurDistance, 0, 0)
             Catch
                 Return False
             End Try
