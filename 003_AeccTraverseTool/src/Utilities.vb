@@ -513,15 +513,15 @@ gparse:
             ' wins, so + beats -, / and *.
             If UCase(strCurDistance) Like "*TO*" Then
                 Dim op As String = ""
-                Dim nk As String = ""
+                Dim sNumber As String = ""
                 If (strCurDistance.Contains("*")) Then op = "*"
                 If (strCurDistance.Contains("/")) Then op = "/"
                 If (strCurDistance.Contains("-")) Then op = "-"
                 If (strCurDistance.Contains("+")) Then op = "+"
                 If op <> "" Then
-                    Dim iop() As String = strCurDistance.Split(op.ToCharArray)
-                    strCurDistance = iop(0)
-                    nk = iop(1)
+                    Dim operands() As String = strCurDistance.Split(op.ToCharArray)
+                    strCurDistance = operands(0)
+                    sNumber = operands(1)
                 End If
 
                 ' Without a space, curow(1) throws and the outer handler returns False.
@@ -543,10 +543,10 @@ gparse:
 
                 Select Case op
                     Case "" : ' Do Nothing
-                    Case "/" : dblDistance = dblDistance / CDbl(nk)
-                    Case "+" : dblDistance = dblDistance + CDbl(nk)
-                    Case "-" : dblDistance = dblDistance - CDbl(nk)
-                    Case "*" : dblDistance = dblDistance * CDbl(nk)
+                    Case "/" : dblDistance = dblDistance / CDbl(sNumber)
+                    Case "+" : dblDistance = dblDistance + CDbl(sNumber)
+                    Case "-" : dblDistance = dblDistance - CDbl(sNumber)
+                    Case "*" : dblDistance = dblDistance * CDbl(sNumber)
                 End Select
                 Return result
             End If
