@@ -476,15 +476,15 @@ gparse:
             ' result is in the drawing's distance unit, rounded to g_formatDist. Example: "10M" in
             ' a feet drawing is 10 × 3.28084 = 32.8084 before rounding.
             If UCase(strCurDistance) Like "*M" OrElse strCurDistance Like "*'" Then
-                Dim curow As String = strCurDistance
+                Dim sDistance As String = strCurDistance
                 ' Get the current document
                 Dim acCivDoc As Autodesk.Civil.ApplicationServices.CivilDocument = CivilApplication.ActiveDocument
                 Dim ambient As Settings.SettingsAmbient = _
                     acCivDoc.Settings.DrawingSettings.AmbientSettings
                 Dim sunits As String
-                Dim len As Integer = curow.Length
-                sunits = (curow.Substring(len - 1))
-                Dim sVal As String = (curow.Substring(0, len - 1))
+                Dim len As Integer = sDistance.Length
+                sunits = (sDistance.Substring(len - 1))
+                Dim sVal As String = (sDistance.Substring(0, len - 1))
                 If IsNumeric(sVal) Then
                     Dim dVal As Double = CDbl(sVal)
                     Dim uFrom As UnitsValue = _
@@ -524,12 +524,12 @@ gparse:
                     sNumber = operands(1)
                 End If
 
-                ' Without a space, curow(1) throws and the outer handler returns False.
-                Dim curow() As String = strCurDistance.Split(" ".ToCharArray)
+                ' Without a space, parts(1) throws and the outer handler returns False.
+                Dim parts() As String = strCurDistance.Split(" ".ToCharArray)
                 Dim result As Boolean
-                If UCase(curow(1)) = "TO" Then
-                    Dim Pt0 As Point3d = GetCogoPoint(curow(0))
-                    Dim Pt1 As Point3d = GetCogoPoint(curow(2))
+                If UCase(parts(1)) = "TO" Then
+                    Dim Pt0 As Point3d = GetCogoPoint(parts(0))
+                    Dim Pt1 As Point3d = GetCogoPoint(parts(2))
 
                     If Not (Pt0 = Nothing) AndAlso Not (Pt1 = Nothing) Then
                         dblDistance = Pt0.DistanceTo(Pt1)
