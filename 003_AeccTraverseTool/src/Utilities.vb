@@ -104,12 +104,12 @@ gparse:
                 Return True
             End If
 
-            Dim tmp() As String
+            Dim parts() As String
             ' Needs single spaces, so the third token is the second point name.
             If strDegrees Like "* TO *" Then
-                tmp = Split(strDegrees, " ")
-                Pt0 = GetCogoPoint(tmp(0))
-                Pt1 = GetCogoPoint(tmp(2))
+                parts = Split(strDegrees, " ")
+                Pt0 = GetCogoPoint(parts(0))
+                Pt1 = GetCogoPoint(parts(2))
 
                 ' GetCogoPoint returns the default Point3d on failure, and comparing with Nothing
                 ' tests for that default value (0,0,0).
