@@ -410,8 +410,8 @@ Public Class TraverseLeg
 
         ' The column order comes from a comma-separated setting of codes 1 to 6. An unrecognised
         ' code still emits an empty cell.
-        Dim angleorder() As String = Split(My.Settings.inputOrder, ",")
-        For Each oneColumn In angleorder
+        Dim columnOrder() As String = Split(My.Settings.inputOrder, ",")
+        For Each oneColumn In columnOrder
             Select Case oneColumn
                 Case "1"
                     htmlOut += "<td>" + iSide.ToString
@@ -463,9 +463,9 @@ Public Class TraverseLeg
         End If
         Dim oneColumn As String
         Dim htmlOut = "<tr>"
-        Dim angleorder() As String = Split(My.Settings.traverseOrder, ",")
+        Dim columnOrder() As String = Split(My.Settings.traverseOrder, ",")
         Dim sTemp As String
-        For Each oneColumn In angleorder
+        For Each oneColumn In columnOrder
             Select Case oneColumn
                 Case "1"
                     htmlOut += "<td>" + iSide.ToString
