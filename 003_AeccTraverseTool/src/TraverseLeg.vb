@@ -448,18 +448,18 @@ Public Class TraverseLeg
         Dim rotang As Double
         Dim sAng As String = ""
         Dim sAzm As String = ""
-        Dim sD As Double = 0.0
+        Dim dDist As Double = 0.0
         rotang = 0.0
         ' rotang stays 0.0, so the rotated branch differs only in taking the distance from vec
         ' rather than dLength.
         If Not bRotated Then
             sAng = RadianAngleToDegreeString(dDeflectionAngle, DialogBase.g_formatAnglePrec)
             sAzm = AngleToBearing(dDirection, DialogBase.g_formatDirectionPrec)
-            sD = dLength
+            dDist = dLength
         Else
             sAng = RadianAngleToDegreeString(dDeflectionAngle - rotang, DialogBase.g_formatAnglePrec)
             sAzm = AngleToBearing(dDirection - rotang, DialogBase.g_formatDirectionPrec)
-            sD = vec.Length
+            dDist = vec.Length
         End If
         Dim oneColumn As String
         Dim htmlOut = "<tr>"
@@ -481,7 +481,7 @@ Public Class TraverseLeg
                     sTextOut += sTemp.PadLeft(24)
                 Case "4"
                     htmlOut += "<td style=""text-align:right"">"
-                    sTemp = sD.ToString(DialogBase.g_sDistFormat)
+                    sTemp = dDist.ToString(DialogBase.g_sDistFormat)
                     htmlOut += sTemp
                     sTextOut += sTemp.PadLeft(24)
                 Case "5"
