@@ -39,22 +39,22 @@ Public Class TraverseLeg
     Protected gHost As Traverse
     Protected ic As IntegerCollection
     '***************************************************************
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
         Try
             ' gHost must be set before SetRawAngle/SetRawDistance, because parsing reports cell
             ' errors through gHost.g_Dialog.
             gHost = host
-            iSide = i
-            sCode = s1
-            SetRawAngle(s2)
-            SetRawDistance(s3)
-            sRawRadius = s4
-            sRawDelta = s5
-            sDesc = s6
-            bHoldSide = b1
+            iSide = side
+            sCode = code
+            SetRawAngle(rawAngle)
+            SetRawDistance(rawDistance)
+            sRawRadius = rawRadius
+            sRawDelta = rawDelta
+            sDesc = desc
+            bHoldSide = holdSide
 
             ' A code that matches none of these keeps the default eLine.
-            Select Case s1
+            Select Case code
                 Case "Line"
                     eSideType = SideType.eLine
                 Case "Tangent Curve"

@@ -10,8 +10,8 @@ Imports Autodesk.AutoCAD.GraphicsInterface
 Public Class TraverseLegLine
     Inherits TraverseLeg
 
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
-        MyBase.New(i, s1, s2, s3, s4, s5, s6, b1, host)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
+        MyBase.New(side, code, rawAngle, rawDistance, rawRadius, rawDelta, desc, holdSide, host)
     End Sub
 
     ''' <summary>
@@ -58,8 +58,8 @@ Public Class TraverseLegSideShot
     Inherits TraverseLegLine
     Public ePtSideShot As Point3d
 
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
-        MyBase.New(i, s1, s2, s3, s4, s5, s6, b1, host)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
+        MyBase.New(side, code, rawAngle, rawDistance, rawRadius, rawDelta, desc, holdSide, host)
     End Sub
 
     Public Overrides Function Compute(ByVal pStart As Point3d, ByVal lastAng As Double, ByVal bLastUnknown As Boolean) As Double
@@ -100,8 +100,8 @@ Public MustInherit Class TraverseLegCurve
     Public dDelta As Double
     Protected oArc As Arc
 
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
-        MyBase.New(i, s1, s2, s3, s4, s5, s6, b1, host)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
+        MyBase.New(side, code, rawAngle, rawDistance, rawRadius, rawDelta, desc, holdSide, host)
         oArc = New Arc
         gHost.g_tm.AddTransient(oArc, TransientDrawingMode.DirectTopmost, 0, ic)
     End Sub
@@ -181,8 +181,8 @@ End Class
 Public Class TraverseLegCurveTangent
     Inherits TraverseLegCurve
 
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
-        MyBase.New(i, s1, s2, s3, s4, s5, s6, b1, host)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
+        MyBase.New(side, code, rawAngle, rawDistance, rawRadius, rawDelta, desc, holdSide, host)
     End Sub
 
     Public Overrides Function Compute(ByVal pStart As Point3d, ByVal lastAng As Double, ByVal bLastUnknown As Boolean) As Double
@@ -202,8 +202,8 @@ End Class
 Public Class TraverseLegCurveChord
     Inherits TraverseLegCurve
 
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
-        MyBase.New(i, s1, s2, s3, s4, s5, s6, b1, host)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
+        MyBase.New(side, code, rawAngle, rawDistance, rawRadius, rawDelta, desc, holdSide, host)
     End Sub
 
     Private Function Finish(ByVal chordDirection As Double) As Double
@@ -230,8 +230,8 @@ End Class
 Public Class TraverseLegCurveRadial
     Inherits TraverseLegCurve
 
-    Public Sub New(ByVal i As Integer, ByVal s1 As String, ByVal s2 As String, ByVal s3 As String, ByVal s4 As String, ByVal s5 As String, ByVal s6 As String, ByVal b1 As Boolean, ByRef host As Traverse)
-        MyBase.New(i, s1, s2, s3, s4, s5, s6, b1, host)
+    Public Sub New(ByVal side As Integer, ByVal code As String, ByVal rawAngle As String, ByVal rawDistance As String, ByVal rawRadius As String, ByVal rawDelta As String, ByVal desc As String, ByVal holdSide As Boolean, ByRef host As Traverse)
+        MyBase.New(side, code, rawAngle, rawDistance, rawRadius, rawDelta, desc, holdSide, host)
     End Sub
 
     Public Overrides Function Compute(ByVal pStart As Point3d, ByVal lastAng As Double, ByVal bLastUnknown As Boolean) As Double
