@@ -346,7 +346,7 @@ Partial Public Class DialogBase
             ' row.
             gridTraverseData.EndEdit()
             If (isel > 0) Then
-                Dim rowAbove As DataGridViewRow = gridTraverseData.Rows(CType(isel - 1, Integer))
+                Dim rowAbove As DataGridViewRow = gridTraverseData.Rows(isel - 1)
                 Dim cRow As DataGridViewRow = gridTraverseData.CurrentRow
                 cRow.Selected = False
                 Dim i As Integer
@@ -383,7 +383,7 @@ Partial Public Class DialogBase
             ' Rows from index RowCount - 2 down stay put, so nothing is swapped with the last grid
             ' row.
             If (isel < (gridTraverseData.RowCount() - 2)) Then
-                Dim rowbelow As DataGridViewRow = gridTraverseData.Rows(CType(isel + 1, Integer))
+                Dim rowbelow As DataGridViewRow = gridTraverseData.Rows(isel + 1)
                 Dim cRow As DataGridViewRow = gridTraverseData.CurrentRow
                 cRow.Selected = False
                 Dim i As Integer
