@@ -415,8 +415,7 @@ Partial Public Class DialogBase
                 ' The selected rows are reversed in selection order. Each affects only its own
                 ' column 1, so the order does not matter.
                 For Each currSelectedRow In gridTraverseData.SelectedRows
-                    Dim isel As Integer = currSelectedRow.Index
-                    ReverseCell(isel)
+                    ReverseCell(currSelectedRow.Index)
                 Next
             Else
                 ReverseCell(gridTraverseData.CurrentRow.Index)

@@ -430,8 +430,7 @@ Partial Public Class DialogBase
         Try
             ' Restores black text, the grid's own font and an empty tooltip.
             gridTraverseData.Item(iColumn, irow).Style.ForeColor = Color.Black
-            Dim font1 As Font = gridTraverseData.Font
-            gridTraverseData.Item(iColumn, irow).Style.Font = font1
+            gridTraverseData.Item(iColumn, irow).Style.Font = gridTraverseData.Font
             gridTraverseData.Item(iColumn, irow).ToolTipText = ""
 
         Catch

@@ -120,8 +120,7 @@ Class FloatMathApp
                 iIndex = iIndex + 1
             Loop
 
-            Dim sSubExpr As String = sExpression.Substring(iStart, iIndex - iStart)
-            Return Double.Parse(sSubExpr)
+            Return Double.Parse(sExpression.Substring(iStart, iIndex - iStart))
         Else
             Return 0
         End If

@@ -360,8 +360,7 @@ gparse:
             Application.DocumentManager.MdiActiveDocument.Editor.GetAngle(opt)
 
         If res.Status = PromptStatus.OK Then
-            Dim brng As String = AngleToBearing(res.Value, iPrec)
-            Return brng
+            Return AngleToBearing(res.Value, iPrec)
         End If
         Return ""
     End Function
