@@ -368,7 +368,7 @@ Public Class TraverseLeg
     Public Overridable Sub SetAngle(ByVal lastAng As Double, ByVal bLastAngleUnknown As Boolean)
         Try
             'given a prior direction/azimuth and deflection angle, calculate its direction
-            If bLastAngleUnknown AndAlso eAngleType < 3 Then
+            If bLastAngleUnknown AndAlso eAngleType < AngleType.eBearing Then
                 MsgBox(My.Resources.AECCTRT_STR_ANGLE_CANNOT_BE_SPECIFIED_AFTER_UNKNOWN & vbCrLf & _
                       String.Format(My.Resources.AECCTRT_STR_ENTER_DIRECTION_AT_ROW, iSide), MsgBoxStyle.Critical, My.Resources.AECCTRT_STR_TRAVERSE_TOOL)
                 Return
