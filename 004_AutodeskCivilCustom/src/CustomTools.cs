@@ -12,7 +12,7 @@ using AeccUi = Autodesk.AECC.Interop.UiRoadway;
 using AeccUiSurvey = Autodesk.AECC.Interop.UiSurvey;
 using AU = Autodesk.AECC.Interop.UiRoadway;
 using Autodesk.Civil.Custom.Utilities;
-using Caliper = Autodesk.AECC.Interop.Land;
+using AeccLand = Autodesk.AECC.Interop.Land;
 using AcApp = Autodesk.AutoCAD.ApplicationServices.Application;
 
 namespace Autodesk.Civil.Custom
