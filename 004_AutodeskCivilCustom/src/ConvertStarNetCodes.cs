@@ -179,20 +179,20 @@ namespace Autodesk.Civil.Custom
             }
             // The descriptor goes right after the last coordinate: column 5 after NEZ in 3D,
             // column 4 after NE in 2D.
-            int elevationIndex;
+            int descriptorIndex;
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
             {
                 #region Set Elevation cell
                 FBKRow_Coordinate[4] = this.RowCurrentDAT[4];
                 #endregion Set Elevation cell
-                elevationIndex = 5;
+                descriptorIndex = 5;
             }
             else
             {
-                elevationIndex = 4;
+                descriptorIndex = 4;
             }
             #region Set descriptor
-            FBKRow_Coordinate[elevationIndex] = this.FindDescriptor(this.RowCurrentDAT);
+            FBKRow_Coordinate[descriptorIndex] = this.FindDescriptor(this.RowCurrentDAT);
             #endregion Set descriptor
             AddRow(FBKRow_Coordinate);
 
@@ -277,17 +277,17 @@ namespace Autodesk.Civil.Custom
             FBKRow_Coordinate[2] = this.ConvertDATAngleToFBKAngle(this.RowCurrentDAT[2].ToString());
             FBKRow_Coordinate[3] = this.ConvertDATAngleToFBKAngle(this.RowCurrentDAT[3].ToString());
             
-            int elevationIndex;
+            int descriptorIndex;
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
             {
                 FBKRow_Coordinate[4] = "0";
-                elevationIndex = 5;
+                descriptorIndex = 5;
             }
             else
             {
-                elevationIndex = 4;
+                descriptorIndex = 4;
             }
-            FBKRow_Coordinate[elevationIndex] = this.FindDescriptor(this.RowCurrentDAT);
+            FBKRow_Coordinate[descriptorIndex] = this.FindDescriptor(this.RowCurrentDAT);
             AddRow(FBKRow_Coordinate);
 
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
