@@ -231,11 +231,11 @@ namespace Autodesk.Civil.Custom
             #region Create STN row
             FBKRow_AngleDistance[0] = "STN";
             FBKRow_AngleDistance[1] = this.StationCurrent;
-            int instrumentHeightIndex = 2;
+            int descriptorIndex = 2;
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
             {
                 FBKRow_AngleDistance[2] = this.HeightInstrument;
-                instrumentHeightIndex = 3;
+                descriptorIndex = 3;
             }
             AddRow(FBKRow_AngleDistance);
             #endregion STN row
@@ -255,9 +255,9 @@ namespace Autodesk.Civil.Custom
             FBKRow_AngleDistance[2] = this.ConvertDATAngleToFBKAngle(this.RowCurrentDAT[2].ToString());
             FBKRow_AngleDistance[3] = this.RowCurrentDAT[3];
             // Sets the observation's descriptor column: 5 in 3D, 4 in 2D.
-            string zenithAngleOrVertDist = this.GetZenithAngleOrVertDist(this.RowCurrentDAT[4].ToString(), out instrumentHeightIndex);
+            string zenithAngleOrVertDist = this.GetZenithAngleOrVertDist(this.RowCurrentDAT[4].ToString(), out descriptorIndex);
             FBKRow_AngleDistance[4] = zenithAngleOrVertDist;
-            FBKRow_AngleDistance[instrumentHeightIndex] = this.FindDescriptor(this.RowCurrentDAT);
+            FBKRow_AngleDistance[descriptorIndex] = this.FindDescriptor(this.RowCurrentDAT);
             AddRow(FBKRow_AngleDistance);
             #endregion Create Observation Row
             // The sideshots taken from this setup follow it.
@@ -308,7 +308,7 @@ namespace Autodesk.Civil.Custom
         private void Convert_SS()
         {
             string[] angleDataStationSplit;
-            int instrumentHeightIndex;
+            int descriptorIndex;
             object[] FBKRow_AngleDistance;
             // Scans the whole DAT table on every call, so an SS row is matched wherever it sits in
             // the file; it is written after the first setup it matches only.
@@ -336,8 +336,8 @@ namespace Autodesk.Civil.Custom
                         FBKRow_AngleDistance[1] = angleDataStationSplit[2];
                         FBKRow_AngleDistance[2] = this.ConvertDATAngleToFBKAngle(dr[2].ToString());
                         FBKRow_AngleDistance[3] = dr[3];
-                        FBKRow_AngleDistance[4] = this.GetZenithAngleOrVertDist(dr[4].ToString(), out instrumentHeightIndex);
-                        FBKRow_AngleDistance[instrumentHeightIndex] = this.FindDescriptor(dr);
+                        FBKRow_AngleDistance[4] = this.GetZenithAngleOrVertDist(dr[4].ToString(), out descriptorIndex);
+                        FBKRow_AngleDistance[descriptorIndex] = this.FindDescriptor(dr);
                         AddRow(FBKRow_AngleDistance);
                         this.SideshotsWritten.Add(dr);
                     }
@@ -374,19 +374,19 @@ namespace Autodesk.Civil.Custom
         /// </summary>
         private void Convert_T()
         {
-            int instrumentHeightIndex;
+            int descriptorIndex;
             DataRow nextTargetDataRow = null;
             #region Create STN row
             object[] FBKRow_AngleDistance = new object[this.DATDataTable.Columns.Count];
             FBKRow_AngleDistance[0] = "STN";
             FBKRow_AngleDistance[1] = this.StationCurrent;
-            instrumentHeightIndex = 2;
+            descriptorIndex = 2;
             if (this.AdjustmentType == StarNetAdjustmentType.ThreeD)
             {
                 FBKRow_AngleDistance[2] = this.HeightInstrument;
-                instrumentHeightIndex = 3;
+                descriptorIndex = 3;
             }
-            FBKRow_AngleDistance[instrumentHeightIndex] = this.StationDescriptorCurrent;
+            FBKRow_AngleDistance[descriptorIndex] = this.StationDescriptorCurrent;
             AddRow(FBKRow_AngleDistance);
             #endregion Create STN row
             #region Create PRISM Row
@@ -415,9 +415,9 @@ namespace Autodesk.Civil.Custom
             }
             FBKRow_AngleDistance[2] = this.ConvertDATAngleToFBKAngle(this.RowCurrentDAT[2].ToString());
             FBKRow_AngleDistance[3] = this.RowCurrentDAT[3];
-            string zenithAngleOrVertDist = this.GetZenithAngleOrVertDist(this.RowCurrentDAT[4].ToString(), out instrumentHeightIndex);
+            string zenithAngleOrVertDist = this.GetZenithAngleOrVertDist(this.RowCurrentDAT[4].ToString(), out descriptorIndex);
             FBKRow_AngleDistance[4] = zenithAngleOrVertDist;
-            FBKRow_AngleDistance[instrumentHeightIndex] = this.FindDescriptor(nextTargetDataRow);
+            FBKRow_AngleDistance[descriptorIndex] = this.FindDescriptor(nextTargetDataRow);
             AddRow(FBKRow_AngleDistance);
 
             #endregion Create Observation Row
