@@ -430,8 +430,7 @@ namespace Autodesk.Civil.Custom
             // Then advance: the foresight becomes the next station and this T point becomes its
             // backsight. The heights come from the next target row when it has a slash pair.
             this.SetInstrumentAndTargetHeight(nextTargetDataRow);
-            string newStationCurrent = FBKRow_AngleDistance[1].ToString();
-            this.StationCurrent = newStationCurrent;
+            this.StationCurrent = FBKRow_AngleDistance[1].ToString();
             this.StationDescriptorCurrent = FindDescriptor(nextTargetDataRow);
             this.BacksightCurrent = this.RowCurrentDAT[1].ToString();
             #endregion Set BackSight
