@@ -736,7 +736,7 @@ namespace Autodesk.Civil.Custom {
                 // The duplicate sweep below depends on this order.
                 sortedPoints.Sort();
             } else {
-                int[] AeccSurveyFigureGroups = null;
+                int[] pointNumbers = null;
 
                 Autodesk.AECC.Interop.UiSurvey.IAeccSurveyDocument oAeccSurveyDoc = InitC3DCOM.AeccSurveyDoc;
                 Autodesk.AECC.Interop.Survey.AeccSurveyProjects oAeccProjects = oAeccSurveyDoc.Projects;
@@ -751,21 +751,21 @@ namespace Autodesk.Civil.Custom {
                 if (oAeccSurveyProj != null) {
                     // The COM call returns an object that is cast to an int array of point
                     // numbers.
-                    AeccSurveyFigureGroups = (int[])oAeccSurveyProj.GetPointNumbers();
-                    if (AeccSurveyFigureGroups.Count() == 0) {
+                    pointNumbers = (int[])oAeccSurveyProj.GetPointNumbers();
+                    if (pointNumbers.Count() == 0) {
                         MessageBox.Show(
                             LocalizedStrings.MsgForm_Err_NoDbPoints,
                             LocalizedStrings.MsgForm_Title);
                         return;
                     }
-                    progressBar.Maximum = AeccSurveyFigureGroups.Length;
+                    progressBar.Maximum = pointNumbers.Length;
                     progressBar.Minimum = 0;
                     progressBar.Step = 1;
                     progressBar.Visible = true;
                     progressBar.Value = 0;
                     lblProgressMsg.Text = LocalizedStrings.PointSearch_Lbl_ReadingPoints;
                     lblProgressMsg.Visible = true;
-                    foreach (int i in AeccSurveyFigureGroups) {
+                    foreach (int i in pointNumbers) {
                         PointNEData ptData = new PointNEData();
                         ptData.Number = i;
                         Autodesk.AECC.Interop.Survey.AeccSurveyPoint oAeccSvryPt = oAeccSurveyProj.GetPointByNumber(i);
