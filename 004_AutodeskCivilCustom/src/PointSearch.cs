@@ -1347,8 +1347,8 @@ namespace Autodesk.Civil.Custom {
             // Recomputes the visibility of every grid row. The filters run in this order: name,
             // description, elevation range, user property, area. The first filter that fails hides
             // the row, and the rest are skipped for it.
-            string elevationAdd = string.Empty;
-            string elevationTakeOff = string.Empty;
+            string strStartElevation = string.Empty;
+            string strEndElevation = string.Empty;
             string strPropName = string.Empty;
             bool bFiltered = false;
 
@@ -1358,11 +1358,11 @@ namespace Autodesk.Civil.Custom {
             string[] strNameFilter = new string[0];
 
             if (chkelevationRange.Checked) {
-                elevationAdd = txtStartElevation.Text.Trim();
-                elevationTakeOff = txtEndElevation.Text.Trim();
+                strStartElevation = txtStartElevation.Text.Trim();
+                strEndElevation = txtEndElevation.Text.Trim();
                 // Unparsable bounds abort before any row is touched, so the grid keeps its
                 // previous visibility.
-                if (ValidElevationValue(elevationAdd) == false || ValidElevationValue(elevationTakeOff) == false) {
+                if (ValidElevationValue(strStartElevation) == false || ValidElevationValue(strEndElevation) == false) {
                     MessageBox.Show(LocalizedStrings.PointSearch_Msg_ElevationCheck,
                         LocalizedStrings.PointReport_Msg_Title, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     return;
@@ -1420,7 +1420,7 @@ namespace Autodesk.Civil.Custom {
                     // range is set, which undoes hiding from an earlier pass.
                     if (bFiltered == false) {
                         if (chkelevationRange.Checked) {
-                            if ((Elevation < Convert.ToDouble(elevationAdd)) || (Elevation > Convert.ToDouble(elevationTakeOff))) {
+                            if ((Elevation < Convert.ToDouble(strStartElevation)) || (Elevation > Convert.ToDouble(strEndElevation))) {
                                 row.Visible = false;
                                 bFiltered = true;
                             } else {
