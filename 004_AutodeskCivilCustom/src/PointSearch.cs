@@ -812,7 +812,7 @@ namespace Autodesk.Civil.Custom {
                     for (int i = 0; i < sortedPoints.Count - 1; i++) {
                         // Row count before this point's matches are added, used below to tell
                         // whether this point produced any rows.
-                        int nRowCount = (int)gridViewPoints.Rows.Count;
+                        int nRowCount = gridViewPoints.Rows.Count;
                         int j = i;
                         // j starts at i + 1 after this line, so a point is never paired with
                         // itself.
