@@ -1114,25 +1114,25 @@ namespace Autodesk.Civil.Custom {
         /// </summary>
         private bool PointNameSearchValidation() {
             int nInString = 0;
-            int nNameFilter = 0;
-            int nDescFilter = 1;
+            int nAsterisks = 0;
+            int nMaxAsterisks = 1;
             int nFound = -1;
             bool bInputOk = true;
 
             // Each comma-separated pattern is checked on its own.
             string[] strFilters = txtPointName.Text.Trim().Split(new char[] { ',' });
             foreach (string strFilter in strFilters) {
-                nNameFilter = 0;
+                nAsterisks = 0;
                 nInString = 0;
                 do {
                     nFound = strFilter.IndexOf("*", nInString);
                     if (nFound > -1) {
                         nInString = nFound + 1;
-                        nNameFilter++;
-                        // nDescFilter is the limit of asterisks per pattern, here 1. For example,
+                        nAsterisks++;
+                        // nMaxAsterisks is the limit of asterisks per pattern, here 1. For example,
                         // "A*" passes and "A*B*" is rejected. The break leaves only the asterisk
                         // scan of the current pattern.
-                        if (nDescFilter > -1 && nNameFilter > nDescFilter) {
+                        if (nMaxAsterisks > -1 && nAsterisks > nMaxAsterisks) {
                             bInputOk = false;
                             break;
                         }
