@@ -996,12 +996,12 @@ namespace Autodesk.Civil.Custom
                 switch (count)
                 {
                     case 0: // Point Number fields
-                        pt_info.Add((string)pt.PointNumber.ToString());
+                        pt_info.Add(pt.PointNumber.ToString());
                         break;
                     case 1: // Point Name fields
                         try
                         {
-                            pt_info.Add((string)pt.PointName.ToString());
+                            pt_info.Add(pt.PointName.ToString());
                         }
                         catch
                         {
@@ -1009,36 +1009,36 @@ namespace Autodesk.Civil.Custom
                         }
                         break;
                     case 2: // Point Group fields
-                        pt_info.Add((string)Utilities.PointUtilities.GetPointGroup(Convert.ToInt32(pt.PointNumber)));
+                        pt_info.Add(Utilities.PointUtilities.GetPointGroup(Convert.ToInt32(pt.PointNumber)));
                         break;
 
 
                     case 3: // Northing fields
                         // Northing is the Y and Easting the X of the entity location.
-                        pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(location.Y).ToString());
+                        pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(location.Y).ToString());
                         break;
                     case 4: // Easting fields
-                        pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(location.X).ToString());
+                        pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(location.X).ToString());
                         break;
 
                     case 5: // Grid Northing fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(aeccPoint.GridNorthing).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(aeccPoint.GridNorthing).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
                     case 6: // Grid Easting fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(aeccPoint.GridEasting).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(aeccPoint.GridEasting).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
 
@@ -1046,32 +1046,32 @@ namespace Autodesk.Civil.Custom
                     case 7: // Latitude fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(aeccPoint.Latitude).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(aeccPoint.Latitude).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
                     case 8: // Longitude fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(aeccPoint.Longitude).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(aeccPoint.Longitude).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
                     case 9: // Elevation fields
                         // Elevations below -35840 are written as an empty cell.
                         if (location.Z < -35840.00) //Crash if -99999 or 99999 passed
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         else
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertElevationToCurrentAmbientSetting(location.Z).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertElevationToCurrentAmbientSetting(location.Z).ToString());
                         }
                         break;
                     case 10: // Description fields
@@ -1102,42 +1102,42 @@ namespace Autodesk.Civil.Custom
                 switch (count)
                 {
                     case 0: // Point Number fields
-                        pt_info.Add((string)pt.Number.ToString());
+                        pt_info.Add(pt.Number.ToString());
                         break;
                     case 1: // Point Name fields
-                        pt_info.Add((string)pt.Name.ToString());
+                        pt_info.Add(pt.Name.ToString());
                         break;
                     case 2: // Point Group fields
-                        pt_info.Add((string)PointGroupName);
+                        pt_info.Add(PointGroupName);
                         break;
 
 
                     case 3: // Northing fields
-                        pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.Northing).ToString());
+                        pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.Northing).ToString());
                         break;
                     case 4: // Easting fields
-                        pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.Easting).ToString());
+                        pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.Easting).ToString());
                         break;
 
 
                     case 5: // Grid Northing fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.GridNorthing).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.GridNorthing).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
                     case 6: // Grid Easting fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.GridEasting).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertCoordinateToCurrentAmbientSetting(pt.GridEasting).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
 
@@ -1145,21 +1145,21 @@ namespace Autodesk.Civil.Custom
                     case 7: // Latitude fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(pt.Latitude).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(pt.Latitude).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
                     case 8: // Longitude fields
                         try
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(pt.Longitude).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertLatLongToCurrentAmbientSetting(pt.Longitude).ToString());
                         }
                         catch
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         break;
                     case 9: // Elevation fields
@@ -1167,11 +1167,11 @@ namespace Autodesk.Civil.Custom
                         // overload.
                         if (pt.Elevation < -35840.00) //Crash if -99999 or 99999 passed
                         {
-                            pt_info.Add((string)"");
+                            pt_info.Add("");
                         }
                         else
                         {
-                            pt_info.Add((string)Utilities.FormattingUtilities.ConvertElevationToCurrentAmbientSetting(pt.Elevation).ToString());
+                            pt_info.Add(Utilities.FormattingUtilities.ConvertElevationToCurrentAmbientSetting(pt.Elevation).ToString());
                         }
                         break;
                     case 10: // Description fields
