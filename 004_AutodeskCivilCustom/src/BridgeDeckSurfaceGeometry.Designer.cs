@@ -871,17 +871,17 @@ namespace Autodesk.Civil.Custom
 
         private bool CalcPointCodeName(string[] List, string pointCodeName)
         {
-            bool someBool = false;
+            bool found = false;
 
             foreach (string point in List)
             {
                 if (point == pointCodeName)
                 {
-                    someBool = true;
+                    found = true;
                     break;
                 }
             }
-            return someBool;
+            return found;
         }
 
         private double GetPointCodeElevationFromProfile(Profile prof, double ElevationDifference, double StationValue)
