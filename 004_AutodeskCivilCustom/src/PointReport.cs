@@ -68,7 +68,7 @@ namespace Autodesk.Civil.Custom
 
                 //Insert the available database names into the comboBox
 
-                string str1 = pDocSurvey.Projects.GetWorkingFolder();
+                string strWorkingFolder = pDocSurvey.Projects.GetWorkingFolder();
                 AECC.Survey.AeccSurveyProjects projs = pDocSurvey.Projects;
                 for (int i = 0; i < projs.Count; i++)
                 {
@@ -99,8 +99,8 @@ namespace Autodesk.Civil.Custom
         private void cmdSurveyDatabase_IndexChanged(object sender, EventArgs e)
         {
             AECC.UiSurvey.IAeccSurveyDocument pDocSurvey = InitC3DCOM.AeccSurveyDoc;
-            string str1 = pDocSurvey.Projects.GetWorkingFolder();
-            txtSurveyDatabase.Text = str1 + System.IO.Path.DirectorySeparatorChar + cmbSurveyDatabase.Text;
+            string strWorkingFolder = pDocSurvey.Projects.GetWorkingFolder();
+            txtSurveyDatabase.Text = strWorkingFolder + System.IO.Path.DirectorySeparatorChar + cmbSurveyDatabase.Text;
         }
 
         private void btnCreateReport_Click(object sender, EventArgs e)
