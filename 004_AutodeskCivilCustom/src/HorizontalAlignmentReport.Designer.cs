@@ -49,8 +49,7 @@ namespace Autodesk.Civil.Custom
 
             public int CompareTo(AlignmentItem other)
             {
-                int compareValue = this.Name.CompareTo(other.Name);
-                return compareValue;
+                return this.Name.CompareTo(other.Name);
             }
 
             #endregion
