@@ -93,8 +93,7 @@ namespace Autodesk.Civil.Custom
 
             public int CompareTo(ProfileItem other)
             {
-                int ret = this.Name.CompareTo(other.Name);
-                return ret;
+                return this.Name.CompareTo(other.Name);
             }
         }
 
