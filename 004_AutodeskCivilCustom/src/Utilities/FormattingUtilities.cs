@@ -757,8 +757,7 @@ namespace Autodesk.Civil.Custom.Utilities
 			int anglePrecission = aeccSurveyDB.Settings.DrawingSettings.AmbientSettings.AngleSettings.Precision.Value;
 
 			Autodesk.AEC.Interop.UIBase.AecUtility acUtility = new AecUtility();
-			string resAzimth = acUtility.AngleToString(angleInRadains, Autodesk.AutoCAD.Interop.Common.AcAngleUnits.acDegreeMinuteSeconds, anglePrecission);
-			return resAzimth;
+			return acUtility.AngleToString(angleInRadains, Autodesk.AutoCAD.Interop.Common.AcAngleUnits.acDegreeMinuteSeconds, anglePrecission);
 		}
 		private static void formatDMSStrings(double angelInDegree, int prec, AeccRoundingType rounding, ref string degString, ref string minString, ref string secString)
 		{
