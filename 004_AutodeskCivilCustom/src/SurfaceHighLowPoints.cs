@@ -330,7 +330,7 @@ namespace Autodesk.Civil.Custom
             // The 3D polyline serves both as a breakline and as a boundary, so the flat surface
             // covers exactly the chosen area.
             flatSurface.Breaklines.AddStandardBreakline(ptrArr, "Outer", 1);
-            flatSurface.Boundaries.Add(ptrArr[0], "outer", (AeccDb.AeccBoundaryType)4, true, 1.0);
+            flatSurface.Boundaries.Add(ptrArr[0], "outer", AeccDb.AeccBoundaryType.aeccBoundaryOuter, true, 1.0);
             flatSurface.Update();
 
             if (pointType == "Low")
