@@ -912,12 +912,12 @@ namespace Autodesk.Civil.Custom.Utilities
 		//Round station value to the current ambient setting
 		internal static double RoundStation(double station)
 		{
-			acbd.IAeccDatabase aeccSurveyDB = Autodesk.Civil.Custom.Utilities.InitC3DCOM.AeccRoadDb;
+			acbd.IAeccDatabase aeccRoadDB = Autodesk.Civil.Custom.Utilities.InitC3DCOM.AeccRoadDb;
 			// Casting to decimal rounds the decimal value as written rather than its binary
 			// approximation. decimal rounding defaults to ties-to-even, so 2.5 rounds to 2 at zero
 			// places. NaN, infinity or values outside the decimal range throw OverflowException on
 			// the cast.
-			return (double)System.Math.Round((decimal)station, (int)aeccSurveyDB.Settings.DrawingSettings.AmbientSettings.DistanceSettings.Precision.Value);
+			return (double)System.Math.Round((decimal)station, (int)aeccRoadDB.Settings.DrawingSettings.AmbientSettings.DistanceSettings.Precision.Value);
 		}
 	}
 }
