@@ -25,7 +25,7 @@ namespace Autodesk.Civil.Custom.Utilities
         internal static Object SelectObject(string prompt, string objType)
         {
             object result = null;
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
             // The lock lets this prompt run from a modeless context. The transaction exists only
@@ -34,7 +34,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -85,7 +85,7 @@ namespace Autodesk.Civil.Custom.Utilities
             object pEnt = null;
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -94,7 +94,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -194,7 +194,7 @@ namespace Autodesk.Civil.Custom.Utilities
             List<Entity> pEnts = new List<Entity>();
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -203,7 +203,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -244,7 +244,7 @@ namespace Autodesk.Civil.Custom.Utilities
             List<Entity> pEnts = new List<Entity>();
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -253,7 +253,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -322,7 +322,7 @@ namespace Autodesk.Civil.Custom.Utilities
             object pEnt = null;
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -331,7 +331,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -370,7 +370,7 @@ namespace Autodesk.Civil.Custom.Utilities
             Point3d result = new Point3d();
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -379,7 +379,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -407,7 +407,7 @@ namespace Autodesk.Civil.Custom.Utilities
             Point3d result = new Point3d();
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -416,7 +416,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -449,7 +449,7 @@ namespace Autodesk.Civil.Custom.Utilities
             PointNames = new List<string>();
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -471,7 +471,7 @@ namespace Autodesk.Civil.Custom.Utilities
             PromptResult pkordlt = ed.GetKeywords(pko);
             if (pkordlt.Status == PromptStatus.OK)
             {
-                Autodesk.AutoCAD.DatabaseServices.TransactionManager tm = doc.TransactionManager;
+                Autodesk.AutoCAD.DatabaseServices.TransactionManager tm = db.TransactionManager;
 
                 // Simple - Add all the points from the drawing
                 CivilDocument civilDoc = CivilApplication.ActiveDocument;
@@ -644,7 +644,7 @@ namespace Autodesk.Civil.Custom.Utilities
             List<PointEntity> pointEnts = new List<PointEntity>();
 
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -653,7 +653,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
@@ -691,7 +691,7 @@ namespace Autodesk.Civil.Custom.Utilities
         internal static string SelectKeyword(string prompt, string[] keywords)
         {
             //Get the current document and database
-            Database doc = HostApplicationServices.WorkingDatabase;
+            Database db = HostApplicationServices.WorkingDatabase;
             Autodesk.AutoCAD.ApplicationServices.Document acDoc = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument;
             Editor ed = acDoc.Editor;
 
@@ -700,7 +700,7 @@ namespace Autodesk.Civil.Custom.Utilities
             using (acLckDoc)
             {
                 //Start the transaction
-                using (Transaction Tx = doc.TransactionManager.StartTransaction())
+                using (Transaction Tx = db.TransactionManager.StartTransaction())
                 {
                     try
                     {
