@@ -535,8 +535,8 @@ namespace Autodesk.Civil.Custom
                             // Surfaces are matched by name, so the temporary volume surface names
                             // must differ from any user surface. The loop stops at the first
                             // match.
-                            Autodesk.Civil.Land.DatabaseServices.Surface surfFile = (Autodesk.Civil.Land.DatabaseServices.Surface)tr.GetObject(id, OpenMode.ForWrite);
-                            if (surfFile.Name == surfaceName)
+                            Autodesk.Civil.Land.DatabaseServices.Surface surface = (Autodesk.Civil.Land.DatabaseServices.Surface)tr.GetObject(id, OpenMode.ForWrite);
+                            if (surface.Name == surfaceName)
                             {
                                 // Explode the surface
                                 finalPoints = GeneralFunctions.ExplodeObject(id);
