@@ -71,23 +71,23 @@ namespace Autodesk.Civil.Custom.Utilities
 		internal static string[] GetSurfaceStyles()
 		{
 			string[] result = null;
-			System.Collections.Generic.List<string> surfaceNames;
-			surfaceNames = new System.Collections.Generic.List<string>();
+			System.Collections.Generic.List<string> styleNames;
+			styleNames = new System.Collections.Generic.List<string>();
 
 			AECC_UiLand.IAeccDocument adoc = InitC3DCOM.AeccDoc;
 			_ = InitC3DCOM.AeccDb;
 
 			foreach (AECC_IOLand.AeccSurfaceStyle astyle in adoc.SurfaceStyles)
 			{
-				surfaceNames.Add(astyle.Name.ToString());
+				styleNames.Add(astyle.Name.ToString());
 			}
 
 			// When there are no styles, the result holds one null entry rather than being empty.
-			if (surfaceNames.Count > 0)
+			if (styleNames.Count > 0)
 			{
-				surfaceNames.Sort();
-				result = new string[surfaceNames.Count()];
-				surfaceNames.CopyTo(result, 0);
+				styleNames.Sort();
+				result = new string[styleNames.Count()];
+				styleNames.CopyTo(result, 0);
 			}
 			else
 				result = new string[1];
