@@ -195,7 +195,7 @@ namespace Autodesk.Civil.Custom.Utilities
                     ent.Erase();
                     foreach (Autodesk.AutoCAD.DatabaseServices.Entity entChild in dbObject)
                     {
-                        ent = (Autodesk.AutoCAD.DatabaseServices.Entity)entChild;
+                        ent = entChild;
                         btr.AppendEntity(ent);
                         trans.AddNewlyCreatedDBObject(ent, true);
                     }
