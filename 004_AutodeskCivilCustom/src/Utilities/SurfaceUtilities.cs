@@ -21,9 +21,9 @@ using AEE = Autodesk.AutoCAD.EditorInput;
 using AcDb = Autodesk.AutoCAD.DatabaseServices;
 using AcEd = Autodesk.AutoCAD.EditorInput;
 
-using qxAECC = Autodesk.AECC.Interop;
-using qxAECCUI_Survey = Autodesk.AECC.Interop.UiSurvey;
-using qxAECCSurvey = Autodesk.AECC.Interop.Survey;
+using AECC_IO = Autodesk.AECC.Interop;
+using AECC_UiSurvey = Autodesk.AECC.Interop.UiSurvey;
+using AECC_IOSurvey = Autodesk.AECC.Interop.Survey;
 using Autodesk.AutoCAD.Interop;
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.DatabaseServices;
