@@ -77,16 +77,16 @@ namespace C3D_WeltatorNET
                     transactionManager = C3DUtilities.WorkingDB.TransactionManager;
                     using (transaction = transactionManager.StartTransaction())
                     {
-                    FeatureLine featureLine = transaction.GetObject(id, OpenMode.ForRead) as FeatureLine;
+                        FeatureLine featureLine = transaction.GetObject(id, OpenMode.ForRead) as FeatureLine;
 
-                    // The name test is case-sensitive, because no RegexOptions are given.
-                    Regex mask = new Regex(WildcardToRegex(tbFLName.Text));
-                    if (mask.IsMatch(featureLine.Name))
-                    {
-                        filteredIds.Add(id);
-                    }
+                        // The name test is case-sensitive, because no RegexOptions are given.
+                        Regex mask = new Regex(WildcardToRegex(tbFLName.Text));
+                        if (mask.IsMatch(featureLine.Name))
+                        {
+                            filteredIds.Add(id);
+                        }
 
-                    transaction.Commit();
+                        transaction.Commit();
                     }
                 }
                 // The singular text is used only for exactly 1. A count of 0 gets the plural text.
@@ -144,14 +144,14 @@ namespace C3D_WeltatorNET
             transactionManager = C3DUtilities.WorkingDB.TransactionManager;
             using (transaction = transactionManager.StartTransaction())
             {
-            for (int i = 0; i < filteredIds.Count; i++)
-            {
-                // The import takes COM entities, so each id is turned into its AcadObject wrapper
-                // at the same index.
-                Autodesk.AutoCAD.Interop.Common.AcadEntity featureLine = transaction.GetObject(filteredIds[i], OpenMode.ForRead).AcadObject as Autodesk.AutoCAD.Interop.Common.AcadEntity;
-                ImportBreaklines.breaklineEntities.SetValue(featureLine, i);
-            }
-            transaction.Commit();
+                for (int i = 0; i < filteredIds.Count; i++)
+                {
+                    // The import takes COM entities, so each id is turned into its AcadObject wrapper
+                    // at the same index.
+                    Autodesk.AutoCAD.Interop.Common.AcadEntity featureLine = transaction.GetObject(filteredIds[i], OpenMode.ForRead).AcadObject as Autodesk.AutoCAD.Interop.Common.AcadEntity;
+                    ImportBreaklines.breaklineEntities.SetValue(featureLine, i);
+                }
+                transaction.Commit();
             }
         }
 
