@@ -232,12 +232,15 @@ Partial Public Class DialogBase
                 End If
             Loop
             g_bSuspendUpdate = False
+            gridTraverseData.ResumeLayout()
 
             ' Control points are refreshed before the full traverse is recomputed.
             g_Traverse.UpdateControlPoints()
             UpdateFullTraverse(True)
 
         Catch
+            g_bSuspendUpdate = False
+            gridTraverseData.ResumeLayout()
             Utilities.PrintError("read new")
         Finally
             If oFs IsNot Nothing Then oFs.Close()
