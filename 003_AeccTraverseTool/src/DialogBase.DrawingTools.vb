@@ -10,6 +10,8 @@ Imports Autodesk.AutoCAD.Runtime
 Partial Public Class DialogBase
     Inherits System.Windows.Forms.Form
 
+    Private m_fontCellError As Font
+
 
     ''' <summary>
     ''' Zooms to the legs of all selected cells, or to the current row when no cell is selected.
@@ -79,7 +81,7 @@ Partial Public Class DialogBase
                 End If
             End If
             Me.Show()
-            Utilities.ZoomWin(ed, extMax.MinPoint, extMax.MaxPoint)
+            If res.Status = PromptStatus.OK Then Utilities.ZoomWin(ed, extMax.MinPoint, extMax.MaxPoint)
         Catch
             Utilities.PrintError("error: zoom in drawing")
         End Try
@@ -203,7 +205,13 @@ Partial Public Class DialogBase
                     pLWP.ConvertFrom(ent, False)
                 ElseIf TypeOf ent Is Polyline3d Then
                     pLWP = New Polyline()
-                    pLWP.ConvertFrom(ent, False)
+                    Dim i3 As Integer = 0
+                    For Each vId As ObjectId In DirectCast(ent, Polyline3d)
+                        Dim v3 As PolylineVertex3d = DirectCast(tr.GetObject(vId, OpenMode.ForRead), PolylineVertex3d)
+                        pLWP.AddVertexAt(i3, New Point2d(v3.Position.X, v3.Position.Y), 0.0, 0.0, 0.0)
+                        i3 += 1
+                    Next
+                    pLWP.Closed = DirectCast(ent, Polyline3d).Closed
                 Else
                     pLWP = CType(ent, Polyline)
                 End If
@@ -279,11 +287,10 @@ Partial Public Class DialogBase
                 Utilities.PrintError("CreateFromPolyline")
             End Try
 
+            If pLWP IsNot Nothing AndAlso pLWP IsNot ent Then pLWP.Dispose()
             ' Dispose of the transaction
             tr.Commit()
             tr.Dispose()
-            tm.Dispose()
-            db.Dispose()
         End Using
     End Sub
 
@@ -416,8 +423,8 @@ Partial Public Class DialogBase
     Sub SetErrorOnCell(ByVal iColumn As Integer, ByVal irow As Integer, ByVal sError As String)
         Try
             gridTraverseData.Item(iColumn, irow).Style.ForeColor = Color.Red
-            Dim font1 As Font = gridTraverseData.Font
-            font1 = New Font(font1, FontStyle.Bold)
+            If m_fontCellError Is Nothing Then m_fontCellError = New Font(gridTraverseData.Font, FontStyle.Bold)
+            Dim font1 As Font = m_fontCellError
             gridTraverseData.Item(iColumn, irow).Style.Font = font1
             gridTraverseData.Item(iColumn, irow).ToolTipText = sError
         Catch
@@ -443,7 +450,8 @@ Partial Public Class DialogBase
     Private Sub gridTraverseData_EditingControlShowing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles gridTraverseData.EditingControlShowing
         'Capture the column with a combo box so you can hook the changes to change the coloring
         Try
-            Dim cb As ComboBox = CType((e.Control), System.Windows.Forms.ComboBox)
+            Dim cb As ComboBox = TryCast((e.Control), System.Windows.Forms.ComboBox)
+            If cb Is Nothing Then Exit Sub
             ' The grid reuses its editing control, so the handler is removed before it is added to
             ' keep only one attached. A new delegate to the same method still matches for
             ' RemoveHandler.
@@ -496,6 +504,7 @@ Partial Public Class DialogBase
         Dim sType As String
         If gridTraverseData.RowCount > 0 Then
             For Each row In gridTraverseData.Rows
+                If row.IsNewRow Then Continue For
                 sType = row.Cells(0).Value.ToString
                 row.Cells(1).Style.BackColor = row.Cells(0).Style.BackColor
                 row.Cells(2).Style.BackColor = row.Cells(0).Style.BackColor
@@ -526,7 +535,7 @@ Partial Public Class DialogBase
         ' an empty cell is left alone.
         If (e.ColumnIndex = 2) Then ' Column of interest.
             Dim row As DataGridViewRow = Me.gridTraverseData.CurrentRow
-            Dim cellValue As String = row.Cells(2).Value
+            Dim cellValue As String = Convert.ToString(row.Cells(2).Value)
             cellValue = cellValue.Trim()
             Dim n As Integer, sValue As String, sUnits As String
             If cellValue.Length <= 0 Then

@@ -148,15 +148,14 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
 
         /// <summary>
-        /// Takes the vertices of a 2D or 3D polyline (Z dropped). With transferId the polyline takes the old one's place
-        /// in the database, under its handle.
+        /// Takes the vertices of a 2D polyline (Z dropped) and refuses any other entity. With transferId the polyline
+        /// takes the old one's place in the database, under its handle.
         /// </summary>
         public void ConvertFrom(Entity entity, bool transferId)
         {
             switch (entity)
             {
                 case Polyline2d p2: Vertices = p2.Vertices.Select(v => new Point2d(v.X, v.Y)).ToList(); Bulges = p2.Vertices.Select((v, i) => p2.GetBulge(i)).ToList(); IsClosed = p2.Closed; Elevation = p2.Elevation; break;
-                case Polyline3d p3: Vertices = p3.Vertices.Select(v => new Point2d(v.X, v.Y)).ToList(); Bulges = p3.Vertices.Select(v => 0.0).ToList(); IsClosed = p3.Closed; break;
                 default: throw new Runtime.Exception(Runtime.ErrorStatus.NotApplicable);
             }
             Layer = entity.Layer; ColorIndex = entity.ColorIndex; Linetype = entity.Linetype;
@@ -193,15 +192,42 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A 3D polyline: straight segments between 3D vertices.</summary>
-    public partial class Polyline3d : Curve
+    public partial class Polyline3d : Curve, System.Collections.IEnumerable
     {
         [Dwg] internal List<Point3d> Vertices = new List<Point3d>();
         [Dwg] internal bool IsClosed;
+        private List<PolylineVertex3d> vertexObjects = new List<PolylineVertex3d>();
+
+        /// <summary>The ids of the vertices, in order; each opens as the PolylineVertex3d of its place.</summary>
+        public System.Collections.IEnumerator GetEnumerator()
+        {
+            while (vertexObjects.Count < Vertices.Count)
+            {
+                var vertex = new PolylineVertex3d(this, vertexObjects.Count);
+                database.AddVertex(vertex);
+                vertexObjects.Add(vertex);
+            }
+            return vertexObjects.Take(Vertices.Count).Select(v => v.ObjectId).GetEnumerator();
+        }
         public override bool Closed { get => IsClosed; set => IsClosed = value; }
         internal override string DxfName => "POLYLINE";
         public override Point3d StartPoint { get => Vertices[0]; set { } }
         public override Point3d EndPoint { get => Closed ? Vertices[0] : Vertices[Vertices.Count - 1]; set { } }
         public override double Length => Enumerable.Range(0, Math.Max(0, Closed ? Vertices.Count : Vertices.Count - 1)).Sum(i => Vertices[i].DistanceTo(Vertices[(i + 1) % Vertices.Count]));
         internal override IEnumerable<Point3d> ExtentPoints => Vertices;
+    }
+
+    /// <summary>A vertex of a 3D polyline, reading and moving the polyline's vertex at its place.</summary>
+    public class PolylineVertex3d : DBObject
+    {
+        private Polyline3d polyline;
+        private int index;
+        internal PolylineVertex3d(Polyline3d owner, int i) { polyline = owner; index = i; }
+
+        public Point3d Position
+        {
+            get => polyline.Vertices[index];
+            set { polyline.UpgradeOpen(); polyline.Vertices[index] = value; }
+        }
     }
 }

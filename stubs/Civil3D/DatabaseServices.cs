@@ -142,6 +142,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return o.ObjectId;
         }
 
+        /// <summary>Gives a polyline's vertex a handle of its own; it is not one of the drawing's objects and is not saved.</summary>
+        internal void AddVertex(DBObject vertex) { objects[nextHandle] = vertex; vertex.Attach(this, nextHandle++); }
+
         /// <summary>Takes an object out of the database for good (a rolled-back creation).</summary>
         internal void Remove(DBObject o)
         {
