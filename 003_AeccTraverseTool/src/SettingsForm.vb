@@ -138,9 +138,9 @@ Friend Class SettingsForm
 
             ' Layers are stored by name, not by object id, so a saved choice is matched only by
             ' that name the next time the form opens.
-            My.Settings.ChainLayer = ChainLayerCombo.SelectedItem.ToString
-            My.Settings.TraverseLayer = TraverseLayerCombo.SelectedItem.ToString
-            My.Settings.SideShotLayer = SideShotCombo.SelectedItem.ToString
+            If ChainLayerCombo.SelectedItem IsNot Nothing Then My.Settings.ChainLayer = ChainLayerCombo.SelectedItem.ToString
+            If TraverseLayerCombo.SelectedItem IsNot Nothing Then My.Settings.TraverseLayer = TraverseLayerCombo.SelectedItem.ToString
+            If SideShotCombo.SelectedItem IsNot Nothing Then My.Settings.SideShotLayer = SideShotCombo.SelectedItem.ToString
 
             ' Mono writes a user setting that still holds its default as empty, so each is set to its own value first.
             For Each prop As System.Configuration.SettingsProperty In My.Settings.Properties

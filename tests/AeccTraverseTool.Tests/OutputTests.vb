@@ -217,6 +217,8 @@ Public Class OutputTests
     <Fact>
     Public Sub Settings_are_saved_and_shown_again()
         Session.Open("traverse.txt")
+        ' A saved layer the drawing doesn't have leaves its combo without a selection.
+        Settings.ChainLayer = "V-GONE"
         Dim shown As String = ""
         Session.Run("TraverseTool", {},
             InForm(Of DialogBase)(
@@ -258,6 +260,7 @@ Public Class OutputTests
         Settings.Reload()
         Assert.Equal(3, Settings.TempGraphicsTraverse)
         Assert.Equal("1,2,3,4,5", Settings.ReportSections)
+        Assert.Equal("V-GONE", Settings.ChainLayer)
         Settings.Reset()
     End Sub
 
