@@ -210,7 +210,17 @@ Public Class TraverseLeg
                             If TypeOf (en) Is Polyline2d Then
                                 pl.ConvertFrom(en, True)
                             ElseIf TypeOf (en) Is Polyline3d Then
-                                pl.ConvertFrom(en, True)
+                                ' A 3D polyline can't be converted, so the leg's two vertices are moved in
+                                ' place and keep their Z; pl stays empty and is not written.
+                                Dim iVertex As Integer = 0
+                                For Each vertexId As ObjectId In DirectCast(en, Polyline3d)
+                                    If iVertex = iSide - 1 OrElse iVertex = iSide Then
+                                        Dim vertex As PolylineVertex3d = DirectCast(myT.GetObject(vertexId, OpenMode.ForWrite), PolylineVertex3d)
+                                        Dim p As Point3d = If(iVertex = iSide, oLine.EndPoint, oLine.StartPoint)
+                                        vertex.Position = New Point3d(p.X, p.Y, vertex.Position.Z)
+                                    End If
+                                    iVertex += 1
+                                Next
                             Else
                                 pl = en
                             End If
@@ -223,12 +233,11 @@ Public Class TraverseLeg
                                 pl.SetPointAt(iSide - 1, New Point2d(oLine.StartPoint.X, oLine.StartPoint.Y))
                                 pl.SetPointAt(iSide, New Point2d(oLine.EndPoint.X, oLine.EndPoint.Y))
                             End If
+                            myT.Commit()
                         Catch ex As Exception
+                            PrintError("error update polyline " + iSide.ToString)
                         End Try
-                        myT.Commit()
                         myT.Dispose()
-                        tm.Dispose()
-                        db.Dispose()
                     End Using
                 End If
             End If
@@ -335,6 +344,7 @@ Public Class TraverseLeg
 
             If GetDistance(sRawDistance, dLength) Then
                 bUnknownD = False
+                gHost.g_Dialog.ClearErrorOnCell(2, iSide - 1)
                 Return True
             Else
                 'input error
@@ -581,6 +591,7 @@ Public Class TraverseLeg
                 Case "6"
                     htmlOut += "<td style=""text-align:right"">"
                     s = RadianAngleToDegreeString(Abs(dif), DialogBase.g_iAngle)
+                    If dif < 0.0 Then s = "-" + s
                     htmlOut += s
                     sTextOut += s.PadLeft(24)
                 Case "7"

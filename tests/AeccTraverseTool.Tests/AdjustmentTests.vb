@@ -50,6 +50,8 @@ Public Class AdjustmentTests
         ' The adjusted end of side 1: 0 + 0.08*100/399.98 west, 100 + 0.06*100/399.98 north.
         Assert.Matches(" 4 +[^\r]* 1000\.000 +1000\.000\r", report)
         Assert.Matches(" 1 +[^\r]* 1100\.015 +999\.980\r", report)
+        ' Adjusted side 4 runs 31" clockwise of its recorded W: the difference keeps its sign.
+        Assert.Matches(" 4 +N 89°59'29"" W +[^\r]* -0°00'31"" ", report)
     End Sub
 
     <Fact>

@@ -102,6 +102,26 @@ Public Class OutputTests
     End Sub
 
     <Fact>
+    Public Sub A_3d_polyline_loads_and_is_kept_updated()
+        Session.Open("traverse.txt")
+        Dim rows As String = ""
+        Session.Run("TraverseTool", {"32"},
+            InForm(Of DialogBase)(
+                Sub(d)
+                    d.CreateFromPolyline.PerformClick()
+                    For r = 0 To d.gridTraverseData.RowCount - 2
+                        rows &= d.gridTraverseData(0, r).Value & "|" & d.gridTraverseData(1, r).Value & "|" & d.gridTraverseData(2, r).Value & ";"
+                    Next
+                    d.UpdatePolyline.PerformClick()
+                    d.gridTraverseData(2, 0).Value = "120"
+                    d.CloseButton.PerformClick()
+                End Sub))
+        Assert.Equal("Line|E|100.000;Line|N|100.000;", rows)
+        ' Its vertices move in place and keep their Z.
+        Assert.Equal({"Polyline3d 32 Layer=V-CHAIN Vertices=2000,1000,5;2120,1000,6;2120,1100,7"}, Session.Saved("Polyline3d"))
+    End Sub
+
+    <Fact>
     Public Sub Row_tools_change_the_grid_and_the_traverse()
         Session.Open("traverse.txt")
         Dim steps As New List(Of String)
