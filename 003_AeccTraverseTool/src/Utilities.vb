@@ -424,8 +424,6 @@ gparse:
                 Finally
                     trans.Commit()
                     trans.Dispose()
-                    tm.Dispose()
-                    db.Dispose()
                 End Try
             End Using
         Catch
