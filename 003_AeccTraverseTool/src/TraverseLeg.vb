@@ -544,24 +544,18 @@ Public Class TraverseLeg
         sTextOut = ""
         Dim htmlOut = "<tr>"
         Dim azm As Double
-        Dim sAz As String
         ' This local vec hides the field of the same name; the field keeps its value.
         Dim vec As Vector3d = sPtA.GetVectorTo(ePtA)
 
         ' xyz is the world XY plane, so azm is measured counter-clockwise from the X axis in
         ' radians, from 0 up to but not including 2PI.
         azm = vec.AngleOnPlane(xyz)
-        sAz = AngleToBearing(azm, DialogBase.g_formatDirectionPrec)
         ' Adjusted minus recorded length. If the distance was unknown, dLength holds -99999.9, so
         ' a 100-unit adjusted leg gives 100099.9.
         Dim d = vec.Length - dLength
         ' Not normalised across 0/2PI. The magnitude is formatted from Abs and the sign is added
         ' back below; with azm = 1.0 and dDirection = 1.2 the string gets a leading "-".
         Dim dif As Double = azm - dDirection
-        Dim sDif = RadianAngleToDegreeString(Abs(dif), 6)
-        If dif < 0.0 Then
-            sDif = "-" + sDif
-        End If
         Dim columnoutput() As String = Split(My.Settings.adjustmentOrder, ",")
         Dim s As String
         For Each oneColumn In columnoutput
