@@ -205,11 +205,11 @@ Partial Public Class DialogBase
                     pLWP.ConvertFrom(ent, False)
                 ElseIf TypeOf ent Is Polyline3d Then
                     pLWP = New Polyline()
-                    Dim i3 As Integer = 0
-                    For Each vId As ObjectId In DirectCast(ent, Polyline3d)
-                        Dim v3 As PolylineVertex3d = DirectCast(tr.GetObject(vId, OpenMode.ForRead), PolylineVertex3d)
-                        pLWP.AddVertexAt(i3, New Point2d(v3.Position.X, v3.Position.Y), 0.0, 0.0, 0.0)
-                        i3 += 1
+                    Dim iVertex As Integer = 0
+                    For Each vertexId As ObjectId In DirectCast(ent, Polyline3d)
+                        Dim vertex As PolylineVertex3d = DirectCast(tr.GetObject(vertexId, OpenMode.ForRead), PolylineVertex3d)
+                        pLWP.AddVertexAt(iVertex, New Point2d(vertex.Position.X, vertex.Position.Y), 0.0, 0.0, 0.0)
+                        iVertex += 1
                     Next
                     pLWP.Closed = DirectCast(ent, Polyline3d).Closed
                 Else
@@ -424,8 +424,7 @@ Partial Public Class DialogBase
         Try
             gridTraverseData.Item(iColumn, irow).Style.ForeColor = Color.Red
             If m_fontCellError Is Nothing Then m_fontCellError = New Font(gridTraverseData.Font, FontStyle.Bold)
-            Dim font1 As Font = m_fontCellError
-            gridTraverseData.Item(iColumn, irow).Style.Font = font1
+            gridTraverseData.Item(iColumn, irow).Style.Font = m_fontCellError
             gridTraverseData.Item(iColumn, irow).ToolTipText = sError
         Catch
             Utilities.PrintError("error: set error")
