@@ -81,11 +81,14 @@ Public Class OutputTests
         End Function
     End Class
 
-    <Fact>
-    Public Sub A_polyline_with_an_arc_loads_and_is_kept_updated()
+    ''' <summary>
+    ''' Loads the traverse from a polyline of traverse.txt, keeps that polyline updated and gives leg 1 a
+    ''' distance of 120. Returns the loaded rows: type, direction, distance and radius.
+    ''' </summary>
+    Private Shared Function LoadAndStretch(ByVal polyline As String) As String
         Session.Open("traverse.txt")
         Dim rows As String = ""
-        Session.Run("TraverseTool", {"31"},
+        Session.Run("TraverseTool", {polyline},
             InForm(Of DialogBase)(
                 Sub(d)
                     d.CreateFromPolyline.PerformClick()
@@ -96,27 +99,19 @@ Public Class OutputTests
                     d.gridTraverseData(2, 0).Value = "120"
                     d.CloseButton.PerformClick()
                 End Sub))
-        Assert.Equal("Line|E|100.000|;Line|N|100.000|;Chord Curve|W|100.000|70.711;", rows)
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub A_polyline_with_an_arc_loads_and_is_kept_updated()
+        Assert.Equal("Line|E|100.000|;Line|N|100.000|;Chord Curve|W|100.000|70.711;", LoadAndStretch("31"))
         ' Updating turns the 2D polyline into a lightweight one under its handle, as AutoCAD does.
         Assert.Contains("Polyline 31 Layer=V-CHAIN Vertices=1000,1000;1120,1000;1120,1100;1000,1100 Bulges=0;0;0.41421356237309503;0 IsClosed=true", Session.Saved("Polyline"))
     End Sub
 
     <Fact>
     Public Sub A_3d_polyline_loads_and_is_kept_updated()
-        Session.Open("traverse.txt")
-        Dim rows As String = ""
-        Session.Run("TraverseTool", {"32"},
-            InForm(Of DialogBase)(
-                Sub(d)
-                    d.CreateFromPolyline.PerformClick()
-                    For r = 0 To d.gridTraverseData.RowCount - 2
-                        rows &= d.gridTraverseData(0, r).Value & "|" & d.gridTraverseData(1, r).Value & "|" & d.gridTraverseData(2, r).Value & ";"
-                    Next
-                    d.UpdatePolyline.PerformClick()
-                    d.gridTraverseData(2, 0).Value = "120"
-                    d.CloseButton.PerformClick()
-                End Sub))
-        Assert.Equal("Line|E|100.000;Line|N|100.000;", rows)
+        Assert.Equal("Line|E|100.000|;Line|N|100.000|;", LoadAndStretch("32"))
         ' Its vertices move in place and keep their Z.
         Assert.Equal({"Polyline3d 32 Layer=V-CHAIN Vertices=2000,1000,5;2120,1000,6;2120,1100,7"}, Session.Saved("Polyline3d"))
     End Sub
