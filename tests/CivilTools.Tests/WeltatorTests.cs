@@ -151,7 +151,7 @@ public class WeltatorTests
     }
 
     [Fact]
-    public void Rd5Tp5Export_with_an_empty_path_shows_its_message_and_writes_nothing()
+    public void Rd5Tp5Export_with_an_empty_path_or_a_corridor_off_the_alignment_shows_its_message()
     {
         Session.Open("rd5.txt");
         var shown = "";
@@ -165,6 +165,23 @@ public class WeltatorTests
         Session.Run("Rd5Tp5Export");
         Assert.Contains("Select an alignment, a profile and a corridor", shown);
         Assert.False(System.IO.File.Exists(".rd5"));
+
+        // The corridor has no baseline on the alignment Ramp.
+        shown = "";
+        Session.OnForm<Rd5Tp5ExportForm>(f =>
+        {
+            Session.Control<ComboBox>(f, "cbAlign").SelectedItem = "Ramp";
+            Session.Control<ComboBox>(f, "cbProf").SelectedItem = "Ramp FG";
+            Session.Control<TextBox>(f, "tbRD5").Text = System.IO.Path.GetTempFileName();
+            Session.Control<Button>(f, "btnOK").PerformClick();
+        });
+        Session.OnForm("MessageBoxForm", f =>
+        {
+            shown = string.Join("|", f.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Select(x => x.GetValue(f)).OfType<string>());
+            f.Close();
+        });
+        Session.Run("Rd5Tp5Export");
+        Assert.Contains("Select an alignment, a profile and a corridor", shown);
     }
 
     private static void SampleSections() => Session.OnForm<SampleSectionsForm>(f =>

@@ -274,9 +274,15 @@ namespace C3D_WeltatorNET
             Autodesk.Civil.Roadway.DatabaseServices.Corridor corr = m_corr[cbCorr.Text];
             int baselineIdx;
             // If no baseline uses the chosen alignment, baselineIdx ends equal to Count, and the
-            // lookups below index one past the last baseline.
+            // export stops with its message.
             for (baselineIdx = 0; baselineIdx < corr.Baselines.Count; baselineIdx++)
                 if (corr.Baselines[baselineIdx].AlignmentId == alig.Id) break;
+            if (baselineIdx == corr.Baselines.Count)
+            {
+                sw.Close();
+                MessageBox.Show(LocalizedStrings.RD5_TP5_Error);
+                return;
+            }
 
             ObjectIdCollection incAssemblies = new ObjectIdCollection();
 
