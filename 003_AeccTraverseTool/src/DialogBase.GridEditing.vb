@@ -139,22 +139,27 @@ Partial Public Class DialogBase
             ' The dialog is hidden while the user picks points in the drawing and shown again
             ' afterwards.
             Me.Hide()
-            Dim strInput As String = Utilities.GetAngleFromPoints(g_formatAnglePrec)
-            ' An empty result leaves the cell unchanged, but the rotation is still recomputed from
-            ' whatever columns 2 and 4 now hold.
-            If strInput <> "" Then ScaleRotateDataGridView(e.ColumnIndex - 1, e.RowIndex).Value = strInput
+            Try
+                Dim strInput As String = Utilities.GetAngleFromPoints(g_formatAnglePrec)
+                ' An empty result leaves the cell unchanged, but the rotation is still recomputed from
+                ' whatever columns 2 and 4 now hold.
+                If strInput <> "" Then ScaleRotateDataGridView(e.ColumnIndex - 1, e.RowIndex).Value = strInput
 
-            Dim dblStartAngle As Double = 0.0
-            Dim dblEndAngle As Double = 0.0
-            Dim strStartAngle As String = ScaleRotateDataGridView(2, e.RowIndex).Value.ToString()
-            Dim strEndAngle As String = ScaleRotateDataGridView(4, e.RowIndex).Value.ToString()
-            If Utilities.GetAngleFromString(strStartAngle, dblStartAngle) AndAlso Utilities.GetAngleFromString(strEndAngle, dblEndAngle) Then
-                ' Rotation is end minus start in radians and is shown in column 6 as a degree
-                ' string. For example, a start of 0.5 rad and an end of 1.2 rad give 0.7 rad.
-                g_dblRotationAngle = dblEndAngle - dblStartAngle
-                ScaleRotateDataGridView(6, e.RowIndex).Value = Utilities.RadianAngleToDegreeString(g_dblRotationAngle, g_formatAnglePrec)
-            End If
-            Me.Show()
+                Dim dblStartAngle As Double = 0.0
+                Dim dblEndAngle As Double = 0.0
+                Dim strStartAngle As String = ScaleRotateDataGridView(2, e.RowIndex).Value.ToString()
+                Dim strEndAngle As String = ScaleRotateDataGridView(4, e.RowIndex).Value.ToString()
+                If Utilities.GetAngleFromString(strStartAngle, dblStartAngle) AndAlso Utilities.GetAngleFromString(strEndAngle, dblEndAngle) Then
+                    ' Rotation is end minus start in radians and is shown in column 6 as a degree
+                    ' string. For example, a start of 0.5 rad and an end of 1.2 rad give 0.7 rad.
+                    g_dblRotationAngle = dblEndAngle - dblStartAngle
+                    ScaleRotateDataGridView(6, e.RowIndex).Value = Utilities.RadianAngleToDegreeString(g_dblRotationAngle, g_formatAnglePrec)
+                End If
+            Catch
+                Utilities.PrintError("error ScaleRotateDataGridView_CellContentClick")
+            Finally
+                Me.Show()
+            End Try
         End If
     End Sub
 
