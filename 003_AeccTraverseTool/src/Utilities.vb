@@ -706,6 +706,7 @@ gparse:
         Finally
             tr.Dispose()
             tm.Dispose()
+            doclock.Dispose()
         End Try
     End Sub
 
