@@ -362,9 +362,9 @@ Partial Public Class DialogBase
 
         '||rotation
         strLine = Utilities.ReadLine(trvReader)
-        ' Blank rotation text, or text with "0.0" anywhere in it, loads as a rotation of
-        ' "0.000000". Any other text is copied into the cell unchanged.
-        If Trim(strLine) = "" OrElse InStr(strLine, "0.0") <> 0 Then
+        ' Blank rotation text, or a zero such as "0.0", loads as a rotation of "0.000000". Any
+        ' other text is copied into the cell unchanged.
+        If Trim(strLine) = "" OrElse Trim(strLine).Trim("0"c, "."c) = "" Then
             ScaleRotateDataGridView(6, 0).Value = "0.000000"
         Else
             ScaleRotateDataGridView(6, 0).Value = strLine

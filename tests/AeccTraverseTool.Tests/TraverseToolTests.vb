@@ -199,6 +199,20 @@ Public Class TraverseToolTests
         Near(5000, 10100, ends(1))
         Near(5000 + 100 / Math.Sqrt(2), 10100 - 100 / Math.Sqrt(2), ends(2))
         Near(5070.711, 10000, ends(4))
+
+        ' A rotation of 90.0 is kept.
+        Dim rotated = Path.Combine(Path.GetTempPath(), "rotated.trv")
+        File.WriteAllText(rotated, File.ReadAllText(Path.Combine(Session.Root, "stubs", "drawings", "traverse.trv")).Replace("""0.0""", """90.0"""))
+        Dim rotation As String = ""
+        Session.Run("TraverseTool", {},
+            InForm(Of DialogBase)(Sub(d) d.OpenButton.PerformClick()),
+            FileDialog(rotated, "Open"),
+            InForm(Of DialogBase)(
+                Sub(d)
+                    rotation = d.ScaleRotateDataGridView(6, 0).Value
+                    d.CloseButton.PerformClick()
+                End Sub))
+        Assert.Equal("90.0", rotation)
     End Sub
 
     <Fact>
