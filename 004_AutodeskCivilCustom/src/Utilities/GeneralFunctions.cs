@@ -142,7 +142,7 @@ namespace Autodesk.Civil.Custom.Utilities
                 try
                 {
 
-                    LayerTable lt = trans.GetObject(database.LayerTableId, OpenMode.ForWrite) as LayerTable;
+                    LayerTable lt = trans.GetObject(database.LayerTableId, OpenMode.ForRead) as LayerTable;
 
                     // The literal "*Current*" returns the drawing's current layer rather than
                     // creating a layer of that name.
