@@ -351,11 +351,11 @@ namespace Autodesk.Civil.Custom.Utilities
                         break;
                 }
             }
-            else if (bearing > 90 && bearing <= 180)
+            else if (bearing > 270 || bearing <= 0)
             {
-                // Angles in the second quadrant are rebased to degrees past 90, so 135 becomes 45
-                // and is shown with N and W tokens.
-                bearing = Math.Abs(bearing - 90);
+                // Angles in the fourth quadrant are rebased to degrees short of 360, so 300 becomes
+                // 60 and 0 stays 0, and are shown with N and W tokens.
+                bearing = Math.Abs(bearing - 360) % 360;
                 switch (direction)
                 {
                     case AeccDirectionType.aeccDirectionLongName:
@@ -407,9 +407,9 @@ namespace Autodesk.Civil.Custom.Utilities
             }
             else
             {
-                // Math.Abs keeps the result positive for inputs below 270, so 0 becomes 270 and
-                // -10 becomes 280.
-                bearing = Math.Abs(bearing - 270);
+                // Angles in the second quadrant are rebased to degrees short of 180, so 135
+                // becomes 45 with S and E tokens.
+                bearing = Math.Abs(bearing - 180);
                 switch (direction)
                 {
                     case AeccDirectionType.aeccDirectionLongName:
