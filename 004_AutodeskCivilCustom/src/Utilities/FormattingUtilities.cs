@@ -600,7 +600,7 @@ namespace Autodesk.Civil.Custom.Utilities
 					sEnd = sEnd + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_G;
 					break;
 				case AeccAngleUnitType.aeccRadianAngle:
-					dRadAng = (dRadAng * Math.PI) / 360;
+					dRadAng = (dRadAng * Math.PI) / 180;
 					sReturn = RoundVal(dRadAng, angPrec, angRounding);
 					sEnd = sEnd + " " + Autodesk.Civil.Custom.LocalizedStrings.ReportFormat_R;
 					break;
