@@ -119,6 +119,24 @@ public class SurveyReportTests
             new[] { "5", "1100.000", "1000.000", "101.50", "IP", "LOT5", "Shots", "Sideshot" },
             new[] { "6", "1100.000", "1100.000", "102.50", "IP", "LOT6", "Shots", "Pass Through" }
         }, Session.ReportRows(html));
+
+        // Where the comma is the decimal separator, the coordinates keep it.
+        var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+        try
+        {
+            Session.OnForm<PointReport>(f =>
+            {
+                html = Session.CreateReport(f);
+                f.Close();
+            });
+            Session.Run("SurveyPointsReport");
+        }
+        finally
+        {
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+        }
+        Assert.Equal(new[] { "2", "1000,000", "1200,000" }, Session.ReportRows(html)[2].Take(3));
     }
 
     [Fact]

@@ -885,7 +885,7 @@ namespace Autodesk.Civil.Custom.Utilities
 			acbd.IAeccDatabase aeccSurveyDB = Autodesk.Civil.Custom.Utilities.InitC3DCOM.AeccSurveyDb;
 			int coordinatePrecission = aeccSurveyDB.Settings.DrawingSettings.AmbientSettings.CoordinateSettings.Precision.Value;
 			// "N" inserts group separators, and these are removed from the coordinate text.
-			return coordinate.ToString("N" + coordinatePrecission.ToString()).Replace(",", "");
+			return coordinate.ToString("N" + coordinatePrecission.ToString()).Replace(System.Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, "");
 
 		}
 		internal static string ConvertLatLongToCurrentAmbientSetting(double LatLong)
