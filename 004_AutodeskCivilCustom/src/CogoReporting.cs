@@ -403,9 +403,9 @@ namespace Autodesk.Civil.Custom
             {
                 txtPointName.Enabled = false;
             }
-            // Filters run only when the box is enabled and the text passes the wildcard check. A
+            // Filters run when the box is disabled, or when the text passes the wildcard check. A
             // failed check has already cleared the text.
-            if (txtPointName.Enabled == true && PointNameSearchValidation() == true)
+            if (txtPointName.Enabled == false || PointNameSearchValidation() == true)
             {
                 ApplyPointFilters();
             }

@@ -1091,7 +1091,7 @@ namespace Autodesk.Civil.Custom {
             } else {
                 txtPointName.Enabled = false;
             }
-            if (txtPointName.Enabled == true && PointNameSearchValidation()) {
+            if (txtPointName.Enabled == false || PointNameSearchValidation()) {
                 ApplyPointFilters();
             }
         }

@@ -110,6 +110,10 @@ public class CivilCustomTests
             Search("0.1", false);
             Session.Control<RadioButton>(f, "radioDrawingPoints").Checked = true;
             Search("1.0", false);
+            Session.Control<TextBox>(f, "txtPointName").Text = "P1";
+            Session.Control<CheckBox>(f, "chkPointName").Checked = true;
+            Session.Control<CheckBox>(f, "chkPointName").Checked = false; // the pairs it hid come back
+            found.Add(string.Join(" ", grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => r.Cells[0].Value + "-" + r.Cells[1].Value)));
             grid.ClearSelection();
             grid.Rows[1].Cells[0].Selected = true; // points 1 (1000,1000) and 3 (1100,1050)
             grid.Rows[2].Cells[0].Selected = true;
@@ -120,7 +124,7 @@ public class CivilCustomTests
             f.Close();
         });
         Session.Run("PointProxReport");
-        Assert.Equal(new[] { "1-2 3-4", "5-6 1-2", "1-2", "5-6 1-2 3-4" }, found);
+        Assert.Equal(new[] { "1-2 3-4", "5-6 1-2", "1-2", "5-6 1-2 3-4", "5-6 1-2 3-4" }, found);
         Assert.Equal(new[] { 1050.0, 1025.0, 100.0, 50.0 }, new[] { view.CenterPoint.X, view.CenterPoint.Y, view.Width, view.Height });
         var rows = Session.ReportRows(html);
         Assert.Equal(new[] { "Point Number", "Closest Point Number", "Closest Point Name", "Northing", "Easting", "Elevation", "Description" }, rows[0]);
