@@ -610,8 +610,8 @@ namespace Autodesk.Civil.Custom
         //Check area
         private void chkArea_CheckedChanged(object sender, EventArgs e)
         {
-            // Toggling only enables the pick button. The filters run when a boundary is picked,
-            // not here.
+            // Checking only enables the pick button; the filters run when a boundary is picked.
+            // Unchecking reapplies them, so the rows outside the boundary come back.
             if (chkArea.Checked)
             {
                 btnSelectAreaObject.Enabled = true;
@@ -619,6 +619,7 @@ namespace Autodesk.Civil.Custom
             else
             {
                 btnSelectAreaObject.Enabled = false;
+                ApplyPointFilters();
             }
         }
         #endregion

@@ -56,6 +56,7 @@ public class CivilCustomTests
     {
         Session.Open("cogopoints.txt");
         var kept = new System.Collections.Generic.List<string>();
+        var restored = new System.Collections.Generic.List<string>();
         string refused = null;
         Session.OnForm<CogoReporting>(f =>
         {
@@ -71,6 +72,7 @@ public class CivilCustomTests
                 if (check == "chkArea") Session.Control<Button>(f, "btnSelectAreaObject").PerformClick();
                 kept.Add(string.Join(",", grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => r.Cells[0].Value)));
                 Session.Control<CheckBox>(f, check).Checked = false;
+                restored.Add(string.Join(",", grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => r.Cells[0].Value)));
             }
             Filter("txtPointName", "IP*,ep9", "chkPointName");
             Filter("txtDescription", "TREE", "chkDescription");
@@ -84,6 +86,7 @@ public class CivilCustomTests
         Session.Run("COGOPointReport", "40");
         Assert.Equal(new[] { "3,7,9", "4,5", "1,2,3,6,7,8,9", "1,2,8,9", "1,2,6", "1,2,3,4,5,11,6,7,8,9,10", "3,4,5" }, kept);
         Assert.StartsWith("Point Name doesn", refused);
+        Assert.All(restored, r => Assert.Equal("1,2,3,4,5,11,6,7,8,9,10", r)); // unchecking a filter shows its rows again
     }
 
     [Fact]
