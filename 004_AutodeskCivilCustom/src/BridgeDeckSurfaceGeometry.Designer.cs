@@ -424,7 +424,7 @@ namespace Autodesk.Civil.Custom
                         }
                     }
                     cmbAlignmentFromCorridor.Items.Clear();
-                    using (docLock)
+                    using (docLock = doc.LockDocument(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.ProtectedAutoWrite, null, null, true))
                     {
                         using (TransactionManager tm = db.TransactionManager)
                         {
