@@ -732,7 +732,7 @@ namespace Autodesk.Civil.Custom
                                                                 oAssocAlignment.StationOffset(easting, northing, ref dStation, ref dOffset);
                                                                 reportStationValue = oAssocAlignment.GetStationStringWithEquations(dStation);
 
-                                                                oPointSOE.Station = Convert.ToDouble(reportStationValue.Replace("+", ""));
+                                                                oPointSOE.Station = FormattingUtilities.RoundStation(oAssocAlignment.GetStationWithEquations(dStation));
                                                                 oPointSOE.InternalStation = dStation;
                                                                 oPointSOE.Offset = Convert.ToDouble(GeneralFunctions.ConvertDistancetoCurrentAmbientSetting(dOffset));
                                                                 oPointSOE.Northing = northing;

@@ -138,4 +138,24 @@ public class CivilCustomAlignmentTests
             new[] { "2+71.32", "99.994", "910.006", "1271.323", "52.928", "ETW" } }, Session.ReportRows(onRamp).Skip(1));
         Assert.Contains("Ramp</p>", onRamp);
     }
+
+    [Fact]
+    public void CorridorPointsReport_gives_the_stations_with_the_drawings_pipe_delimiter()
+    {
+        var drawing = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(drawing, "SettingsAmbient 1 StationDelimiter=aeccCharacterPipe\n" + System.IO.File.ReadAllText(Session.Drawing("corridorpoints.txt")));
+        Session.Open(drawing);
+        string onMain = null;
+        Session.OnForm<BridgeDeckSurfaceGeometry>(f =>
+        {
+            var list = Session.Control<CheckedListBox>(f, "chkListPointCodes");
+            Session.Control<Button>(f, "btnSelectCorridor").PerformClick(); // picks Deck: baseline Main, also the reference
+            list.SetItemChecked(list.Items.IndexOf("ETW"), true);
+            onMain = Session.CreateReport(f);
+            f.Close();
+        });
+        Session.Run("CorridorPointsReport", "30");
+        System.IO.File.Delete(drawing);
+        Assert.Equal(new[] { "0|50.00", "0|50.00", "11|00.00", "11|00.00", "12|00.00", "12|00.00" }, Session.ReportRows(onMain).Skip(1).Select(r => r[0]));
+    }
 }
