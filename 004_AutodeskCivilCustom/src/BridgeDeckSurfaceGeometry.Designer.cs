@@ -824,7 +824,7 @@ namespace Autodesk.Civil.Custom
                     {
                         if (settings.Key == LocalizedStrings.BridgeDeckSurfaceGeometry_ReportColumn_Station)
                         {
-                            if (FormattingUtilities.RoundStation(align.EndingStation) == pPoint.Station)
+                            if (FormattingUtilities.RoundStation(align.EndingStation) == FormattingUtilities.RoundStation(pPoint.InternalStation))
                             {
                                 oHTMLReport.RenderTd(align.GetStationStringWithEquations(align.EndingStation), false, "center", null, null, null, null);
                             }

@@ -140,22 +140,27 @@ public class CivilCustomAlignmentTests
     }
 
     [Fact]
-    public void CorridorPointsReport_gives_the_stations_with_the_drawings_pipe_delimiter()
+    public void CorridorPointsReport_gives_the_stations_with_the_drawings_pipe_delimiter_and_the_reference_alignments_equations()
     {
+        // Ramp's equation shows raw 1+94.16 as 4+00.00, which is also Ramp's raw ending station.
         var drawing = System.IO.Path.GetTempFileName();
-        System.IO.File.WriteAllText(drawing, "SettingsAmbient 1 StationDelimiter=aeccCharacterPipe\n" + System.IO.File.ReadAllText(Session.Drawing("corridorpoints.txt")));
+        System.IO.File.WriteAllText(drawing, "SettingsAmbient 1 StationDelimiter=aeccCharacterPipe\n" + System.IO.File.ReadAllText(Session.Drawing("corridorpoints.txt"))
+            + "StationEquation 22 RawStationBack=100 StationBack=100 StationAhead=305.841 EquationType=Increasing\n");
         Session.Open(drawing);
-        string onMain = null;
+        string onMain = null, onRamp = null;
         Session.OnForm<BridgeDeckSurfaceGeometry>(f =>
         {
             var list = Session.Control<CheckedListBox>(f, "chkListPointCodes");
             Session.Control<Button>(f, "btnSelectCorridor").PerformClick(); // picks Deck: baseline Main, also the reference
             list.SetItemChecked(list.Items.IndexOf("ETW"), true);
             onMain = Session.CreateReport(f);
+            Session.Control<ComboBox>(f, "cmbAlignmentAssocColumnDisplay").SelectedItem = "Ramp";
+            onRamp = Session.CreateReport(f);
             f.Close();
         });
         Session.Run("CorridorPointsReport", "30");
         System.IO.File.Delete(drawing);
         Assert.Equal(new[] { "0|50.00", "0|50.00", "11|00.00", "11|00.00", "12|00.00", "12|00.00" }, Session.ReportRows(onMain).Skip(1).Select(r => r[0]));
+        Assert.Equal(new[] { "0|50.00", "0|50.00", "4|00.00", "4|03.45", "4|71.11", "4|77.16" }, Session.ReportRows(onRamp).Skip(1).Select(r => r[0]));
     }
 }
