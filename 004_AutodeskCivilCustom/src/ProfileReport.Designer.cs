@@ -214,6 +214,7 @@ namespace Autodesk.Civil.Custom
             this.ShowIcon = false;
             this.ShowInTaskbar = false;
             this.Load += new System.EventHandler(this.ProfileReport_Load);
+            this.FormClosed += new System.Windows.Forms.FormClosedEventHandler(this.ProfileReport_FormClosed);
             this.tableLayoutPanel1.ResumeLayout(false);
             this.gbDescription.ResumeLayout(false);
             this.groupBox2.ResumeLayout(false);

@@ -44,6 +44,12 @@ namespace Autodesk.Civil.Custom
         /// </summary>
         private List<ProfileItem> profileItems = new List<ProfileItem>();
 
+        /// <summary>
+        /// The transaction the items' profiles and alignments are open in: started on Load, ended when the
+        /// form closes, so the items can be read until then.
+        /// </summary>
+        private Transaction tr;
+
         public ProfileReport()
         {
             InitializeComponent();
@@ -73,7 +79,7 @@ namespace Autodesk.Civil.Custom
             DocumentLock docLock = doc.LockDocument(DocumentLockMode.ProtectedAutoWrite, null, null, true);
             try
             {
-                using (Transaction tr = db.TransactionManager.StartTransaction())
+                tr = db.TransactionManager.StartTransaction();
                 {
                     try
                     {
@@ -272,6 +278,12 @@ namespace Autodesk.Civil.Custom
         {
             profileItems = null;
             this.Close();
+        }
+
+        private void ProfileReport_FormClosed(object sender, FormClosedEventArgs e)
+        {
+            // Nothing is changed in the profiles and alignments, so the transaction ends without Commit.
+            tr.Dispose();
         }
 
         private void btnCreateReport_Click(object sender, EventArgs e)
