@@ -313,9 +313,9 @@ namespace Autodesk.Civil.Custom.Utilities
             // Station is set before the range test, so callers get the projected station even when
             // the result is false; StationOffset exceptions reach the caller.
             align.StationOffset(Easting, Northing, ref station, ref offset); Station = station;
-            // Offset must be exactly zero, so a point even slightly off the centreline fails; the
-            // overload with a tolerance accepts a small offset.
-            if ((station >= StartStation) && (station <= EndStation) && (offset == 0))
+            // The offset must round to zero at the drawing's distance precision; the overload with a
+            // tolerance accepts a larger offset.
+            if ((station >= StartStation) && (station <= EndStation) && (FormattingUtilities.RoundStation(offset) == 0))
             {
                 onAlignment = true;
             }
