@@ -403,7 +403,7 @@ namespace Autodesk.Civil.Custom
                                 {
                                     foreach (ObjectId oID in cdoc.CorridorCollection)
                                     {
-                                        Corridor oTargetCorridor = (Corridor)trans.GetObject(oID, OpenMode.ForWrite);
+                                        Corridor oTargetCorridor = (Corridor)trans.GetObject(oID, OpenMode.ForRead);
 
                                         if (lstCorridors.SelectedItem.ToString() == oTargetCorridor.Name)
                                         {
@@ -434,7 +434,7 @@ namespace Autodesk.Civil.Custom
                                 {
                                     foreach (ObjectId oID in cdoc.CorridorCollection)
                                     {
-                                        Corridor oTargetCorridor = (Corridor)trans.GetObject(oID, OpenMode.ForWrite);
+                                        Corridor oTargetCorridor = (Corridor)trans.GetObject(oID, OpenMode.ForRead);
 
                                         if (lstCorridors.SelectedItem.ToString() == oTargetCorridor.Name)
                                         {
@@ -674,7 +674,7 @@ namespace Autodesk.Civil.Custom
                         {
                             foreach (ObjectId oID in cdoc.CorridorCollection)
                             {
-                                Corridor oTargetCorridor = (Corridor)trans.GetObject(oID, OpenMode.ForWrite);
+                                Corridor oTargetCorridor = (Corridor)trans.GetObject(oID, OpenMode.ForRead);
 
                                 if (lstCorridors.SelectedItem.ToString() == oTargetCorridor.Name)
                                 {
@@ -721,7 +721,7 @@ namespace Autodesk.Civil.Custom
                                                             double easting = 0;
                                                             oAlignment.PointLocation(oPoint[0], oPoint[1], ref easting, ref northing);
 
-                                                            Profile oPP = (Profile)trans.GetObject(selBaseLine.ProfileId, OpenMode.ForWrite);
+                                                            Profile oPP = (Profile)trans.GetObject(selBaseLine.ProfileId, OpenMode.ForRead);
                                                             string cPointCode = oCalculatedPoint.CorridorCodes[x].Trim();
 
                                                             //Get the station and offset for current point

@@ -96,7 +96,7 @@ namespace Autodesk.Civil.Custom
 
                             foreach (ObjectId profileId in profileIds)
                             {
-                                Profile profileObj = (Profile)tr.GetObject(profileId, OpenMode.ForWrite);
+                                Profile profileObj = (Profile)tr.GetObject(profileId, OpenMode.ForRead);
                                 if (profileObj.ProfileType != ProfileType.FG)
                                 {
                                     // Only present the final profiles
