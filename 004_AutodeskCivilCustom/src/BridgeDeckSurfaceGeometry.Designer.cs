@@ -645,8 +645,6 @@ namespace Autodesk.Civil.Custom
             //Get the corridors
             Corridor selCorridor = null;
 
-            string reportStationValue = "0.00";
-
             //oAlignment
             Alignment oAlignment = AlignmentUtilities.RetrieveAlignmentObjectFromName(this.cmbAlignmentFromCorridor.Text);
             // The boxes show equated stations; the range is taken in raw stations.
@@ -730,8 +728,6 @@ namespace Autodesk.Civil.Custom
                                                             try
                                                             {
                                                                 oAssocAlignment.StationOffset(easting, northing, ref dStation, ref dOffset);
-                                                                reportStationValue = oAssocAlignment.GetStationStringWithEquations(dStation);
-
                                                                 oPointSOE.Station = FormattingUtilities.RoundStation(oAssocAlignment.GetStationWithEquations(dStation));
                                                                 oPointSOE.InternalStation = dStation;
                                                                 oPointSOE.Offset = Convert.ToDouble(GeneralFunctions.ConvertDistancetoCurrentAmbientSetting(dOffset));
