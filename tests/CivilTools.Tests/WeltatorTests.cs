@@ -177,7 +177,7 @@ public class WeltatorTests
         });
         Session.OnForm("MessageBoxForm", f =>
         {
-            shown = string.Join("|", f.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Select(x => x.GetValue(f)).OfType<string>());
+            shown = Session.MessageText(f);
             f.Close();
         });
         Session.Run("Rd5Tp5Export");
