@@ -148,6 +148,16 @@ public class WeltatorTests
         Assert.Equal("radioBtnSlope", checkedModes);
         Assert.Equal("TS,4.472,0.500,0,DaylightR", System.IO.File.ReadAllLines(dir + "/Typical_Right.tp5.txt")[1]);
         Assert.Equal("TS,3.162,0.333,0,DaylightL", System.IO.File.ReadAllLines(dir + "/Typical_Left.tp5.txt")[1]);
+
+        // Ramp has a profile named "Road FG" too: the form opens and exports the profile of Road.
+        var drawing = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(drawing, System.IO.File.ReadAllText(Session.Drawing("rd5.txt")) +
+            "Profile 72 Name=\"Road FG\" AlignmentId=61\nProfilePVI 72 Station=0 Elevation=50\nProfilePVI 72 Station=100 Elevation=60\n");
+        Session.Open(drawing);
+        Export(dir + "/twice.rd5", dir, true);
+        Session.Run("Rd5Tp5Export", "90");
+        System.IO.File.Delete(drawing);
+        Assert.Equal(new[] { "VG,0.000,0.020", "VC,140.000,0.020,-0.015" }, System.IO.File.ReadAllLines(dir + "/twice.rd5").Skip(5).Take(2));
     }
 
     [Fact]

@@ -95,8 +95,9 @@ namespace C3D_WeltatorNET
                 foreach (ObjectId id in ids)
                 {
                     Profile profile = ts.GetObject(id, OpenMode.ForRead) as Profile;
-                    // Profiles of every alignment go into one shared dictionary.
-                    m_profiles.Add(profile.Name, profile);
+                    // Profiles of every alignment go into one shared dictionary, keyed by alignment
+                    // and profile name, as two alignments may each have a profile of the same name.
+                    m_profiles.Add(alignment.Name + "/" + profile.Name, profile);
                 }
                 ts.Commit();
             }
@@ -239,7 +240,7 @@ namespace C3D_WeltatorNET
             WriteSectionDivider(sw);
             sw.WriteLine();
 
-            Profile prof = m_profiles[cbProf.Text];
+            Profile prof = m_profiles[cbAlign.Text + "/" + cbProf.Text];
             Autodesk.Civil.Land.DatabaseServices.ProfilePVI pvi = null;
             // The loop stops one short of Count, so the last PVI is never written. With no PVIs
             // the loop does not run.
