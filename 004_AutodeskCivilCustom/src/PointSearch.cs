@@ -688,6 +688,12 @@ namespace Autodesk.Civil.Custom {
         /// btnDuplicatePointsSearch_Click
         /// </summary>
         private void btnDuplicatePointsSearch_Click(object sender, EventArgs e) {
+            // A tolerance that is not a positive number was only warned about while typing; the
+            // search is refused with the same warning and the last results stay.
+            if (!CalculationUtilities.IsPositiveNumber(txtTolerance.Text) || !CalculationUtilities.IsPositiveNumber(txtVertTolerance.Text)) {
+                MessageBox.Show(LocalizedStrings.MsgForm_Err_PositveNumber, LocalizedStrings.MsgForm_Title, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                return;
+            }
             //
             // clear out the grid view box
             //
@@ -1499,13 +1505,14 @@ namespace Autodesk.Civil.Custom {
             int i;
             Autodesk.AECC.Interop.Land.IAeccDatabase AeccSurveyDb = InitC3DCOM.AeccSurveyDb;
             int iPrec = AeccSurveyDb.Settings.DrawingSettings.AmbientSettings.CoordinateSettings.Precision.Value;
-            // Builds a tolerance of one unit in the last displayed coordinate place. Example:
-            // precision 3 gives "0.001". Precision 1 and precision 0 both give "0.1", because the
-            // loop then adds no zeros.
+            // Builds a tolerance of one unit in the last displayed coordinate place, with the
+            // culture's decimal separator as the search reads it. Example: precision 3 gives
+            // "0.001". Precision 1 and precision 0 both give "0.1", because the loop then adds no
+            // zeros.
             for (i = 0; i < iPrec - 1; i++) {
                 tolerance = tolerance + "0";
             }
-            tolerance = "0." + tolerance + "1";
+            tolerance = "0" + System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator + tolerance + "1";
             return tolerance;
         }
         /// <summary>

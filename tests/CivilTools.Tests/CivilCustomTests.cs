@@ -124,6 +124,7 @@ public class CivilCustomTests
             view = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor.GetCurrentView();
             html = Session.CreateReport(f);
             refused = Session.Messages(() => Session.Control<TextBox>(f, "txtTolerance").Text = "abc").Single();
+            refused += "|" + Session.Messages(() => Session.Control<Button>(f, "btnDuplicatePointsSearch").PerformClick()).Single();
             f.Close();
         });
         Session.Run("PointProxReport");
@@ -133,7 +134,27 @@ public class CivilCustomTests
         Assert.Equal(new[] { "Point Number", "Closest Point Number", "Closest Point Name", "Northing", "Easting", "Elevation", "Description" }, rows[0]);
         Assert.Equal(new[] { "5", "6", "P6", "900.000", "1200.000", "", "TREE" }, rows[1]);
         Assert.Equal(new[] { "1-2", "3-4" }, rows.Skip(2).Select(r => r[0] + "-" + r[1]));
-        Assert.Equal("All values must be positve numbers", refused);
+        Assert.Equal("All values must be positve numbers|All values must be positve numbers", refused);
+
+        // Where the comma is the decimal separator, the given tolerances are read as 0,001.
+        var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+        string given = null;
+        try
+        {
+            Session.OnForm<PointSearch>(f =>
+            {
+                Session.Control<Button>(f, "btnDuplicatePointsSearch").PerformClick();
+                given = Session.Control<TextBox>(f, "txtTolerance").Text + " " + Session.Control<DataGridView>(f, "gridViewPoints").Rows.Count;
+                f.Close();
+            });
+            Assert.Empty(Session.Messages(() => Session.Run("PointProxReport")));
+        }
+        finally
+        {
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+        }
+        Assert.Equal("0,001 0", given);
     }
 
     [Fact]
