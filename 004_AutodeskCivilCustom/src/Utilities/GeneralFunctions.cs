@@ -298,11 +298,12 @@ namespace Autodesk.Civil.Custom.Utilities
                     }
                     break;
                 case AeccAngleUnitType.aeccAngleUnitGrad:
+                    angle = angle * 200 / 180;
                     dmsUnits = angle.ToString("N" + precision.ToString());
                     break;
                 case AeccAngleUnitType.aeccAngleUnitRadian:
-                    // The input is taken to be in degrees and is converted only for radian output;
-                    // grad output formats the degree value unchanged.
+                    // The input is taken to be in degrees and is converted for grad and radian
+                    // output.
                     angle = angle * Math.PI / 180;
                     dmsUnits = angle.ToString("N" + precision.ToString());
                     break;
