@@ -324,9 +324,10 @@ gparse:
                 decParts = Split(strDegrees, ".")
                 strDegrees = decParts(0) & "d"
                 If UBound(decParts) > 0 Then
-                    sMinSec = decParts(1)
+                    ' Missing digits are trailing zeros of MMSS, so 45.3 is 45°30' and 45.301 is 45°30'10".
+                    sMinSec = decParts(1).PadRight(4, "0"c)
                     If sMinSec.Length >= 2 Then
-                        strDegrees = strDegrees & Left(decParts(1), 2) & "'"
+                        strDegrees = strDegrees & Left(sMinSec, 2) & "'"
                     End If
                     If sMinSec.Length >= 4 Then
                         strDegrees = strDegrees & Mid(sMinSec, 3, 2) & "."

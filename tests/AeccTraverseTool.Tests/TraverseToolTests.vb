@@ -73,6 +73,19 @@ Public Class TraverseToolTests
         Near(5000 + h, 10000 - h, legs(3))
         Near(5000, 10000, legs(4))
         Assert.Equal(Color.Red, bad)
+
+        ' Where the drawing takes DD.MMSS, N45.3E is N45°30'E.
+        Session.Open("traverse.txt")
+        Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.Settings.DrawingSettings.AmbientSettings.Direction.Format.Value = Autodesk.Civil.AngleFormatType.DecimalDegreesMinuteSecond
+        Session.Run("TraverseTool", {},
+            InForm(Of DialogBase)(
+                Sub(d)
+                    TypePOB(d, "1000", "1000")
+                    AddLeg(d, "Line", "N45.3E", "100")
+                    legs(1) = Leg(d, 1).ePt
+                    d.CloseButton.PerformClick()
+                End Sub))
+        Near(1000 + 100 * Math.Sin(45.5 * Math.PI / 180), 1000 + 100 * Math.Cos(45.5 * Math.PI / 180), legs(1))
     End Sub
 
     ''' <summary>Types a path into Mono's file dialog and presses its button.</summary>
